@@ -1,0 +1,6 @@
+''' <summary>
+''' Declares no members; instances carry no data of their own.
+''' </summary>
+Public Class AccountHierarchy
+
+End Class

@@ -1,0 +1,8 @@
+''' <summary>
+''' Startup is 0, so an unassigned mode reads as Startup.
+''' </summary>
+Public Enum PromptSelectActiveWorkspaceModeEnum
+    Startup
+    Manage
+    Check
+End Enum

@@ -1,0 +1,7 @@
+''' <summary>
+''' None is 0, so an unassigned mode reads as None.
+''' </summary>
+Public Enum UserOptionsModeEnum
+    None
+    GetData
+End Enum
