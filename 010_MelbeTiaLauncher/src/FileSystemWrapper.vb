@@ -48,8 +48,8 @@ Public Class FileSystemWrapper
         ' certain that it is always present.
         Try
             If strPath.Length > 0 Then
-                If strPath.Substring(strPath.Length - 1, 1) <> "\" Then
-                    strPath &= "\"
+                If "\/".IndexOf(strPath.Substring(strPath.Length - 1, 1)) < 0 Then
+                    strPath &= Path.DirectorySeparatorChar
                 End If
             End If
         Catch ex As Exception
@@ -232,7 +232,7 @@ Public Class FileSystemWrapper
         ' the name of the file.
         Dim intDelimiter As Integer
 
-        intDelimiter = strFileName.LastIndexOf("\")
+        intDelimiter = strFileName.LastIndexOfAny("\/".ToCharArray)
         If intDelimiter > 0 Then
             strFileName = strFileName.Substring(intDelimiter + 1)
         End If
@@ -400,7 +400,7 @@ Public Class FileSystemWrapper
             strFileName = strFileName.Substring(0, strFileName.Length - 1)
         End If
 
-        intDelimiter = strFileName.LastIndexOf("\")
+        intDelimiter = strFileName.LastIndexOfAny("\/".ToCharArray)
         If intDelimiter > 0 Then
             strFolder = strFileName.Substring(0, intDelimiter + 1)
         Else

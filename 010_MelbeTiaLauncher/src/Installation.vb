@@ -61,7 +61,7 @@ Public Class Installation
             strName = strPath.Substring(0, strPath.Length - 1)
         End If
 
-        intLastIndex = strName.LastIndexOf("\")
+        intLastIndex = strName.LastIndexOfAny("\/".ToCharArray)
         ' A path without a backslash is used whole as the name. A backslash only at index 0 also
         ' leaves it unchanged, e.g. "\2.1" stays "\2.1".
         If intLastIndex > 0 Then
