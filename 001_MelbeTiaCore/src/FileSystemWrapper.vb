@@ -8,8 +8,9 @@ Imports Microsoft.Win32
 Imports Microsoft.VisualBasic.FileIO
 
 ''' <summary>
-''' Shared path helpers. A "safe" folder ends in a backslash and an "unsafe" one does not. Most
-''' members swallow errors and return "", False or an empty array.
+''' Shared path helpers. A "safe" folder ends in a separator (a backslash, or "/" as Mono hands
+''' paths) and an "unsafe" one does not. Most members swallow errors and return "", False or an
+''' empty array.
 ''' </summary>
 Public Class FileSystemWrapper
 	Private Const LONG_PATH_PREFIX_UNC As String = "\\?\UNC\"
@@ -38,8 +39,8 @@ Public Class FileSystemWrapper
 		Try
 			' Nothing makes Length throw, and Nothing is returned. An empty string stays empty
 			' rather than becoming "\".
-			If strPath.Length > 0 AndAlso strPath.Substring(strPath.Length - 1, 1) <> "\" Then
-				strPath = strPath & "\"
+			If strPath.Length > 0 AndAlso "\/".IndexOf(strPath.Substring(strPath.Length - 1, 1)) < 0 Then
+				strPath = strPath & Path.DirectorySeparatorChar
 			End If
 		Catch ex As Exception
 			'Do Nothing
@@ -50,9 +51,9 @@ Public Class FileSystemWrapper
 
 	Public Shared Function UnsafeFolder(ByVal strPath As String) As String
 		On Error Resume Next
-		' Only one trailing backslash is removed, so "C:\" becomes "C:". An empty string
+		' Only one trailing separator is removed, so "C:\" becomes "C:". An empty string
 		' throws in Substring and is returned as is.
-		If strPath.Substring(strPath.Length - 1, 1) = "\" Then
+		If "\/".IndexOf(strPath.Substring(strPath.Length - 1, 1)) >= 0 Then
 			strPath = strPath.Substring(0, strPath.Length - 1)
 		End If
 		Return strPath
@@ -153,7 +154,7 @@ Public Class FileSystemWrapper
 	Public Shared Function GetParentFolder(ByVal strPath As String) As String
 		strPath = UnsafeFolder(strPath)
 
-		Dim idx As Integer = strPath.LastIndexOf("\")
+		Dim idx As Integer = strPath.LastIndexOfAny("\/".ToCharArray)
 		' "C:\a\b\" gives "C:\a\" and "C:\Windows" gives "C:\". A root such as "C:\" becomes
 		' "C:" with no parent.
 		If idx > 1 Then
@@ -165,7 +166,7 @@ Public Class FileSystemWrapper
 
 	Public Shared Function GetFile(ByVal strFileName As String) As String
 
-		Dim idx As Integer = strFileName.LastIndexOf("\")
+		Dim idx As Integer = strFileName.LastIndexOfAny("\/".ToCharArray)
 		If idx > 0 Then
 			strFileName = strFileName.Substring(idx + 1)
 		End If
@@ -175,7 +176,7 @@ Public Class FileSystemWrapper
 
 	Public Shared Function GetFileNoExtension(ByVal strFileName As String) As String
 		Dim idx As Integer = 0
-		idx = strFileName.LastIndexOf("\")
+		idx = strFileName.LastIndexOfAny("\/".ToCharArray)
 		If idx > 0 Then
 			strFileName = strFileName.Substring(idx + 1)
 		End If
@@ -192,7 +193,7 @@ Public Class FileSystemWrapper
 
 	Public Shared Function GetFileExtension(ByVal strFileName As String) As String
 		Dim idx As Integer = 0
-		idx = strFileName.LastIndexOf("\")
+		idx = strFileName.LastIndexOfAny("\/".ToCharArray)
 		If idx > 0 Then
 			strFileName = strFileName.Substring(idx + 1)
 		End If
@@ -239,7 +240,7 @@ Public Class FileSystemWrapper
 		Return GetFiles(strFolder, New String() {})
 	End Function
 
-	Public Shared Function GetFiles(ByVal strFolder As String, ByVal strExtensions() As String) As String()
+	Public Shared Function GetFiles(ByVal strFolder As String, ByVal ParamArray strExtensions() As String) As String()
 		On Error Resume Next
 
 		Dim extensions As New Dictionary(Of String, String)
@@ -285,13 +286,13 @@ Public Class FileSystemWrapper
 	End Function
 
 	Public Shared Function GetFolder(ByVal strFileName As String) As String
-		' The trailing backslash is removed first, so a folder path yields its parent:
-		' "C:\a\b\" gives "C:\a\". A name with no backslash gives "".
-		If strFileName.EndsWith("\") Then
+		' The trailing separator is removed first, so a folder path yields its parent:
+		' "C:\a\b\" gives "C:\a\". A name with no separator gives "".
+		If strFileName.EndsWith("\") OrElse strFileName.EndsWith("/") Then
 			strFileName = strFileName.Substring(0, strFileName.Length - 1)
 		End If
 
-		Dim idx As Integer = strFileName.LastIndexOf("\")
+		Dim idx As Integer = strFileName.LastIndexOfAny("\/".ToCharArray)
 		If idx > 0 Then
 			Return strFileName.Substring(0, idx + 1)
 		Else
@@ -316,11 +317,11 @@ Public Class FileSystemWrapper
 	End Function
 
 	Public Shared Function GetFolderName(ByVal strFileName As String) As String
-		If strFileName.EndsWith("\") Then
+		If strFileName.EndsWith("\") OrElse strFileName.EndsWith("/") Then
 			strFileName = strFileName.Substring(0, strFileName.Length - 1)
 		End If
 
-		Dim idx As Integer = strFileName.LastIndexOf("\")
+		Dim idx As Integer = strFileName.LastIndexOfAny("\/".ToCharArray)
 		If idx > 0 Then
 			strFileName = strFileName.Substring(idx + 1)
 		End If
@@ -614,7 +615,7 @@ L1:
 		Try
 			If strPath.Length < 2 Then
 				Return False
-			ElseIf strPath.Substring(0, 2) = "\\" Then
+			ElseIf strPath.Substring(0, 2) = "\\" OrElse strPath.Substring(0, 1) = "/" Then
 				Return True
 			ElseIf strPath.Substring(1, 2) = ":\" Then
 				Return True

@@ -5,5 +5,6 @@ Public Enum ProtectSheetModeEnum
 
   ProtectRefreshing = 0
   ProtectPublishing = 1
+  LeaveAllFigures = ProtectRefreshing
 
 End Enum

@@ -233,9 +233,7 @@ Public Class FormulaParser
 	''' <returns>Returns the parameter's value evaluated as <see cref="System.Boolean">Boolean</see></returns>
 	''' <remarks>This method is used when the parameter could be a <see cref="Microsoft.Office.Interop.Excel.Range">Range</see></remarks>
 	Public Function ReturnParamaterBoolean(ByVal objWorksheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal strFormula As String, ByVal strFunction As String, ByVal index As Integer, Optional ByVal bolDefault As Boolean = False) As Boolean
-		' bolDefault is not passed on as the string default, so a missing parameter reaches
-		' SafeBoolean as an empty string.
-		Return ValidationWrapper.SafeBoolean(ReturnParamaterString(objWorksheet, strFormula, strFunction, index), bolDefault)
+		Return ValidationWrapper.SafeBoolean(ReturnParamaterString(objWorksheet, strFormula, strFunction, index, CStr(bolDefault)), bolDefault)
 	End Function
 
 	''' <summary>

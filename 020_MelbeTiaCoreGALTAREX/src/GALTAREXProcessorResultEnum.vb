@@ -35,4 +35,9 @@ Public Enum GALTAREXProcessorResultEnum
 
 	Invalid_Unknown
 
+	' Other names callers use for the members above.
+	NoError = Success
+	CompletedSuccessfully = Success
+	CancelledByUser = Cancelled
+
 End Enum

@@ -3,7 +3,9 @@
  * Mono resolves "kernel32" to libkernel32.so beside the assembly; the build makes it with gcc.
  * Only the called functions are here, doing the real work: INI files are really read and
  * written (Windows profile-string rules: case-insensitive sections and keys, values trimmed,
- * NULL key or value deletes), ticks come from the monotonic clock.
+ * NULL key or value deletes), ticks come from the monotonic clock, the system time from the
+ * real-time clock in UTC; long and short path names are the path itself (Linux keeps no 8.3
+ * names) when it exists; WOW64 means a 32-bit process on a 64-bit kernel.
  */
 #define _GNU_SOURCE
 #include <ctype.h>
@@ -12,6 +14,8 @@
 #include <string.h>
 #include <strings.h>
 #include <time.h>
+#include <sys/stat.h>
+#include <sys/utsname.h>
 
 /* Windows paths reach here as they are: backslashes become slashes, a drive letter stays. */
 static char *unix_path(const char *path)
@@ -218,4 +222,67 @@ unsigned GetTickCount(void)
     struct timespec ts;
     clock_gettime(CLOCK_MONOTONIC, &ts);
     return (unsigned)(ts.tv_sec * 1000u + ts.tv_nsec / 1000000u);
+}
+
+typedef struct {
+    unsigned short wYear, wMonth, wDayOfWeek, wDay, wHour, wMinute, wSecond, wMilliseconds;
+} SYSTEMTIME;
+
+void GetSystemTime(SYSTEMTIME *st)
+{
+    struct timespec ts;
+    struct tm tm;
+    clock_gettime(CLOCK_REALTIME, &ts);
+    gmtime_r(&ts.tv_sec, &tm);
+    st->wYear = (unsigned short)(tm.tm_year + 1900);
+    st->wMonth = (unsigned short)(tm.tm_mon + 1);
+    st->wDayOfWeek = (unsigned short)tm.tm_wday;
+    st->wDay = (unsigned short)tm.tm_mday;
+    st->wHour = (unsigned short)tm.tm_hour;
+    st->wMinute = (unsigned short)tm.tm_min;
+    st->wSecond = (unsigned short)tm.tm_sec;
+    st->wMilliseconds = (unsigned short)(ts.tv_nsec / 1000000);
+}
+
+int IsWow64Process(void *process, int *wow64)
+{
+    struct utsname u;
+    (void)process;
+    if (uname(&u) != 0)
+        return 0;
+    *wow64 = sizeof(void *) == 4 && strstr(u.machine, "64") != NULL;
+    return 1;
+}
+
+/* The path as given (its "\\?\" prefix kept) when it exists; 0 when not, the size needed when
+ * the buffer is too small. */
+static unsigned existing_path_name(const char *in, char *out, unsigned size)
+{
+    char tmp[4096];
+    struct stat st;
+    const char *src = in ? in : "", *p = src;
+    if (strncmp(p, "\\\\?\\UNC\\", 8) == 0) {
+        snprintf(tmp, sizeof tmp, "\\\\%s", p + 8);
+        p = tmp;
+    } else if (strncmp(p, "\\\\?\\", 4) == 0) {
+        p += 4;
+    }
+    char *path = unix_path(p);
+    int found = stat(path, &st) == 0;
+    free(path);
+    if (!found)
+        return 0;
+    if (strlen(src) + 1 > size)
+        return (unsigned)strlen(src) + 1;
+    return copy_out(out, size, src);
+}
+
+unsigned GetLongPathNameA(const char *shortpath, char *longpath, unsigned size)
+{
+    return existing_path_name(shortpath, longpath, size);
+}
+
+unsigned GetShortPathNameA(const char *longpath, char *shortpath, unsigned size)
+{
+    return existing_path_name(longpath, shortpath, size);
 }
