@@ -10,6 +10,13 @@ Public Enum CustomDialogResultEnum
   CustomButton5
   F1
   F12
+  ' Other names callers give the same results; F1 is the help key.
+  Button1 = CustomButton1
+  Button2 = CustomButton2
+  Button3 = CustomButton3
+  Button4 = CustomButton4
+  Button5 = CustomButton5
+  Help = F1
 End Enum
 
 #End Region

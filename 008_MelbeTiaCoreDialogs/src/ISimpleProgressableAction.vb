@@ -1,11 +1,11 @@
 ''' <summary>
-''' Run performs the work; the two properties expose its events.
+''' Run performs the work; CodeEvent (from ICodeable) and FinishedEvent expose its events.
 ''' </summary>
 Public Interface ISimpleProgressableAction
+  Inherits ICodeable
 
   Sub Run()
 
-  ReadOnly Property CodeEvent() As CodeEvent
   ReadOnly Property FinishedEvent() As SimpleEvent
 
 End Interface
