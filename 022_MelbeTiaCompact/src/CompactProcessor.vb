@@ -62,7 +62,7 @@ Public Class CompactProcessor
             strDestinationFileExtension = Core.FileSystemWrapper.GetFileExtension(strDestinationPath)
 
             'source and destination may be different formats...
-            If strSourceFileExtension = ".accdb" Then
+            If strSourceFileExtension = "accdb" Then
                 strLockExtension = ".laccdb"
             Else
                 strLockExtension = ".ldb"
@@ -113,7 +113,7 @@ Public Class CompactProcessor
 
                 ' .accdb files go through DAO.DBEngine.120 and everything else through
                 ' JRO.JetEngine.
-                If strSourceFileExtension = ".accdb" Then
+                If strSourceFileExtension = "accdb" Then
                     objDAODBEngineWrapper = New DAODBEngineWrapper
                     blnCompactReturnCode = objDAODBEngineWrapper.CompactDatabase(strTempSourcePath, strTempDestinationPath, strPassword)
                 Else
@@ -189,7 +189,7 @@ Public Class CompactProcessor
 
         Try
             Select Case strSourceFileExtension
-                Case ".accdb"
+                Case "accdb"
                     ' The connection string follows the source extension, matching the engine
                     ' choice in InternalCompactDatabase.
                     objcADOConnection.ConnectionString = ConnectionStringWrapper.CreateAccess2007ConnectionString(strTempSourcePath, strPassword)
