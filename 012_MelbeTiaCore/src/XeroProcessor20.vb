@@ -582,7 +582,7 @@ Public Class XeroProcessor20
 
             intGenerateResult = XeroProcessorResultEnum.Success
 
-            objWebRequest = CreateWebRequest("GET", "https://api.xero.com/connections")
+            objWebRequest = CreateWebRequest("GET", m_strTenantResourceURL)
             GetResponse(objWebRequest, ParseResultEnum.ExpectJson, strResult, intGenerateResult)
 
             If intGenerateResult = XeroProcessorResultEnum.Success Then
@@ -629,7 +629,7 @@ Public Class XeroProcessor20
             ' If no connection matches, no DELETE is sent and the method returns the lookup
             ' result, which is Success when the list was read.
             If strTenantConnectionID IsNot Nothing AndAlso strTenantConnectionID.Length > 0 Then
-                objWebRequest = CreateWebRequest("DELETE", "https://api.xero.com/connections/" + strTenantConnectionID)
+                objWebRequest = CreateWebRequest("DELETE", m_strTenantResourceURL + "/" + strTenantConnectionID)
                 GetResponse(objWebRequest, ParseResultEnum.ExpectJson, strResult, intGenerateResult)
             End If
 
