@@ -371,7 +371,7 @@ Public Class MenuWorkspace
       Dim strWorksheetName As String
 
       ' Add-ins (.xla, .xlam) are never listed in the menu.
-      If String.Compare(strExtension, ".xla", True) <> 0 AndAlso String.Compare(strExtension, ".xlam", True) <> 0 Then
+      If String.Compare(strExtension, "xla", True) <> 0 AndAlso String.Compare(strExtension, "xlam", True) <> 0 Then
         objDetectedFile = m_objDetectedFiles.ItemByName(objWorkbook.Name)
 
         If objDetectedFile Is Nothing Then
@@ -646,7 +646,7 @@ Public Class MenuWorkspace
         ' linger past the new entries.
         FileSystemWrapper.DeleteFile(strIniFile)
         For intFile = 0 To m_objDetectedFiles.Count - 1
-          objDetectedFile = m_objDetectedFiles.Item(intFile)
+          objDetectedFile = m_objDetectedFiles.ItemByIndex(intFile)
           objDetectedWorksheets = objDetectedFile.DetectedWorksheets
           ' Sections and Sheet keys are numbered from 1 with no gaps, matching ReadIniFile's
           ' stop-at-first-empty rule. Hidden sheets are written in brackets, the same form the
@@ -655,7 +655,7 @@ Public Class MenuWorkspace
           IniFileWrapper.SetValue(strIniFile, strSection, MENU_INI_VALUE_FILENAME, objDetectedFile.FileName)
           IniFileWrapper.SetValue(strIniFile, strSection, MENU_INI_VALUE_MENU_ITEM, objDetectedFile.MenuItem)
           For intWorksheet = 0 To objDetectedWorksheets.Count - 1
-            objDetectedWorksheet = objDetectedWorksheets.Item(intWorksheet)
+            objDetectedWorksheet = objDetectedWorksheets.ItemByIndex(intWorksheet)
             If objDetectedWorksheet.Visible Then
               IniFileWrapper.SetValue(strIniFile, strSection, MENU_INI_VALUE_WORKSHEET & intWorksheet + 1, objDetectedWorksheet.WorksheetName)
             Else

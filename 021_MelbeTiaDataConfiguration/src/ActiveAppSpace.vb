@@ -178,7 +178,7 @@ Public Class ActiveAppSpace
     ''' Returns True on every path that completes. objEvents is passed to each collection for
     ''' progress reporting.
     ''' </summary>
-    Public Function Populate(ByVal bolMandatory As Boolean, Optional ByVal objEvents As Core.ScrollingProgressEvents = Nothing) As Boolean
+    Public Function Populate(Optional ByVal bolMandatory As Boolean = False, Optional ByVal objEvents As Core.ScrollingProgressEvents = Nothing) As Boolean
 
         ' A full reload is forced whenever the tables, profiles or editions collection is empty,
         ' whatever the caller asked for.

@@ -43,12 +43,26 @@ Public Enum DataFileTypeEnum As Byte
     Sample = 8
     XERO = 9
     Unknown = 0
+    ExcelFactory = 7
+    ' Names the workspace data files use for the members above.
+    Generic = GALTAREX
+    Live = GALTAREX
+    MYOB_AccountRight_v13_v16 = MYOB
+    MYOB_AccountRight_v17_Plus = MYOB
+    Exo_Business_v54_Plus = MYOBEXO
+    QuickBooksOnLine = Quickbooks
+    DataLoad_Plus_v6_Plus = Sample
+    Custom_1 = Custom
 End Enum
 
 Public Enum GetDataProcessFolderTypeEnum As Byte
     CopyToUsersTemp = 1
     CopyToGlobalTemp = 2
     Manual = 3
+    ' Names the workspace data files use for the members above.
+    SessionUsersTempDirectory = CopyToUsersTemp
+    GlobalTempDirectory = CopyToGlobalTemp
+    ManuallySpecifiedDirectory = Manual
 End Enum
 
 ''' <summary>

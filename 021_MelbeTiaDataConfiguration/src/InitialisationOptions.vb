@@ -2,7 +2,7 @@ Imports System.IO
 Imports Microsoft.VisualBasic.CompilerServices
 Imports MelbeTia.Core
 Imports MelbeTia.Core.ValidationWrapper
-Imports MelbeTia.Core.AppSpaceFileSystem
+Imports MelbeTia.Data.Configuration.AppSpaceFileSystem
 
 ''' <summary>
 ''' Holds every setting the add-in reads from its settings files, one InitialisationOption per

@@ -2302,7 +2302,7 @@ Public Class Licensing
                 ' Editions with Rank 0 never qualify.
                 If (objSystemEdition.IsMainEdition() And (objSystemEdition.Rank > intMinimumRank) And (objSystemEdition.Rank > 0)) Then
                     ' get the current system option value
-                    varOptionValue = objSystemEdition.SystemOptions.Item(intSystemOption).Value
+                    varOptionValue = objSystemEdition.SystemOptions.ItemByType(intSystemOption).Value
 
                     ' compare the value with what we are looking for
                     If bolValue Then

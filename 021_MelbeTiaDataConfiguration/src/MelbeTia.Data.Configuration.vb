@@ -314,7 +314,7 @@ Public Class Workspaces
     Public Sub Rename(ByVal strOldName As String, ByVal strNewName As String)
         ' Only the name index is rekeyed here. The ID index and the Workspace's own
         ' WorkspaceName are left as they are.
-        m_objWorkspacesByName.ReplaceKey(strOldName, strNewName)
+        m_objWorkspacesByName.ReplaceKey(strOldName.ToLower, strNewName.ToLower)
 
     End Sub
 

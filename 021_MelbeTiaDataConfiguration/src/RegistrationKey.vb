@@ -67,7 +67,7 @@ Public Class RegistrationKey
 
     Public ReadOnly Property IsActivated() As Boolean
         Get
-            IsActivated = ValidationWrapper.IsDateEqual(m_varDateActivated, Date.MinValue)
+            IsActivated = Not ValidationWrapper.IsDateEqual(m_varDateActivated, Date.MinValue)
         End Get
     End Property
 

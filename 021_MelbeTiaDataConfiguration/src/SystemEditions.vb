@@ -379,7 +379,7 @@ Public Class SystemEditions
                 enumSystemOptionSystemType = ValidationWrapper.SafeInt32(objRecordset.Fields("SystemOptionID").Value, 0)
                 ' Option rows whose ID is not in the edition's SystemOptions collection are
                 ' skipped.
-                objSystemOption = objEdition.SystemOptions.Item(enumSystemOptionSystemType)
+                objSystemOption = objEdition.SystemOptions.ItemByType(enumSystemOptionSystemType)
                 If objSystemOption IsNot Nothing Then objSystemOption.Value = ValidationWrapper.SafeInt32(objRecordset.Fields("Value").Value, 0)
 
                 objSystemOption = Nothing
@@ -468,7 +468,7 @@ Public Class SystemEditions
             Do While (Not objRecordset.EOF)
 
                 intReportID = ValidationWrapper.SafeInt32(objRecordset.Fields("ReportID").Value, 0)
-                objReport = m_objLicensableReports.Item(intReportID)
+                objReport = m_objLicensableReports.ItemByID(intReportID)
                 ' Links to reports that are not in the shared list are dropped silently.
                 If objReport IsNot Nothing Then objEdition.LinkedLicensedReports.AddReport(objReport)
                 objReport = Nothing

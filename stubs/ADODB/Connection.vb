@@ -112,9 +112,10 @@ Namespace ADODB
             Return """" & strName & """"
         End Function
 
-        ''' <summary>The Jet SQL the product sends, in SQLite's form: DELETE * / DELETE t.* FROM, AutoNumber (COUNTER) columns and seeds, #m/d/yyyy# dates.</summary>
+        ''' <summary>The Jet SQL the product sends, in SQLite's form: DELETE * / DELETE t.* FROM, AutoNumber (COUNTER) columns and seeds, #m/d/yyyy# dates, the reserved word Order as a qualified column name.</summary>
         Friend Function Translate(ByVal strSQL As String) As String
             If Not IsSqlite Then Return strSQL
+            strSQL = Regex.Replace(strSQL, "\.(Order)\b", ".[$1]", RegexOptions.IgnoreCase)
             strSQL = Regex.Replace(strSQL, "^(\s*DELETE)\s+(\[?\w+\]?\.)?\*\s+FROM\b", "$1 FROM", RegexOptions.IgnoreCase)
             If Regex.IsMatch(strSQL, "^\s*CREATE TABLE", RegexOptions.IgnoreCase) Then
                 strSQL = Regex.Replace(Regex.Replace(strSQL, "\b(COUNTER|INT IDENTITY\(1,1\)) PRIMARY KEY\b", "INTEGER PRIMARY KEY AUTOINCREMENT", RegexOptions.IgnoreCase), "\(MAX\)", "", RegexOptions.IgnoreCase)

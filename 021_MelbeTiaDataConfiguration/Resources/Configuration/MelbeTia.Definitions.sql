@@ -1,0 +1,3 @@
+-- MelbeTia.Definitions.mdb: one empty table per SYSTEM_Tables row of the configuration database,
+-- the shapes that data warehouse tables are created from. No table is configured yet, so the
+-- database holds none.

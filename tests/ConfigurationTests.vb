@@ -1,0 +1,139 @@
+Imports MelbeTia.Data.Configuration
+
+''' <summary>
+''' The configuration layer (021): ActiveAppSpace over the shipped configuration, software and
+''' registration databases and ini files of a fresh install layout, as the programs reach it.
+''' </summary>
+Public Class ConfigurationTests
+
+    ''' <summary>A fresh system folder holding a copy of the built Resources, made the active one.</summary>
+    Private Shared Function NewInstallation() As ActiveAppSpace
+        Dim strSystem As String = NewTempFolder() & "System/"
+        Dim strSource As String = InstallFolder() & "System/Resources/"
+        For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)
+            Dim strTarget As String = strSystem & "Resources/" & strFile.Substring(strSource.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
+            File.Copy(strFile, strTarget)
+        Next
+        AppSpaceFileSystem.SetSystemFolder(strSystem)
+        Dim objAppSpace As ActiveAppSpace = ActiveAppSpace.Singleton
+        Assert.True(objAppSpace.Populate(True))
+        Return objAppSpace
+    End Function
+
+    <Fact>
+    Public Sub PopulateReadsOptionsProductsEditionsAndWorkspacesOfAFreshInstallation()
+        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Assert.Equal("BudgetLink", objAppSpace.InitialisationOptions.ProductName)
+
+        ' Each load reads Platform.ini, then the ini named after its ProductName.
+        Dim strFolder As String = AppSpaceFileSystem.GetResourcesConfigurationFolder()
+        MelbeTia.Core.IniFileWrapper.SetValue(strFolder & "Platform.ini", "Product", "ProductVersion", "2.1.0")
+        MelbeTia.Core.IniFileWrapper.SetValue(strFolder & "BudgetLink.ini", "Product", "HelpWebsite", "help.example")
+        Assert.True(objAppSpace.Populate(True))
+        Assert.Equal("2.1.0", objAppSpace.InitialisationOptions.ProductVersion)
+        Assert.Equal("help.example", objAppSpace.InitialisationOptions.ProductHelpWebsite)
+
+        Assert.Equal(1, objAppSpace.SystemProducts.ItemByName("BudgetLink").ProductCode)
+        Dim objStandard As SystemEdition = objAppSpace.SystemEditions.ItemByName("BudgetLink Standard")
+        Assert.Equal("BudgetLink", objStandard.SystemProduct.ProductName)
+        Assert.Equal(30, objStandard.AutoTrialLength)
+        Assert.Equal(5, objStandard.SystemOptions.WorkspaceCount)
+        Assert.NotNull(objAppSpace.DataFileTypes.ItemByID(DataFileTypeEnum.GALTAREX))
+        Assert.Equal(0, objAppSpace.Workspaces.Count)
+
+        ' The built-in editions are written on the first load and found, not made again, on the next.
+        Assert.NotNull(objAppSpace.SystemEditions.EffectiveEdition)
+        Dim intEditions As Integer = objAppSpace.SystemEditions.Count
+        Assert.True(objAppSpace.Populate(True))
+        Assert.Equal(intEditions, objAppSpace.SystemEditions.Count)
+    End Sub
+
+    <Fact>
+    Public Sub WorkspaceIsAddedRenamedAndRemoved()
+        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objWorkspaces As Workspaces = objAppSpace.Workspaces
+
+        Dim objWorkspace As Workspace = objWorkspaces.CreateNewWorkspace()
+        objWorkspace.WorkspaceName = "Budgets"
+        objWorkspace.WorkspacePath = "C:\Workspaces\Budgets\"
+        Assert.True(objWorkspaces.Save(objWorkspace))
+        objWorkspaces.Add(objWorkspace)
+        Assert.True(objWorkspace.WorkspaceID > 0)
+
+        objAppSpace.Populate(True)
+        objWorkspace = objWorkspaces.ItemByName("Budgets")
+        Assert.Equal("C:\Workspaces\Budgets\", objWorkspace.WorkspacePath)
+
+        ' As the workspace screen renames: save under the new name, then rekey the collection.
+        objWorkspace.WorkspaceName = "Forecasts"
+        Assert.True(objWorkspaces.Save(objWorkspace))
+        objWorkspaces.Rename("Budgets", "Forecasts")
+        Assert.True(objWorkspaces.Exists("Forecasts"))
+        Assert.False(objWorkspaces.Exists("Budgets"))
+        objAppSpace.Populate(True)
+        Assert.Equal(objWorkspace.WorkspaceID, objWorkspaces.ItemByName("Forecasts").WorkspaceID)
+
+        objWorkspaces.Remove(objWorkspaces.ItemByName("Forecasts"))
+        Assert.Equal(0, objWorkspaces.Count)
+        objAppSpace.Populate(True)
+        Assert.Equal(0, objWorkspaces.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SoftwareOptionsAreSavedAndReadBack()
+        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objOptions As SoftwareOptions = objAppSpace.SoftwareOptions
+
+        objOptions.BackupWorkbookCount = 7
+        objOptions.StartupWorkbook = "Menu.xls"
+        objOptions.WriteToDatabase()
+        objOptions.WriteToDatabaseSingleBoolean(SoftwareOptionEnum.EnableAutoExpand, True)
+
+        objOptions.Clear()
+        Assert.NotEqual(7, objOptions.BackupWorkbookCount)
+        objOptions.ReadFromDatabase()
+        Assert.Equal(7, objOptions.BackupWorkbookCount)
+        Assert.Equal("Menu.xls", objOptions.StartupWorkbook)
+        Assert.True(objOptions.EnableAutoExpand)
+    End Sub
+
+    <Fact>
+    Public Sub KeyIssuedForOneSerialIsRefusedUnderAnother()
+        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objLicensing As Licensing = objAppSpace.Licensing
+        objLicensing.ConfirmLicensing2()
+
+        ' The free edition's key that the code issued itself on first start, for this serial.
+        Assert.Equal(1, objAppSpace.RegistrationKeys.LicenseCount)
+        Dim objFactory As New RegistrationKeyFactory
+        Dim objKey As IRegKey = objFactory.CreateRegKeyObject(objAppSpace.RegistrationKeys.LicenseByPosition(0).RegistrationKey)
+        Assert.NotEqual(RegistrationKeyResultEnum.Invalid_Serial_Number, objLicensing.ValidateNewRegistrationKey(objKey))
+
+        objAppSpace.RegistrationInfos.CurrentSerialNumber = objLicensing.CalculateCurrentSerialNumber()
+        Assert.Equal(RegistrationKeyResultEnum.Invalid_Serial_Number, objLicensing.ValidateNewRegistrationKey(objKey))
+    End Sub
+
+    <Fact>
+    Public Sub FirstStartGrantsAnOpenTrialThatExpires()
+        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objLicensing As Licensing = objAppSpace.Licensing
+        objLicensing.ConfirmLicensing2()
+
+        Assert.True(objLicensing.IsTrialling)
+        Assert.Equal(1, objAppSpace.RegistrationKeys.TrialCount)
+        Assert.Equal(Date.Today.AddDays(30), objLicensing.LatestTrialExpiryDate.Date)
+
+        ' The trial was started 40 days ago: the next start finds it over.
+        Dim objTrialKey As RegistrationKey = objAppSpace.RegistrationKeys.TrialByPosition(0)
+        objTrialKey.DateActivated = Date.Now.AddDays(-40)
+        Assert.True(objAppSpace.RegistrationKeys.SaveRegistrationKey(objTrialKey))
+
+        objAppSpace.Populate(True)
+        objLicensing.ConfirmLicensing2()
+        Assert.False(objLicensing.IsTrialling)
+        Assert.True(objAppSpace.RegistrationKeys.TrialByPosition(0).IsExpired)
+        Assert.Equal(1, objAppSpace.RegistrationKeys.TrialCount)
+    End Sub
+
+End Class
