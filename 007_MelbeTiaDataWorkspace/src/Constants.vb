@@ -24,6 +24,13 @@ Public Enum ArchiveHistoricalDataMethodEnum As Byte
     FullGetDataWithArchive = 5
     ArchiveGetDataUsingFinancialYear = 6
     PartialGetDataUsingFixedDate = 7
+    ' Names the data file screens and licensing checks use for the members above.
+    Datafile_Default = FullGetData
+    GetEverything = FullGetData
+    NotArchiveHistoricalData = FullGetData
+    Disabled = FullGetData
+    ArchiveOlderThanDate = ArchiveGetDataUsingFixedDate
+    ArchiveOlderThanFinancialYears = ArchiveGetDataUsingFinancialYear
 End Enum
 
 Public Delegate Sub CountEventHandler(ByVal sender As Object, ByVal e As CountEventArgs)
@@ -44,6 +51,7 @@ Active = 0
 SemiActive = 1
 Inactive = -1
 Skipped = -2
+ReadIntoCache = Active
 End Enum
 
 Public Enum DataWarehouseInsertMethodEnum As Byte

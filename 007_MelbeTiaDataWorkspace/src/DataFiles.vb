@@ -162,7 +162,7 @@ Public Class DataFiles
       For Each objDataFile As DataFile In m_objDataFilesByName.Values
         With objDataFile
           If .GetDataState.IsReadIntoDataWarehouses Then
-            If .DataFileType.DataFileTypeID <> DataFileTypeID.Sample Then
+            If .DataFileType.DataFileTypeID <> DataFileTypeEnum.Sample Then
               intActiveLiveCount += 1
             End If
           End If
@@ -184,7 +184,7 @@ Public Class DataFiles
       For Each objDataFile As DataFile In m_objDataFilesByName.Values
         With objDataFile
           If .GetDataState.IsReadIntoDataWarehouses Then
-            If .DataFileType.DataFileTypeID = DataFileTypeID.Sample Then
+            If .DataFileType.DataFileTypeID = DataFileTypeEnum.Sample Then
               intActiveLiveCount += 1
             End If
           End If
@@ -485,7 +485,7 @@ Public Class DataFiles
     Dim objDataFile As DataFile
 
     objDataFile = New DataFile()
-    objDataFile.DataFileType = m_objDataFileTypes.ItemByID(DataFileTypeID.Live)
+    objDataFile.DataFileType = m_objDataFileTypes.ItemByID(DataFileTypeEnum.Live)
     ' An ID of -1 means no row exists yet. SaveDataFile adds the row and writes the allocated ID
     ' back.
     objDataFile.DataFileID = -1
@@ -902,7 +902,7 @@ Public Class DataFiles
     Dim objDataFile As DataFile
 
     For Each objDataFile In m_objDataFilesByOrder
-      If objDataFile.DataFileType.DataFileTypeID = DataFileTypeID.Sample And Not objDataFile.GetDataState.value = DataFileGetDataStateEnum.Inactive Then
+      If objDataFile.DataFileType.DataFileTypeID = DataFileTypeEnum.Sample And Not objDataFile.GetDataState.value = DataFileGetDataStateEnum.Inactive Then
         ' Saving each file with Master False clears the cached master if it was this one, so the
         ' check below can choose a new master.
         objDataFile.Master = False

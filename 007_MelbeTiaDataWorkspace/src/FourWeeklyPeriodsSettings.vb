@@ -119,7 +119,7 @@ Public Class FourWeeklyPeriodsSettings
 
 	'This indexed function gets the number of weeks for a given financial year for a given month
 	'the year parameter given here is the start year of the four week period i.e. the year of december and january
-	Default Public ReadOnly Property Weeks(ByVal intFYear As Short, ByVal intPeriodIndex As Short) As Byte
+	Default Public Property Weeks(ByVal intFYear As Short, ByVal intPeriodIndex As Short) As Byte
 		Get
 			' Uses only the exact year, with no fallback to other years. A missing year or a
 			' failed lookup gives 0.
@@ -136,6 +136,17 @@ Public Class FourWeeklyPeriodsSettings
 				Return Nothing
 			End Try
 		End Get
+		Set(ByVal intWeeks As Byte)
+			' A year not held yet starts from the default settings.
+			Dim objFourWeeklyPeriodsSetting As FourWeeklyPeriodsSetting = GetSettingsByFYear(intFYear)
+			If objFourWeeklyPeriodsSetting Is Nothing Then
+				objFourWeeklyPeriodsSetting = New FourWeeklyPeriodsSetting
+				objFourWeeklyPeriodsSetting.FYear = intFYear
+				objFourWeeklyPeriodsSetting.Clear()
+				m_objSettings.Add(intFYear, objFourWeeklyPeriodsSetting)
+			End If
+			objFourWeeklyPeriodsSetting.Weeks(intPeriodIndex) = intWeeks
+		End Set
 	End Property
 
 
@@ -146,6 +157,32 @@ Public Class FourWeeklyPeriodsSettings
 	Public Sub Clear()
 		m_objSettings = New SafeSortedList(Of Short, FourWeeklyPeriodsSetting)
 	End Sub
+
+	''' <summary>
+	''' Reads every year's period rows from the workspace database into the list.
+	''' </summary>
+	Public Function Populate() As Boolean
+
+		Dim objDatabase As WorkspaceDatabase = WorkspaceDatabase.Singleton
+		Dim objRecordset As ADODB.Recordset = Nothing
+
+		Try
+			Clear()
+			objDatabase.OpenConnection()
+			objRecordset = objDatabase.OpenReadOnlyRecordset(" SELECT * FROM SYSTEM_FourWeeklyPeriodsSettings ORDER BY FYear, PeriodIndex ")
+			Do While Not objRecordset.EOF
+				Me.Weeks(SafeInt16(objRecordset.Fields("FYear").Value, 0), SafeInt16(objRecordset.Fields("PeriodIndex").Value, 0)) = SafeByte(objRecordset.Fields("WeeksCount").Value, 0)
+				objRecordset.MoveNext()
+			Loop
+			Populate = True
+		Catch ex As Exception
+			Populate = False
+		Finally
+			If objRecordset IsNot Nothing Then objRecordset.Close()
+			objDatabase.CloseConnection()
+		End Try
+
+	End Function
 
 	Public Function Save() As Boolean
 

@@ -284,7 +284,7 @@ Public Class SecurityLogins
             For intIndex = 0 To objSecurityLogin.JobSetCount - 1
                 objRecordset.AddNew()
                 objRecordset.Fields("SecurityLoginID").Value = objSecurityLogin.SecurityLoginID
-                objRecordset.Fields("JobSetID").Value = objSecurityLogin.ItemByIndex(intIndex)
+                objRecordset.Fields("JobSetID").Value = objSecurityLogin.JobSetID(intIndex)
                 objRecordset.Update()
             Next
 

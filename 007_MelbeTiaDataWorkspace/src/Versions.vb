@@ -1933,10 +1933,10 @@ Public Class Versions
             Case CBool(intFromYear <> 0) And CBool(intToYear <> 0)
                 ' These are string comparisons, so they follow character order. That matches
                 ' numeric order only when both sides have the same number of digits.
-                If objYear.b >= CStr(intFromYear) And objYear.b <= CStr(intToYear) Then Return True
+                If objYear.Year >= CStr(intFromYear) And objYear.Year <= CStr(intToYear) Then Return True
 
-            Case CBool(intFromYear <> 0) : If objYear.b >= CStr(intFromYear) Then Return True
-            Case CBool(intToYear <> 0) : If objYear.b <= CStr(intToYear) Then Return True
+            Case CBool(intFromYear <> 0) : If objYear.Year >= CStr(intFromYear) Then Return True
+            Case CBool(intToYear <> 0) : If objYear.Year <= CStr(intToYear) Then Return True
 
         End Select
 

@@ -45,13 +45,13 @@ Public Class XeroConnectionType
 
         Select Case m_intValue
             Case XeroConnectionTypeEnum.Xero10a_Public
-                Return XeroProcessorAuthenticationMethodEnum.Xero10a_Public
+                Return XeroProcessorAuthenticationMethodEnum.XeroPublic
 
             Case XeroConnectionTypeEnum.Xero10a_Private
-                Return XeroProcessorAuthenticationMethodEnum.Xero10a_Private
+                Return XeroProcessorAuthenticationMethodEnum.XeroPrivate
 
             Case Else
-                Return XeroProcessorAuthenticationMethodEnum.Xero10a_Public
+                Return XeroProcessorAuthenticationMethodEnum.XeroPublic
 
         End Select
 

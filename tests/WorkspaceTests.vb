@@ -1,0 +1,155 @@
+Imports MelbeTia.Data.Configuration
+Imports MelbeTia.Data.Workspace
+
+''' <summary>
+''' The workspace data layer (007): ActiveWorkspace over a workspace made from the shipped template
+''' database in a fresh install layout, loaded as the workspace screens load it.
+''' </summary>
+Public Class WorkspaceTests
+
+    ''' <summary>
+    ''' A fresh system folder holding a copy of the built Resources, and a workspace in it made
+    ''' active: its files copied from the template folder, then loaded as setting it active does.
+    ''' </summary>
+    Private Shared Function NewActiveWorkspace() As ActiveWorkspace
+        Dim strSystem As String = NewTempFolder() & "System/"
+        Dim strSource As String = InstallFolder() & "System/Resources/"
+        For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)
+            Dim strTarget As String = strSystem & "Resources/" & strFile.Substring(strSource.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
+            File.Copy(strFile, strTarget)
+        Next
+        AppSpaceFileSystem.SetSystemFolder(strSystem)
+        Dim objAppSpace As ActiveAppSpace = ActiveAppSpace.Singleton
+        Assert.True(objAppSpace.Populate(True))
+
+        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
+        objWorkspace.WorkspaceName = "Budgets"
+        objWorkspace.WorkspacePath = "Budgets"
+        objWorkspace.WorkspaceUNCPath = "Budgets"
+        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
+        objAppSpace.Workspaces.Add(objWorkspace)
+        Dim strFolder As String = WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace)
+        Directory.CreateDirectory(strFolder)
+        For Each strFile As String In Directory.GetFiles(AppSpaceFileSystem.GetWorkspaceSystemFilesResourceFolder())
+            File.Copy(strFile, strFolder & Path.GetFileName(strFile))
+        Next
+        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
+
+        Dim objActiveWorkspace As ActiveWorkspace = ActiveWorkspace.Singleton
+        objActiveWorkspace.ClearMemory(True, True, True, True, True)
+        With objActiveWorkspace
+            Assert.True(.WorkspaceInfos.Populate())
+            Assert.Equal("BudgetLink", .WorkspaceInfos.DatabaseProduct)
+            .WorkspaceOptions.ReadFromDatabase()
+            .WorkspaceOptions.WriteToDatabase()
+            .UserOptions.Populate()
+            .FourWeeklyPeriodsSettings.Populate()
+            .EffectiveOptions.CacheOptions()
+            .DataWarehouses.Populate()
+            .Currencies.Populate()
+            .DataFiles.Populate()
+            .Versions.Populate()
+        End With
+        Return objActiveWorkspace
+    End Function
+
+    <Fact>
+    Public Sub DataFileIsAddedSavedReadBackAndRemoved()
+        Dim objDataFiles As DataFiles = NewActiveWorkspace().DataFiles
+
+        Dim objDataFile As DataFile = objDataFiles.CreateNewDataFile()
+        objDataFile.DataFileName = "Acme Pty Ltd"
+        objDataFile.DatafilePath = "C:\Data\Acme.myo"
+        Assert.True(objDataFiles.SaveDataFile(objDataFile))
+        objDataFiles.AddDataFile(objDataFile)
+        Assert.True(objDataFile.DataFileID > 0)
+
+        objDataFiles.Populate()
+        Dim objReadBack As DataFile = objDataFiles.ItemByName("Acme Pty Ltd")
+        Assert.Equal(objDataFile.DataFileID, objReadBack.DataFileID)
+        Assert.Equal("C:\Data\Acme.myo", objReadBack.DatafilePath)
+        Assert.True(objReadBack.Master)
+
+        objDataFiles.RemoveDataFile(objReadBack)
+        objDataFiles.Populate()
+        Assert.Equal(0, objDataFiles.Count)
+    End Sub
+
+    <Fact>
+    Public Sub DataWarehouseIsAddedSavedReadBackAndRemoved()
+        Dim objDataWarehouses As DataWarehouses = NewActiveWorkspace().DataWarehouses
+
+        Dim objDataWarehouse As New DataWarehouse
+        objDataWarehouse.Name = "Sales"
+        objDataWarehouse.DataWarehouseType.value = DataWarehouseTypeEnum.MSAccess2003
+        Assert.True(objDataWarehouses.CreateDatabase(objDataWarehouse))
+        Assert.True(objDataWarehouses.SaveDataWarehouse(objDataWarehouse))
+        objDataWarehouses.AddDataWarehouse(objDataWarehouse)
+        Assert.True(File.Exists(objDataWarehouse.GetEffectiveDatabasePath()))
+
+        objDataWarehouses.Populate()
+        Dim objReadBack As DataWarehouse = objDataWarehouses.ItemByName("Sales")
+        Assert.Equal(objDataWarehouse.ID, objReadBack.ID)
+        Assert.Equal(DataWarehouseTypeEnum.MSAccess2003, objReadBack.DataWarehouseType.value)
+
+        objDataWarehouses.RemoveDataWarehouse(objReadBack)
+        Assert.False(File.Exists(objDataWarehouse.GetEffectiveDatabasePath()))
+        objDataWarehouses.Populate()
+        Assert.False(objDataWarehouses.Exists("Sales"))
+    End Sub
+
+    <Fact>
+    Public Sub CurrencyIsAddedSavedReadBackAndRemoved()
+        Dim objCurrencies As SystemCurrencies = NewActiveWorkspace().Currencies
+
+        Dim objCurrency As SystemCurrency = SystemCurrencies.CreateNewCurrency()
+        objCurrency.CurrencyName = "Euro"
+        objCurrency.CurrencyCode = "EUR"
+        objCurrency.CurrencySymbol = "€"
+        Assert.True(objCurrencies.SaveCurrency(objCurrency))
+        objCurrencies.AddCurrency(objCurrency)
+
+        objCurrencies.Populate()
+        Dim objReadBack As SystemCurrency = objCurrencies.ItemByCode("EUR")
+        Assert.Equal(objCurrency.CurrencyID, objReadBack.CurrencyID)
+        Assert.Equal("€", objReadBack.CurrencySymbol)
+
+        objCurrencies.RemoveCurrency(objReadBack)
+        objCurrencies.Populate()
+        Assert.False(objCurrencies.ExistsByCode("EUR"))
+    End Sub
+
+    <Fact>
+    Public Sub VersionIsAddedSavedReadBackAndRemoved()
+        Dim objVersions As Versions = NewActiveWorkspace().Versions
+
+        Dim objVersion As MelbeTia.Data.Workspace.Version = objVersions.CreateNewBudgetVersion()
+        objVersion.VersionName = "Budget 2027"
+        objVersion.VersionDescription = "Next year"
+        Assert.True(objVersions.SaveVersion(objVersion))
+        objVersions.AddVersion(objVersion)
+
+        objVersions.Populate()
+        Dim objReadBack As MelbeTia.Data.Workspace.Version = objVersions.DefinedItemByName("Budget 2027")
+        Assert.Equal(objVersion.VersionID, objReadBack.VersionID)
+        Assert.Equal("Next year", objReadBack.VersionDescription)
+        Assert.Equal(VersionTypeEnum.Budget, objReadBack.VersionType.value)
+
+        objVersions.RemoveVersion(objReadBack)
+        objVersions.Populate()
+        Assert.False(objVersions.DefinedExists("Budget 2027"))
+    End Sub
+
+    <Fact>
+    Public Sub UserOptionsAreWrittenToTheRegistryAndReadBack()
+        Dim objUserOptions As UserOptions = NewActiveWorkspace().UserOptions
+
+        objUserOptions.ShowExcelRibbon = False
+        objUserOptions.SelectedYear = "2027"
+        Dim objFresh As New UserOptions
+        Assert.False(objFresh.ShowExcelRibbon)
+        Assert.Equal("2027", objFresh.SelectedYear)
+    End Sub
+
+End Class
