@@ -19,7 +19,7 @@ Public Class AddRegistrationKeyForm
     Private m_objRegistrationKeys As RegistrationKeys
 
     'Data
-    Private m_intDialogResult As _Constants.DialogResultEnum
+    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
 
     Public Sub New()
 
@@ -97,7 +97,7 @@ Public Class AddRegistrationKeyForm
 
         If (bolResult) Then
 
-            m_intDialogResult = _Constants.DialogResultEnum.OK
+            m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
             Me.Close()
 
         End If
@@ -106,7 +106,7 @@ Public Class AddRegistrationKeyForm
 
     Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancel.Click
 
-        m_intDialogResult = _Constants.DialogResultEnum.Cancel
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
         Me.Close()
 
     End Sub

@@ -209,19 +209,19 @@ Public Class DataFileConnectionErrorDialog
         ' warning, so those file types get no Retry or Continue button. A data file type with
         ' no case here leaves both texts empty, so no dialog is shown.
         Select Case m_objDataFile.DataFileType.DataFileTypeID
-            Case Data.Workspace.DataFileTypeEnum.MYOB_AccountEdge, Data.Workspace.DataFileTypeEnum.MYOB_AccountRight
+            Case Data.Configuration.DataFileTypeEnum.MYOB_AccountEdge, Data.Configuration.DataFileTypeEnum.MYOB_AccountRight
                 Me.GetMYOBErrorMessage(m_objDataFile, m_intResult, Me.m_strErrors, strErrorMessagePrefix, strErrorMessageSuffix, strHelpTopic, bolErrorAllowEdit)
 
-            Case Data.Workspace.DataFileTypeEnum.MYOB_AccountRight_Mac
+            Case Data.Configuration.DataFileTypeEnum.MYOB_AccountRight_Mac
                 Me.GetMYOBMACErrorMessage(m_objDataFile, m_intResult, Me.m_strErrors, strErrorMessagePrefix, strErrorMessageSuffix, strHelpTopic, bolErrorAllowEdit)
 
-            Case Data.Workspace.DataFileTypeEnum.GALTAREX
+            Case Data.Configuration.DataFileTypeEnum.GALTAREX
                 Me.GetGALTAREXErrorMessage(Me.m_objDataFile, Me.m_intOpenDataFileConnection, Me.m_intResult, Me.m_strEndpointURL, Me.m_strErrors, strErrorMessagePrefix, strErrorMessageSuffix, strHelpTopic, bolErrorAllowEdit, bolErrorAllowRetry, bolErrorAllowTestAPI, bolErrorAllowWarning, intDialogHeight)
 
-            Case Data.Workspace.DataFileTypeEnum.XERO
+            Case Data.Configuration.DataFileTypeEnum.XERO
                 Me.GetXeroErrorMessage(Me.m_objDataFile, Me.m_intResult, Me.m_strEndpointURL, Me.m_strErrors, strErrorMessagePrefix, strErrorMessageSuffix, strHelpTopic, bolErrorAllowEdit, bolErrorAllowRetry, bolErrorAllowWarning)
 
-            Case Data.Workspace.DataFileTypeEnum.Quickbooks
+            Case Data.Configuration.DataFileTypeEnum.Quickbooks
                 Me.GetQuickbooksErrorMessage(Me.m_objDataFile, Me.m_intResult, Me.m_strEndpointURL, Me.m_strErrors, strErrorMessagePrefix, strErrorMessageSuffix, strHelpTopic, bolErrorAllowEdit, bolErrorAllowRetry, bolErrorAllowWarning)
 
         End Select

@@ -17,7 +17,7 @@ Public Class FormCurrency
     ''' Stays Cancel unless OK saves the currency. Closing the window by other means leaves it
     ''' Cancel.
     ''' </summary>
-    Private m_intDialogResult As _Constants.DialogResultEnum
+    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
     Private m_intMode As CurrencyEditModeEnum
     Private m_objCurrencies As SystemCurrencies
     Private m_objCurrency As SystemCurrency
@@ -40,7 +40,7 @@ Public Class FormCurrency
         Me.m_objInitialisationOptions = objAppSpace.InitialisationOptions
 
         ' Add any initialization after the InitializeComponent() call.
-        Me.m_intDialogResult = _Constants.DialogResultEnum.Cancel
+        Me.m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
 
         Me.SetIcon()
     End Sub
@@ -49,7 +49,7 @@ Public Class FormCurrency
     ''' This hides Form.DialogResult. A caller holding the dialog through a Form reference gets the
     ''' base property instead, not this value.
     ''' </summary>
-    Public ReadOnly Property DialogResult As _Constants.DialogResultEnum
+    Public ReadOnly Property DialogResult As Core.Dialogs._Constants.DialogResultEnum
         Get
             Return Me.m_intDialogResult
         End Get
@@ -180,14 +180,14 @@ Public Class FormCurrency
         End If
 
         ' Force hide to avoid re-entrancy
-        Me.m_intDialogResult = _Constants.DialogResultEnum.OK
+        Me.m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
         ' Hiding keeps the form alive, so the caller can still read DialogResult and Currency.
         Me.Hide()
 
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
-        Me.m_intDialogResult = _Constants.DialogResultEnum.Cancel
+        Me.m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
         Me.Hide()
     End Sub
 

@@ -94,7 +94,7 @@ Partial Public Class FormDataFile
     ''' this value, because a plain Form reference sees the base property. It stays at its default
     ''' unless Cancel or a successful OK sets it.
     ''' </summary>
-    Public Shadows ReadOnly Property DialogResult As _Constants.DialogResultEnum
+    Public Shadows ReadOnly Property DialogResult As Core.Dialogs._Constants.DialogResultEnum
         Get
             Return m_intDialogResult
         End Get
@@ -495,7 +495,7 @@ Partial Public Class FormDataFile
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
 
-        m_intDialogResult = _Constants.DialogResultEnum.Cancel
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
 
         Me.Close()
 
@@ -521,7 +521,7 @@ Partial Public Class FormDataFile
 
         If bolValid = True Then
 
-            m_intDialogResult = _Constants.DialogResultEnum.OK
+            m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
             Me.Close()
 
         End If

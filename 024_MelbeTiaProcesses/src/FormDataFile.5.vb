@@ -152,10 +152,10 @@ Partial Public Class FormDataFile
 						m_objUserOptions.DataFileXeroSelectionForm_Height = objListDialog.DialogHeight
 
 						Select Case objListDialog.DialogResult
-							Case Dialogs._Constants.DialogResultEnum.Cancel
+							Case Core.Dialogs._Constants.DialogResultEnum.Cancel
 								'Do Nothing
 								bolRepeat = False
-							Case Dialogs._Constants.DialogResultEnum.OK
+							Case Core.Dialogs._Constants.DialogResultEnum.OK
 								If objListDialog.SelectedItem IsNot Nothing Then
 									objXeroDataFileInformation = CType(objListDialog.SelectedItem.Tag, XeroDataFileInformation)
 									If objXeroDataFileInformation IsNot Nothing Then
@@ -348,7 +348,7 @@ Partial Public Class FormDataFile
 			strFolder = Core.FileSystemWrapper.SafeFolder(strFolder) & "file"
 			strFilter = "MAC MYOB Export (*.txt)|*.txt|All Files (*.*)|*.*"
 
-			strFilename = Dialogs.StandardDialogs.BrowseForFileOpen(strFolder, strFilter, strTitle)
+			strFilename = Core.Dialogs.StandardDialogs.BrowseForFileOpen(strFolder, strFilter, strTitle)
 			If strFilename.Length > 0 Then
 				strFilename = Core.FileSystemWrapper.GetFolder(strFilename)
 				strFilename = Core.FileSystemWrapper.GetLongPathName(strFilename)
@@ -395,7 +395,7 @@ Partial Public Class FormDataFile
 			strFolder = Core.FileSystemWrapper.SafeFolder(strFolder) & Core.FileSystemWrapper.GetFile(txtQuickbooksDataFilePath.Text)
 			strFilter = "Quickbooks Data File (*.QBW;*.QBA)|*.QBW;*.QBA|All Files (*.*)|*.*"
 
-			strFilename = Dialogs.StandardDialogs.BrowseForFileOpen(strFolder, strFilter, strTitle)
+			strFilename = Core.Dialogs.StandardDialogs.BrowseForFileOpen(strFolder, strFilter, strTitle)
 			If strFilename.Length > 0 Then
 				If Not Core.FileSystemWrapper.FileExists(strFilename) Then
 					MessageBox.Show("The data file selected is not a valid Quickbooks data file.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -701,7 +701,7 @@ Partial Public Class FormDataFile
 				objIProg_TestDataFileConnection = New IProg_TestDataFileConnection
 				objIProg_TestDataFileConnection.DataFile = objTestDataFile
 				objIProg_TestDataFileConnection.OpenDataFileConnectionEnum = intOpenDataFileConnectionEnum
-				Dim objSimpleProgressDialog As Dialogs.SimpleProgressDialog = New Dialogs.SimpleProgressDialog
+				Dim objSimpleProgressDialog As Core.Dialogs.SimpleProgressDialog = New Core.Dialogs.SimpleProgressDialog
 				objSimpleProgressDialog.SimpleProgressableAction = objIProg_TestDataFileConnection
 				objSimpleProgressDialog.ProgressTitle = "Testing data file connection."
 				objSimpleProgressDialog.ProgressText = "Please wait while testing data file connection."

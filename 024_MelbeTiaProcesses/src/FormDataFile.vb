@@ -76,7 +76,7 @@ Partial Public Class FormDataFile
     ''' Forms DialogResult type. Setting one does not change the other, and assigning only this
     ''' field never closes a modal dialog.
     ''' </summary>
-    Private m_intDialogResult As _Constants.DialogResultEnum
+    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
 
     Private m_objMYOBODBCConfigurationFile As MYOBODBCConfigurationFile
     Private m_objGALTAREXConnectionIniFile As GALTAREXConnectionIniFile

@@ -61,7 +61,7 @@ Public Class FormDataWarehouse
 
     ' VARIABLES
     Private m_intMode As DataWarehouseEditModeEnum
-    Private m_intDialogResult As _Constants.DialogResultEnum
+    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
     Private m_bolLoading As Boolean
     Private m_bolAllowRemoveTables As Boolean
     ''' <summary>
@@ -122,7 +122,7 @@ Public Class FormDataWarehouse
         m_objSQLServerConfigurationFile = New SQLServerConfigurationFile()
 
         ' Starts as Cancel so that closing the form any other way reports a cancel.
-        m_intDialogResult = _Constants.DialogResultEnum.DialogCancel
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.DialogCancel
 
         SetIcon()
     End Sub
@@ -160,7 +160,7 @@ Public Class FormDataWarehouse
     ''' This hides Form.DialogResult. Read through a Form reference, the Windows Forms value is
     ''' returned instead of this one.
     ''' </summary>
-    Public ReadOnly Property DialogResult() As _Constants.DialogResultEnum
+    Public ReadOnly Property DialogResult() As Core.Dialogs._Constants.DialogResultEnum
         Get
             Return m_intDialogResult
         End Get
@@ -252,7 +252,7 @@ Public Class FormDataWarehouse
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
 
-        m_intDialogResult = _Constants.DialogResultEnum.DialogCancel
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.DialogCancel
 
         Close()
 
@@ -461,7 +461,7 @@ Public Class FormDataWarehouse
 
         If bolSuccess Then
 
-            m_intDialogResult = _Constants.DialogResultEnum.DialogOK
+            m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.DialogOK
             Close()
 
         End If

@@ -12,7 +12,7 @@ Partial Public Class FormUserOptions
 'Option vars
 
 Private m_strCurrentDatabaseProviderName As String
-Private m_intCurrentDatabaseProviderType As DatabaseProviderTypeEnum
+Private m_intCurrentDatabaseProviderType As DataWarehouseTypeEnum
 
 Public Sub New()
 

@@ -353,7 +353,7 @@ Public Class FormVersions
         End With
 
         ' A cancelled type dialog leaves bolOK False, and nothing after this point runs.
-        bolOK = (objDDD.DialogResult = _Constants.DialogResultEnum.OK)
+        bolOK = (objDDD.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK)
 
         If bolOK Then
             objVersionTypeSelected = DirectCast(objDDD.SelectedItem, VersionType)
@@ -409,7 +409,7 @@ Public Class FormVersions
                 objFormVersion.Mode = VersionEditModeEnum.AddVersion
                 objFormVersion.ShowDialog()
                 ' The caller rebuilds the list only when the details form returns OK.
-                bolOK = (objFormVersion.DialogResult = _Constants.DialogResultEnum.OK)
+                bolOK = (objFormVersion.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK)
             End If
         End If
 
@@ -451,7 +451,7 @@ Public Class FormVersions
                 objFBV.Version = objVersion
                 objFBV.Mode = VersionEditModeEnum.EditVersion
                 objFBV.ShowDialog()
-                bolRVal = (objFBV.DialogResult = _Constants.DialogResultEnum.OK)
+                bolRVal = (objFBV.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK)
                 ' The flag is combined with Or, so once any edit in this session asks for get data
                 ' it stays True until the form is gone, even if later edits do not need it.
                 m_bolRequireGetData = m_bolRequireGetData Or objFBV.RequireGetData

@@ -14,7 +14,7 @@ Public Class FormWorkspaces
 
     Private m_objWorkspaces As Workspaces
 
-    Private m_intDialogResult As _Constants.DialogResultEnum
+    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
     Private m_intMode As ManageWorkspaceModeEnum
     ''' <summary>
     ''' True while the list is being rebuilt, so selection events don't refresh the buttons halfway
@@ -51,7 +51,7 @@ Public Class FormWorkspaces
     ''' Only the Select and Close buttons set this. Closing the window any other way leaves it at
     ''' the enum's default value.
     ''' </summary>
-    Public ReadOnly Property DialogResult() As _Constants.DialogResultEnum
+    Public ReadOnly Property DialogResult() As Core.Dialogs._Constants.DialogResultEnum
         Get
             Return m_intDialogResult
         End Get
@@ -117,7 +117,7 @@ Public Class FormWorkspaces
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         SaveFormSize()
-        m_intDialogResult = _Constants.DialogResultEnum.Cancel
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
         Me.Close()
     End Sub
 
@@ -174,7 +174,7 @@ Public Class FormWorkspaces
             SaveFormSize()
 
             ' Set the dialog result
-            m_intDialogResult = _Constants.DialogResultEnum.OK
+            m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
             ' Close the window
             Me.Close()

@@ -5,17 +5,17 @@ Imports MelbeTia.Core
 ''' Result.
 ''' </summary>
 Public Class IProg_TestDataFileConnection
-    Implements Dialogs.ISimpleProgressableAction
+    Implements Core.Dialogs.ISimpleProgressableAction
 
     Private m_objEvents As New ScrollingProgressEvents
     Private m_objFinishedEvent As New SimpleEvent
-    Public ReadOnly Property FinishedEvent() As SimpleEvent Implements Dialogs.ISimpleProgressableAction.FinishedEvent
+    Public ReadOnly Property FinishedEvent() As SimpleEvent Implements Core.Dialogs.ISimpleProgressableAction.FinishedEvent
         Get
             Return m_objFinishedEvent
         End Get
     End Property
 
-    Public ReadOnly Property CodeEvent() As CodeEvent Implements Dialogs.ICodeable.CodeEvent
+    Public ReadOnly Property CodeEvent() As CodeEvent Implements Core.Dialogs.ICodeable.CodeEvent
         Get
             CodeEvent = m_objEvents.CodeEvent
         End Get
@@ -51,7 +51,7 @@ Public Class IProg_TestDataFileConnection
         End Get
     End Property
 
-    Public Sub Run() Implements Dialogs.ISimpleProgressableAction.Run
+    Public Sub Run() Implements Core.Dialogs.ISimpleProgressableAction.Run
         Dim objGetDataProcess_DataFiles As New GetDataProcess_DataFiles
 
         Me.m_bolResult = objGetDataProcess_DataFiles.CheckDataFileConnection(m_objDataFile, m_intOpenDataFileConnectionEnum, m_objEvents, False)

@@ -8,4 +8,6 @@ Public Enum OpenDataFileConnectionEnum
     Setup
     AuthoriseReckonAccounts
     Check
+    None
+    AdministerReckonDataFiles = Setup
 End Enum

@@ -41,7 +41,7 @@ Public Class PasswordProcesses
         dlgGetPassword.Instructions = "The following functionality is password protected.  Please enter the " & Data.Configuration.ActiveAppSpace.Singleton.InitialisationOptions.ProductName & " Administrator Password."
 
         dlgGetPassword.ShowDialog()
-        bolSuccessful = (dlgGetPassword.DialogResult = _Constants.DialogResultEnum.OK)
+        bolSuccessful = (dlgGetPassword.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK)
 
         dlgGetPassword = Nothing
 
@@ -71,7 +71,7 @@ Public Class PasswordProcesses
                     dlgGetPassword.Instructions = "The '" & objVersion.VersionName & "' budget has been protected with a password to prevent unauthorised editing.   Please enter the required password."
                     dlgGetPassword.ShowDialog()
 
-                    bolSuccessful = (dlgGetPassword.DialogResult = _Constants.DialogResultEnum.OK)
+                    bolSuccessful = (dlgGetPassword.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK)
                     If bolSuccessful Then
                         ' Later calls for this same version object then pass without prompting
                         ' again.

@@ -5,4 +5,5 @@ Public Enum PromptSelectActiveWorkspaceModeEnum
     Startup
     Manage
     Check
+    ManageWorkspaces = Manage
 End Enum

@@ -31,4 +31,5 @@ Public Enum UserOptionsDefaultTabEnum
     VersionsTab
     XeroTab
     YearsTab
+    GetData = GetDataTab
 End Enum

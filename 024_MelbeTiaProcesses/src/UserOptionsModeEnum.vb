@@ -4,4 +4,5 @@
 Public Enum UserOptionsModeEnum
     None
     GetData
+    SetOptions = None
 End Enum

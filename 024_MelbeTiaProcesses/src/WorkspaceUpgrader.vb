@@ -215,7 +215,7 @@ Public Class WorkspaceUpgrader
       objDialog.DialogWidth = 600
       objDialog.MustSelect = False
       objDialog.ShowDialog()
-      bolReturn = objDialog.DialogResult = _Constants.DialogResultEnum.Ok
+      bolReturn = objDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.Ok
       m_strDataWarehouses = objDialog.SelectedItems
     Else
             bolReturn = True
