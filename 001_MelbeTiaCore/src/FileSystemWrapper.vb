@@ -579,7 +579,7 @@ L1:
 		If strFolder2.Length > 0 Then
 			strFolder2 = SafeFolder(GetUNCPath(strFolder2))
 		End If
-		Return (String.Compare(strFolder1, strFolder2, True) = 0)
+		Return (String.Compare(strFolder1.Replace("\", "/"), strFolder2.Replace("\", "/"), True) = 0)
 	End Function
 
 	Public Shared Function IsFileEqual(ByVal strFile1 As String, ByVal strFile2 As String) As Boolean

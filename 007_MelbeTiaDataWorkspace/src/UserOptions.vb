@@ -17,7 +17,7 @@ Public Class UserOptions
     ''' have already saved under the old name.
     ''' </summary>
     Private Const REGISTRY_KEY_SOFTWARE = "Software"
-    Private Const REGISTRY_KEY_VENDOR = "Sample Vendor"
+    Private Const REGISTRY_KEY_VENDOR = "Accounting Addons"
     Private Const REGISTRY_KEY_NAME_INSTALLATION = "Installation"
     Private Const REGISTRY_FIELD_NAME_PRODUCT_NAME = "ProductName"
     Private Const REGISTRY_FIELD_NAME_PRODUCT_VERSION = "ProductVersion"
@@ -139,7 +139,7 @@ Public Class UserOptions
 #End Region
 
     ''' <summary>
-    ''' Cached "Software\Sample Vendor\&lt;ProductName&gt;\Installation N" path under
+    ''' Cached "Software\Accounting Addons\&lt;ProductName&gt;\Installation N" path under
     ''' HKEY_CURRENT_USER, set by Populate and used by every slot read and write.
     ''' </summary>
     Private m_strInstallationKey As String

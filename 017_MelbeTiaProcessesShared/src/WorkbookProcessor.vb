@@ -267,7 +267,7 @@ Public Class WorkbookProcessor
     End Function
 
     Public Shared Function GetMelbeTiaRibbonWorkbook() As Workbook
-        Return GetWorkbook(MelbeTia.Core.Excel.ExcelApplication.Current, GetMelbeTiaRibbonFileName())
+        Return GetWorkbook(MelbeTia.Core.Excel.ExcelApplication.Current, GetFile(GetMelbeTiaRibbonFileName()))
     End Function
 
     ''' <summary>

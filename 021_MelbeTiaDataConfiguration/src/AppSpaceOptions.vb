@@ -7,7 +7,7 @@ Option Compare Text
 Public Class AppSpaceOptions
 
     Private Const REGISTRY_KEY_SOFTWARE As String = "Software"
-    Private Const REGISTRY_KEY_ACCOUNTING_ADDONS As String = "Example Vendor"
+    Private Const REGISTRY_KEY_ACCOUNTING_ADDONS As String = "Accounting Addons"
     Private Const REGISTRY_KEY_NAME_INSTALLATION As String = "Installation"
     Private Const REGISTRY_KEY_NAME_LAST_VERSION As String = "Last Version"
 

@@ -5,4 +5,5 @@ Public Enum UpgradeModeEnum
     UpgradeSoftware = 0
     UpgradeWorkspace = 1
     RestoreBudget = 2
+    UpgradeData = UpgradeWorkspace
 End Enum
