@@ -135,22 +135,22 @@ Public Class WebServicesTests
             objProcessor.OrganisationResourceURL = .IniValue(INI, "XERO ORGANISATION RESOURCE", "URL")
         End With
 
-        Assert.Equal("Success", objProcessor.InitialiseAccessCode().ToString())
+        Assert.Equal(0, CInt(objProcessor.InitialiseAccessCode())) ' Success
         ' No code is left before the user has logged in.
         Assert.Equal("Fail_20_PickupAccessCode", objProcessor.PickupAccessCode().ToString())
         m_objStandIn.Get_(objProcessor.GetAccessCodeUrl(""))
-        Assert.Equal("Success", objProcessor.PickupAccessCode().ToString())
+        Assert.Equal(0, CInt(objProcessor.PickupAccessCode())) ' Success
 
-        Assert.Equal("Success", objProcessor.ObtainCloudAccessToken().ToString())
-        Assert.Equal("Success", objProcessor.RetrieveDataFiles(objFiles).ToString())
+        Assert.Equal(0, CInt(objProcessor.ObtainCloudAccessToken())) ' Success
+        Assert.Equal(0, CInt(objProcessor.RetrieveDataFiles(objFiles))) ' Success
         Assert.Equal({"Harbour Bakery Pty Ltd", "Ridgeway Consulting Ltd"}, (From objFile In CType(objFiles, IEnumerable).Cast(Of Object)() Select CStr(objFile.Name)).ToArray())
         Assert.Equal(3, CInt((From objFile In CType(objFiles, IEnumerable).Cast(Of Object)() Where objFile.Name = "Ridgeway Consulting Ltd" Select objFile.LastMonthInFinancialYear).Single()))
 
         ' A refresh replaces both tokens; the old refresh token is refused afterwards.
         strOldRefreshToken = objProcessor.RefreshToken
-        Assert.Equal("Success", objProcessor.RefreshCloudAccessToken().ToString())
+        Assert.Equal(0, CInt(objProcessor.RefreshCloudAccessToken())) ' Success
         Assert.NotEqual(strOldRefreshToken, CStr(objProcessor.RefreshToken))
-        Assert.Equal("Success", objProcessor.RetrieveDataFiles(objFiles).ToString())
+        Assert.Equal(0, CInt(objProcessor.RetrieveDataFiles(objFiles))) ' Success
         objProcessor.RefreshToken = strOldRefreshToken
         Assert.Equal("Fail_PermissionDenied", objProcessor.RefreshCloudAccessToken().ToString())
     End Sub

@@ -97,7 +97,7 @@ Public Class RibbonWorkspace
                     End If
                     '*************************************
                     AppSpaceFileSystem.SetSystemFolder(m_strInstallationFolder)
-                    _Constants.EXECUTING_ASSEMBLY_PATH = m_strInstallationFolder
+                    MelbeTia.Core._Constants.EXECUTING_ASSEMBLY_PATH = m_strInstallationFolder
                     '*************************************
                 End If
             End If

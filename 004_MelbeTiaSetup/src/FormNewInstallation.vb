@@ -21,7 +21,7 @@ Public Class FormNewInstallation
     ''' <summary>
     ''' Starts as Cancelled, so closing from the title bar also reports Cancelled.
     ''' </summary>
-    Private m_intDialogResult As _Constants.DialogResultEnum = MelbeTia.Core.Dialogs._Constants.DialogResultEnum.Cancelled
+    Private m_intDialogResult As MelbeTia.Core.Dialogs._Constants.DialogResultEnum = MelbeTia.Core.Dialogs._Constants.DialogResultEnum.Cancelled
 
     Private m_strInstallationPath As String = ""
     Private m_intStep As InstallationStepEnum
@@ -1141,8 +1141,8 @@ Public Class FormNewInstallation
     End Function
 
     ''' <summary>
-    ''' The comparisons ignore case. A path already ending in &lt;product&gt;\&lt;version&gt;\ is
-    ''' returned as it is. D:\&lt;product&gt; gains &lt;version&gt;\, and so does D:\&lt;product&gt;
+    ''' The comparisons ignore case, and the ending either separator. A path already ending in
+    ''' &lt;product&gt;\&lt;version&gt;\ is returned as it is. D:\&lt;product&gt; gains &lt;version&gt;\, and so does D:\&lt;product&gt;
     ''' Test, since only the start of the last folder name has to match. D:\Apps gains
     ''' &lt;product&gt;\&lt;version&gt;\.
     ''' </summary>
@@ -1150,7 +1150,7 @@ Public Class FormNewInstallation
         ' Description
         '  make sure any selected path ends with the <product>\<version>
 
-        If Not strPath.EndsWith(m_objInitialisationOptions.ProductName() & "\" & m_objInitialisationOptions.ProductVersion & "\", StringComparison.InvariantCultureIgnoreCase) Then
+        If Not strPath.Replace("/", "\").EndsWith(m_objInitialisationOptions.ProductName() & "\" & m_objInitialisationOptions.ProductVersion & "\", StringComparison.InvariantCultureIgnoreCase) Then
             If String.Compare(FileSystemWrapper.GetFolderName(strPath), m_objInitialisationOptions.ProductName(), True) = 0 Then
                 ' no version (but default product name)
                 strPath = FileSystemWrapper.SafeFolder(strPath) & m_objInitialisationOptions.ProductVersion & "\"

@@ -74,7 +74,7 @@ Public Class SetupExe
         objFormNewInstallation = New FormNewInstallation()
         objFormNewInstallation.ShowDialog()
 
-        If objFormNewInstallation.DialogResult = _Constants.DialogResultEnum.OK Then
+        If objFormNewInstallation.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK Then
 
             objSetupIniFile.InstallationFolder = objFormNewInstallation.InstallationPath
 
@@ -122,7 +122,8 @@ Public Class SetupExe
     End Sub
 
     ''' <summary>
-    ''' The process is not waited for, and start failures are swallowed.
+    ''' The process is not waited for, and start failures are swallowed. The path is handed on with
+    ''' this system's separator, as the started program finds its assemblies beside it.
     ''' </summary>
     Private Sub RunExe(ByVal strExe As String, _
                         ByVal strCommandLine As String)
@@ -134,7 +135,7 @@ Public Class SetupExe
 
             Process.Start(New ProcessStartInfo() With {.CreateNoWindow = False,
                            .UseShellExecute = True,
-                           .FileName = strExe,
+                           .FileName = strExe.Replace("\", System.IO.Path.DirectorySeparatorChar),
                            .Arguments = strCommandLine,
                            .WindowStyle = ProcessWindowStyle.Normal})
 
@@ -147,7 +148,8 @@ Public Class SetupExe
     Private Sub CreateTemporaryFolder(ByVal objSetupIniFile As SetupIniFile)
         Dim strSource As String
         Dim strDestination As String
-        Dim astrFiles() As String = New String() {"*.dll", "*.exe"}
+        ' The native libraries (*.so here, as kernel32's stand-in) go with the assemblies that call them.
+        Dim astrFiles() As String = New String() {"*.dll", "*.exe", "*.so"}
         Dim strFileMask As String
         Dim exError As Exception
 
@@ -166,7 +168,7 @@ Public Class SetupExe
 
         End Try
 
-        ' Only dll and exe files are copied. The mask is appended directly, so the source must end
+        ' Only the code files are copied. The mask is appended directly, so the source must end
         ' with a separator. Copy errors here are not caught.
         For Each strFileMask In astrFiles
             FileSystemWrapper.CopyFile(strSource & strFileMask, strDestination, True)

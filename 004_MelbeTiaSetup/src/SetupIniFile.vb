@@ -65,6 +65,31 @@ Public Class SetupIniFile
 
     End Sub
 
+    Public Property SelfExtractedFolder() As String
+        Get
+            Return StringValue(SELF_EXTRACTED_FOLDER_SECTION, FOLDER_VALUE)
+        End Get
+        Set(ByVal Value As String)
+            StringValue(SELF_EXTRACTED_FOLDER_SECTION, FOLDER_VALUE) = Value
+        End Set
+    End Property
+    Public Property TemporaryFolder() As String
+        Get
+            Return StringValue(TEMPORARY_FOLDER_SECTION, FOLDER_VALUE)
+        End Get
+        Set(ByVal Value As String)
+            StringValue(TEMPORARY_FOLDER_SECTION, FOLDER_VALUE) = Value
+        End Set
+    End Property
+    Public Property InstallationFolder() As String
+        Get
+            Return StringValue(INSTALLATION_FOLDER_SECTION, FOLDER_VALUE)
+        End Get
+        Set(ByVal Value As String)
+            StringValue(INSTALLATION_FOLDER_SECTION, FOLDER_VALUE) = Value
+        End Set
+    End Property
+
     ''' <summary>
     ''' Every read comes back through SafeFolder, and a missing file or read error gives an empty
     ''' string, which callers test with Length.

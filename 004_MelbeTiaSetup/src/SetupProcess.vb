@@ -158,7 +158,7 @@ Public Class SetupProcess
     ''' upgrades a workspace.
     ''' </summary>
     Public Function CheckCreateWorkspaceFromSystemFolder() As Boolean
-        m_bolUpgradeWorkspace = m_objWorkspaceUpgrader.InitialiseUpgrade(m_strUpgradeSource)
+        m_bolUpgradeWorkspace = m_objWorkspaceUpgrader.InitialiseUpgrade(m_strUpgradeSource, False, False, Nothing)
         Return m_bolUpgradeWorkspace
     End Function
     Public Function InstallSoftware() As Boolean

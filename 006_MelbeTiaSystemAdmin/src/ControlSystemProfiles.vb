@@ -154,7 +154,7 @@ Friend NotInheritable Class ControlSystemProfiles
         Dim bolResult As Boolean = False
         objProfile = GetSelectedProfile()
         If Not objProfile Is Nothing Then
-            bolResult = MelbeTia.Dialogs.ShowEditProfile(Me.m_objProfiles, objProfile, m_objActiveAppSpace.Tables, m_objActiveAppSpace.SystemEditions)
+            bolResult = Dialogs.ShowEditProfile(Me.m_objProfiles, objProfile, m_objActiveAppSpace.Tables, m_objActiveAppSpace.SystemEditions)
         Else
             bolResult = False
         End If

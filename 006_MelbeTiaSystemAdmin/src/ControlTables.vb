@@ -129,13 +129,13 @@ Friend NotInheritable Class ControlTables
         cboTableFilter.Items.Clear()
 
         cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.All))
-        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.Config))
-        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.IDB))
-        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.IREF))
-        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.ORF))
-        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.RS))
-        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.REPORT))
-        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.ODS))
+        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.MYOB))
+        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.GALTAREX))
+        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.MYOBExo))
+        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.QuickBooks))
+        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.Standard))
+        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.System))
+        cboTableFilter.Items.Add(New MelbeTia.Data.Configuration.TableFilter(TableFilterEnum.Xero))
 
         ' This raises SelectedIndexChanged, but the handler skips it because m_bolLoading is set,
         ' so RefreshDisplay fills the list itself afterward.

@@ -2,6 +2,7 @@ Option Explicit On
 Option Infer Off
 Option Strict On
 
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FormProduct
     Inherits System.Windows.Forms.Form
 

@@ -21,7 +21,7 @@ Friend NotInheritable Class FormSystemEdition
   Private m_objSystemDataWarehouses As SystemDataWarehouses
   Private m_objDataFileTypes As DataFileTypes
   Private m_objLicensableReports As LicensableReports
-  Private m_intDialogResult As _Constants.DialogResultEnum
+  Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
 
   Private m_bolLoading As Boolean
 
@@ -61,7 +61,7 @@ Friend NotInheritable Class FormSystemEdition
   ''' Only the OK and Cancel buttons set this. Closing the form any other way leaves it at its
   ''' initial value.
   ''' </summary>
-  Public ReadOnly Property DialogResult() As _Constants.DialogResultEnum
+  Public ReadOnly Property DialogResult() As Core.Dialogs._Constants.DialogResultEnum
     Get
       Return m_intDialogResult
     End Get
@@ -143,14 +143,14 @@ Friend NotInheritable Class FormSystemEdition
     If bolOK = False Then
       MessageBox.Show("Errors occurred saving system edition.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
     Else
-      m_intDialogResult = _Constants.DialogResultEnum.OK
+      m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
       Me.Close()
     End If
 
   End Sub
 
   Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-    m_intDialogResult = _Constants.DialogResultEnum.Cancel
+    m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
     Me.Close()
   End Sub
 

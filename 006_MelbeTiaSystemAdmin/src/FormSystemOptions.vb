@@ -11,7 +11,7 @@ Friend Class FormSystemOptions
     Private m_objSystemOptions As SystemOptions
     Private m_objSystemEditions As SystemEditions
     Private m_intMode As SystemOptionsDialogModeEnum
-    Private m_intDialogResult As _Constants.DialogResultEnum
+    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
     Private m_bolWarnEditionIsNotLicensed As Boolean
 
     Private m_bolLoading As Boolean
@@ -70,7 +70,7 @@ Friend Class FormSystemOptions
         End Set
     End Property
 
-    Public ReadOnly Property DialogResult() As _Constants.DialogResultEnum
+    Public ReadOnly Property DialogResult() As Core.Dialogs._Constants.DialogResultEnum
         Get
             Return m_intDialogResult
         End Get
@@ -117,7 +117,7 @@ Friend Class FormSystemOptions
         End If
 
         ' Close
-        m_intDialogResult = _Constants.DialogResultEnum.OK
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
         Close()
 
     End Sub
@@ -125,7 +125,7 @@ Friend Class FormSystemOptions
     Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
 
         ' Close
-        m_intDialogResult = _Constants.DialogResultEnum.Cancel
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
         Close()
 
     End Sub

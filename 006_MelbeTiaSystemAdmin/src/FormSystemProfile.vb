@@ -258,16 +258,15 @@ Friend NotInheritable Class FormSystemProfile
 
         cboTableFilter.Items.Clear()
         cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.All))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.Common))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MublinBll))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MublinBure))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MublinBsys))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MublinCovs))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MublinCsys))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MublinMuds))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MublinMuss))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.Standard))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MYOB))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.GALTAREX))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MYOBExo))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.QuickBooks))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.System))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.Xero))
         ' ComboBox matches this new instance against the items by Equals, not by reference.
-        cboTableFilter.SelectedItem = New TableFilter(TableFilterEnum.Common)
+        cboTableFilter.SelectedItem = New TableFilter(TableFilterEnum.Standard)
 
         m_bolLoading = bolLoading
 

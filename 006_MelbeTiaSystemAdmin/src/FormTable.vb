@@ -17,7 +17,7 @@ Friend NotInheritable Class FormTable
     ''' discards the dependency, uniqueness-field and deprecated-name edits made here.
     ''' </summary>
     Private m_objTempTable As Table
-    Private m_intDialogResult As _Constants.DialogResultEnum
+    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
     ''' <summary>
     ''' True while the form fills its own controls, so the ItemCheck and SelectedIndexChanged
     ''' handlers do not write those programmatic changes back into m_objTempTable. Each Populate
@@ -60,7 +60,7 @@ Friend NotInheritable Class FormTable
     ''' property. It keeps its initial value unless the OK or Cancel button sets it; Escape also
     ''' clicks Cancel through CancelButton.
     ''' </summary>
-    Public ReadOnly Property DialogResult() As _Constants.DialogResultEnum
+    Public ReadOnly Property DialogResult() As Core.Dialogs._Constants.DialogResultEnum
         Get
             DialogResult = m_intDialogResult
         End Get
@@ -108,7 +108,7 @@ Friend NotInheritable Class FormTable
 
     Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancel.Click
 
-        m_intDialogResult = _Constants.DialogResultEnum.Cancel
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
         Me.Close()
 
     End Sub
@@ -174,7 +174,7 @@ Friend NotInheritable Class FormTable
                 End If
             End If
         End If
-        m_intDialogResult = _Constants.DialogResultEnum.Ok_Renamed
+        m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Ok_Renamed
         Me.Close()
 
 L0:
@@ -497,19 +497,18 @@ L1:
 
         cboTableFilter.Items.Clear()
 
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.AllTables))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.SystemTables))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.WorkspaceTables))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientTables))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientTasksTables))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientStockTables))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientPayablesTables))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientReceivablesTables))
-        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientBankingTables))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.All))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.System))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MYOB))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.GALTAREX))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.MYOBExo))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.QuickBooks))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.Standard))
+        cboTableFilter.Items.Add(New TableFilter(TableFilterEnum.Xero))
 
         ' A new instance only selects an entry if TableFilter compares equal by value, because the
         ' combo box finds the item to select through Equals.
-        cboTableFilter.SelectedItem = New TableFilter(TableFilterEnum.SystemTables)
+        cboTableFilter.SelectedItem = New TableFilter(TableFilterEnum.System)
 
         m_bolLoading = bolLoading
 
@@ -534,7 +533,7 @@ L1:
         objTableFilter = CType(cboTableFilter.SelectedItem, TableFilter)
         arrPrefixes = objTableFilter.GetFilterPrefixes
         ' AllTables lists every table without consulting the prefixes.
-        bolAll = (objTableFilter.Value = TableFilterEnum.AllTables)
+        bolAll = (objTableFilter.Value = TableFilterEnum.All)
 
         lstTables.Items.Clear()
 
@@ -593,17 +592,16 @@ L1:
 
         cboConversionTableFilter.Items.Clear()
 
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.AllTables))
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.SystemTables))
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.WorkspaceTables))
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientTables))
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientTasksTables))
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientStockTables))
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientPayablesTables))
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientReceivablesTables))
-        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.ClientBankingTables))
+        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.All))
+        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.System))
+        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.MYOB))
+        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.GALTAREX))
+        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.MYOBExo))
+        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.QuickBooks))
+        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.Standard))
+        cboConversionTableFilter.Items.Add(New TableFilter(TableFilterEnum.Xero))
 
-        cboConversionTableFilter.SelectedItem = New TableFilter(TableFilterEnum.SystemTables)
+        cboConversionTableFilter.SelectedItem = New TableFilter(TableFilterEnum.System)
 
         m_bolLoading = bolLoading
 
@@ -627,7 +625,7 @@ L1:
 
         objTableFilter = CType(cboConversionTableFilter.SelectedItem, TableFilter)
         arrPrefixes = objTableFilter.GetFilterPrefixes
-        bolAll = (objTableFilter.Value = TableFilterEnum.AllTables)
+        bolAll = (objTableFilter.Value = TableFilterEnum.All)
 
         lstConversionTables.Items.Clear()
 

@@ -29,7 +29,7 @@ Friend NotInheritable Class Dialogs
         objFormLicensableReport.ShowDialog()
 
         ' The result is read before Dispose so it comes from a live form.
-        Dim bolReturnValue As Boolean = objFormLicensableReport.DialogResult = _Constants.DialogResultEnum.OK
+        Dim bolReturnValue As Boolean = objFormLicensableReport.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
         objFormLicensableReport.Dispose()
         objFormLicensableReport = Nothing
@@ -52,7 +52,7 @@ Friend NotInheritable Class Dialogs
         objFormDataFileType.SystemEditions = objSystemEditions
 
         objFormDataFileType.ShowDialog()
-        bolReturnValue = objFormDataFileType.DialogResult = _Constants.DialogResultEnum.OK
+        bolReturnValue = objFormDataFileType.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
         objFormDataFileType.Dispose()
         objFormDataFileType = Nothing
@@ -89,7 +89,7 @@ Friend NotInheritable Class Dialogs
         formTextDialog.TextValue = strPrefix
 
         formTextDialog.ShowDialog()
-        returnValue = (formTextDialog.DialogResult = _Constants.DialogResultEnum.OK)
+        returnValue = (formTextDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK)
 
         ' On Cancel the collection is left untouched.
         If returnValue Then
@@ -142,7 +142,7 @@ Friend NotInheritable Class Dialogs
 
         objFormSystemDataWarehouse.ShowDialog()
 
-        Dim bolReturnValue As Boolean = objFormSystemDataWarehouse.DialogResult = _Constants.DialogResultEnum.OK
+        Dim bolReturnValue As Boolean = objFormSystemDataWarehouse.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
         objFormSystemDataWarehouse.Dispose()
         objFormSystemDataWarehouse = Nothing
@@ -163,7 +163,7 @@ Friend NotInheritable Class Dialogs
 
         objFormProduct.ShowDialog()
 
-        Dim bolReturnValue As Boolean = objFormProduct.DialogResult = _Constants.DialogResultEnum.OK
+        Dim bolReturnValue As Boolean = objFormProduct.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
         objFormProduct.Dispose()
         objFormProduct = Nothing
@@ -182,7 +182,7 @@ Friend NotInheritable Class Dialogs
 
         objFormSystemEdition.ShowDialog()
 
-        Dim bolReturnValue As Boolean = objFormSystemEdition.DialogResult = _Constants.DialogResultEnum.OK
+        Dim bolReturnValue As Boolean = objFormSystemEdition.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
         objFormSystemEdition = Nothing
 
@@ -201,7 +201,7 @@ Friend NotInheritable Class Dialogs
 
         objFormTable.ShowDialog()
 
-        Dim bolReturnValue As Boolean = objFormTable.DialogResult = _Constants.DialogResultEnum.OK
+        Dim bolReturnValue As Boolean = objFormTable.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
         Return bolReturnValue
 
@@ -235,7 +235,7 @@ Friend NotInheritable Class Dialogs
         formTextDialog.Validation = New ValidateTableUniquenessField(objTable, objField)
 
         formTextDialog.ShowDialog()
-        returnValue = (formTextDialog.DialogResult = _Constants.DialogResultEnum.OK)
+        returnValue = (formTextDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK)
 
         If returnValue Then
 
@@ -298,7 +298,7 @@ Friend NotInheritable Class Dialogs
         formTextDialog.TextValue = objDeprecatedName.DeprecatedName
 
         formTextDialog.ShowDialog()
-        returnValue = (formTextDialog.DialogResult = _Constants.DialogResultEnum.OK)
+        returnValue = (formTextDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK)
 
 
         If returnValue Then
@@ -351,7 +351,7 @@ Friend NotInheritable Class Dialogs
 
         objFormProfile.ShowDialog()
 
-        bolReturnValue = objFormProfile.DialogResult = _Constants.DialogResultEnum.OK
+        bolReturnValue = objFormProfile.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
         objFormProfile = Nothing
 
@@ -398,7 +398,7 @@ Friend NotInheritable Class Dialogs
 
                 objMultiSelectionDialog.ShowDialog()
 
-                bolReturnValue = objMultiSelectionDialog.DialogResult = _Constants.DialogResultEnum.OK
+                bolReturnValue = objMultiSelectionDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
                 If bolReturnValue Then
 
@@ -467,7 +467,7 @@ Friend NotInheritable Class Dialogs
 
                 objMultiSelectionDialog.ShowDialog()
 
-                bolReturnValue = objMultiSelectionDialog.DialogResult = _Constants.DialogResultEnum.OK
+                bolReturnValue = objMultiSelectionDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
                 If bolReturnValue Then
 
@@ -533,7 +533,7 @@ Friend NotInheritable Class Dialogs
 
                 objMultiSelectionDialog.ShowDialog()
 
-                bolReturnValue = objMultiSelectionDialog.DialogResult = _Constants.DialogResultEnum.OK
+                bolReturnValue = objMultiSelectionDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
                 If bolReturnValue Then
 
@@ -599,7 +599,7 @@ Friend NotInheritable Class Dialogs
 
                 objMultiSelectionDialog.ShowDialog()
 
-                bolReturnValue = objMultiSelectionDialog.DialogResult = _Constants.DialogResultEnum.OK
+                bolReturnValue = objMultiSelectionDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
                 If bolReturnValue Then
 
@@ -634,7 +634,7 @@ Friend NotInheritable Class Dialogs
 
         On Error Resume Next
 
-        Dim enmDialogResult As _Constants.DialogResultEnum
+        Dim enmDialogResult As Core.Dialogs._Constants.DialogResultEnum
 
         Dim objFormSystemOptions As New FormSystemOptions()
 
@@ -677,7 +677,7 @@ Friend NotInheritable Class Dialogs
 
         formDropDownDialog.ShowDialog()
 
-        If formDropDownDialog.DialogResult = _Constants.DialogResultEnum.OK Then
+        If formDropDownDialog.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK Then
             ' The items come from objSystemEditions.ToArray, so the selected item is expected
             ' to be a SystemEdition.
             ShowSelectSystemEdition = CType(formDropDownDialog.SelectedItem, SystemEdition)
@@ -687,9 +687,19 @@ Friend NotInheritable Class Dialogs
 
     End Function
 
+    ''' <summary>
+    ''' Shows the licence key entry form, which checks, saves and adds the key itself.
+    ''' </summary>
     Public Shared Function ShowAddRegistrationKey() As Boolean
 
-        Return True
+        Dim objFormAddRegistrationKey As New Processes.AddRegistrationKeyForm()
+
+        objFormAddRegistrationKey.ShowDialog()
+        Dim bolReturnValue As Boolean = objFormAddRegistrationKey.DialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
+
+        objFormAddRegistrationKey.Dispose()
+
+        Return bolReturnValue
 
     End Function
 

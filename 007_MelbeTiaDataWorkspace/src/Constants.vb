@@ -31,6 +31,12 @@ Public Enum ArchiveHistoricalDataMethodEnum As Byte
     Disabled = FullGetData
     ArchiveOlderThanDate = ArchiveGetDataUsingFixedDate
     ArchiveOlderThanFinancialYears = ArchiveGetDataUsingFinancialYear
+    RecordingNotPerformedRetrievePriorToAndAfterBankStatementTransferDate = FullGetData
+    RemoveEverything = FullGetDataWithArchive
+    GetCurrentMonth = PartialGetDataUsingFixedDate
+    ArchiveOlderThanDays = PartialGetDataUsingFixedDays
+    ArchiveOlderThanMonths = ArchiveGetDataUsingLockedPeriodDate
+    ArchiveCurrentVariable = ArchiveGetDataUsingPurgeDate
 End Enum
 
 Public Delegate Sub CountEventHandler(ByVal sender As Object, ByVal e As CountEventArgs)
@@ -52,6 +58,8 @@ SemiActive = 1
 Inactive = -1
 Skipped = -2
 ReadIntoCache = Active
+Enabled = Active
+Disabled = Inactive
 End Enum
 
 Public Enum DataWarehouseInsertMethodEnum As Byte
@@ -67,28 +75,77 @@ Public Enum DataWarehouseTypeEnum As Byte
     MSSQLServerAzure = 4
     MSSQLServerExpress = 5
     MySQL = 6
+    ' Names the warehouse screens, get data and licensing checks use for the members above.
+    dwt_Undefined = Unknown
+    MicrosoftAccess2000AndHigher = MSAccess2003
+    MicrosoftAccess02003 = MSAccess2003
+    Access2003 = MSAccess2003
+    dwt_MSAccess = MSAccess2003
+    MicrosoftAccess2007AndHigher = MSAccess2007
+    MicrosoftAccess02007 = MSAccess2007
+    Access2007 = MSAccess2007
+    MicrosoftSqlServer2000AndHigher = MSSQLServer
+    MSSQL = MSSQLServer
+    dwt_MSSQLServer = MSSQLServer
+    MicrosoftSqlServer2008AndHigher = MSSQLServerAzure
+    MSSQL_LocalDB = MSSQLServerAzure
+    dwt_MSSQLAzure = MSSQLServerAzure
+    MicrosoftSqlServer2012AndHigher = MSSQLServerExpress
+    MSSQL_SQLEXPRESS = MSSQLServerExpress
+    dwt_MSSQLExpress = MSSQLServerExpress
+    MySql5AndHigher = MySQL
+    dwt_MySQL = MySQL
 End Enum
 
 Public Enum MYOBConnectionTypeEnum As Byte
     UseFilePath = 0
     UseDSN = 1
+    None = 2
+    ODBC = UseFilePath
+    LocalServer = UseFilePath
+    DSN = UseDSN
+    AccountRight_Server_DSN = UseDSN
 End Enum
 
 Public Enum GALTAREXConnectionTypeEnum As Byte
 LocalGALTAREX = 0
 ServerGALTAREX = 1
 CloudGALTAREX = 2
+None = 3
+GALTAREXClassicClientLibFile = 4
+LocalAPI = LocalGALTAREX
+LOCALIIS = LocalGALTAREX
+GALTAREXAccountRightLiveLocal = LocalGALTAREX
+Server = ServerGALTAREX
+NetworkAPI = ServerGALTAREX
+INTERCOMPANY = ServerGALTAREX
+ServerUser = ServerGALTAREX
+REST = ServerGALTAREX
+GALTAREXAccountRightLiveRemote = ServerGALTAREX
+Cloud = CloudGALTAREX
+CloudAPI = CloudGALTAREX
+ONLINE = CloudGALTAREX
+Api = CloudGALTAREX
+GALTAREXAcccountRightLiveCloudData = CloudGALTAREX
 End Enum
 
 Public Enum GALTAREXLoginTypeEnum As Byte
 StandardGALTAREXLogin = 0
 FederatedGALTAREXLogin = 1
+None = 2
+UserNameAndPassword = StandardGALTAREXLogin
+MYOBUsernamePasswordLogin = StandardGALTAREXLogin
+NoPassword = FederatedGALTAREXLogin
+GALTAREXContainerLogin = FederatedGALTAREXLogin
+Token = FederatedGALTAREXLogin
+UseMyAccount = FederatedGALTAREXLogin
 End Enum
 
 Public Enum PeriodsTypeEnum As Integer
 All = 0
 Weekly = 1
 Monthly = 2
+NotSet = All
 End Enum
 
 Public Enum QuickbooksConnectionTypeEnum As Byte
@@ -98,6 +155,10 @@ Public Enum QuickbooksConnectionTypeEnum As Byte
 RemoteQuickbooks = 2
 QuickbooksOnline = 4
 CurrentQuickbooks = 5
+None = Unknown
+LocalFile = LocalQuickbooks
+ODBC = CurrentQuickbooks
+OAuth = QuickbooksOnline
 End Enum
 
 Public Enum VersionEarningsCalculationTypeEnum As Integer
@@ -112,7 +173,7 @@ End Enum
 
 ''' <summary>
 ''' Values are out of listing order and VirtualLastYear is -1, so the type is signed. Check the
-''' highest value in use, currently 29, before adding a member.
+''' highest value in use, currently 39, before adding a member.
 ''' </summary>
 Public Enum VersionTypeEnum As Integer
     Unknown = 0
@@ -145,12 +206,25 @@ Public Enum VersionTypeEnum As Integer
     TimesheetHours = 27
     VirtualLastYear = -1
     VirtualOpeningBalanceBudget = 17
+    AdvancedAnalysisVersion = 30
+    BalanceSheetVariances = 31
+    BalanceSheetVariancesByJob = 32
+    Forecast = 33
+    System = 34
+    Template = 35
+    LockedCashFlowAgeing = 36
+    Schedule = 37
+    ResourceSchedule = 38
+    VersioningSimpleEnhanced = 39
+    AdvancedAccrualsVersion = AccrualsAdvanced
+    Reserved = CashFlowAgeing
 End Enum
 
 Public Enum WeeklyPeriodOverlapModeEnum As Byte
 None = 0
 StartDate = 1
 EndDate = 2
+ExcludeTrailingLeadingOverlaps = None
 End Enum
 
 Public Enum WorkspaceInfoEnum As Byte
@@ -256,6 +330,21 @@ Public Enum XeroConnectionTypeEnum As Short
     Xero10a_Public = 0        'Connect to XERO using the in-built legacy OAuth 1.0a public certificate
     Xero10a_Private = 1       'Connect to XERO using your own legacy OAuth 1.0a private certificate
     Xero20 = 2                'Connect to XERO
+    [Public] = Xero10a_Public
+    XeroPublic = Xero10a_Public
+    MelbeTia = Xero10a_Public
+    Custom = Xero10a_Private
+    PrivateApplication = Xero10a_Private
+    XeroPrivate = Xero10a_Private
+    BasePrivate = Xero10a_Private
+    Oath = Xero10a_Private
+    Sdk = Xero10a_Private
+    MelbeTia2 = Xero20
+    OathV2 = Xero20
+    APIKey = Xero20
+    XeroOAuth2 = Xero20
+    Xero = Xero20
+    Partner = Xero20
 End Enum
 
 Public Enum YearTypeEnum As Integer

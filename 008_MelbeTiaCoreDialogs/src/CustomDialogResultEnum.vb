@@ -17,6 +17,13 @@ Public Enum CustomDialogResultEnum
   Button4 = CustomButton4
   Button5 = CustomButton5
   Help = F1
+  dlgResult1 = CustomButton1
+  dlgResult2 = CustomButton2
+  dlgResult3 = CustomButton3
+  dlgResult4 = CustomButton4
+  dlgResult5 = CustomButton5
+  dlgResult6 = F1
+  DialogButton1 = CustomButton1
 End Enum
 
 #End Region

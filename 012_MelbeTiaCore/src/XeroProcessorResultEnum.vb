@@ -24,4 +24,5 @@ Public Enum XeroProcessorResultEnum
     Fail_20_InitialiseAccessCode
     Fail_20_PickupAccessCode
     Cancel
+    NoError = Success
 End Enum

@@ -5,6 +5,17 @@ Imports MelbeTia.Core
 Partial Public Class DataFileType
     Implements ICloneable
 
+    ' Type IDs under the names the data file screen compares them by.
+    Public Const DataFileType_MYOB As DataFileTypeEnum = DataFileTypeEnum.MYOB
+    Public Const DataFileType_MYOBSE As DataFileTypeEnum = DataFileTypeEnum.MYOBUS
+    Public Const DataFileType_MYOBMac As DataFileTypeEnum = DataFileTypeEnum.MYOBMAC
+    Public Const DataFileType_MYOBEXO As DataFileTypeEnum = DataFileTypeEnum.MYOBEXO
+    Public Const DataFileType_GALTAREX As DataFileTypeEnum = DataFileTypeEnum.GALTAREX
+    Public Const DataFileType_Quickbooks As DataFileTypeEnum = DataFileTypeEnum.Quickbooks
+    Public Const DataFileType_Xero As DataFileTypeEnum = DataFileTypeEnum.XERO
+    Public Const DataFileType_CustomSample As DataFileTypeEnum = DataFileTypeEnum.Custom
+    Public Const DataFileType_TallySample As DataFileTypeEnum = DataFileTypeEnum.Sample
+
     ''' <summary>
     ''' Held as the enum. DataFileTypeID and DataFileTypeEnum both read and write this one
     ''' field.
@@ -25,9 +36,9 @@ Partial Public Class DataFileType
     Private m_objPrefixes As DataFileTypePrefixes
 
     Public Sub New()
-        ' Parameterless construction uses type ID 5 and empty strings. CreateNewDataFileType
-        ' builds its objects this way.
-        Me.New(CType(5, DataFileTypeEnum))
+        ' Parameterless construction uses type ID 0, not yet stored, and empty strings.
+        ' CreateNewDataFileType builds its objects this way.
+        Me.New(DataFileTypeEnum.Unknown)
     End Sub
     Public Sub New(ByVal intDataFileTypeID As DataFileTypeEnum)
         m_intDataFileTypeID = intDataFileTypeID

@@ -53,6 +53,40 @@ Public Enum DataFileTypeEnum As Byte
     QuickBooksOnLine = Quickbooks
     DataLoad_Plus_v6_Plus = Sample
     Custom_1 = Custom
+    MYOB16 = MYOB
+    MYOBPREMIER = MYOB
+    MYOB_AccountRight = MYOB
+    MYOB_AccountRight_v12_V8 = MYOB
+    MYOBAccountRightReportingV13 = MYOB
+    MYOBAccountRightReportingV14 = MYOB
+    MYOBAccountRightReportingV19 = MYOB
+    MYOB17 = MYOBUS
+    MYOBAO = MYOBUS
+    MYOBAORemote = MYOBUS
+    MYOBSE = MYOBUS
+    MYOB_AccountEdge = MYOBUS
+    MYOB_AccountRight_v13_V9 = MYOBUS
+    MAC1 = MYOBMAC
+    MYOB_AccountEdge_Mac = MYOBMAC
+    MYOB_AccountRight_Mac = MYOBMAC
+    EXO3 = MYOBEXO
+    EXOSERVER = MYOBEXO
+    MYOBEXOReportingV13 = MYOBEXO
+    MYOE = MYOBEssentials
+    GALTAREX4 = GALTAREX
+    GALTAREXFile = GALTAREX
+    MYOXDESKTOP = GALTAREX
+    MYOB_AccountRight_Live = GALTAREX
+    MYOBAccountRightLiveAPI = GALTAREX
+    QBDESKTOP1 = Quickbooks
+    XERO1 = XERO
+    XeroFile = XERO
+    Xero_10 = XERO
+    SAMPLEDATAFILE = Sample
+    TallySample = Sample
+    Salesforce = Sample
+    CUSTOMDATAFILE = Custom
+    CustomSample = Custom
 End Enum
 
 Public Enum GetDataProcessFolderTypeEnum As Byte
@@ -63,6 +97,9 @@ Public Enum GetDataProcessFolderTypeEnum As Byte
     SessionUsersTempDirectory = CopyToUsersTemp
     GlobalTempDirectory = CopyToGlobalTemp
     ManuallySpecifiedDirectory = Manual
+    UsersTemp = CopyToUsersTemp
+    GlobalTemp = CopyToGlobalTemp
+    ManualFolder = Manual
 End Enum
 
 ''' <summary>
@@ -129,6 +166,13 @@ Public Enum RegistrationKeyResultEnum As Integer
     Invalid_Expired
     Invalid_Renewal
     Invalid_Unknown
+    ' Names the registration key screen uses, matched by the message it shows; none is Valid.
+    InvalidIdentifier = Invalid_Serial_Number
+    InvalidSerialNumber = Invalid_Product
+    InvalidSignature = Invalid_Edition
+    HasExpired = Invalid_Expired
+    NotRequired = Invalid_Renewal
+    Corrupted = Invalid_Unknown
 End Enum
 
 ''' <summary>
@@ -291,6 +335,31 @@ Public Enum SystemOptionSystemTypeEnum As Integer
     UseBudgetVersionModifyData = 79
     UseCashFlowBasic = 121
     UseCashFlowAdvanced = 122
+    ' Names the licensing checks use for the options above.
+    AccessDataWarehouseFilesAccess2003 = UseDataWarehousesAccess2003
+    AccessDataWarehouseFilesAccess2007 = UseDataWarehousesAccess2007
+    SQLServerDataWarehouses = UseDataWarehousesSQLServer
+    MySQLDataWarehouses = UseDataWarehousesMySQL
+    AdvancedDataWarehouseManagement = UseAdvancedDataWarehouseManagement
+    GetDataConversionAlgorithm = UseGetDataConversionAlgorithm
+    CLVersioning = UseAdvancedVersions
+    DataWarehouseTablesCount = DataWarehouseTableCount
+    WorkspacesCount = WorkspaceCount
+    InstallationLocationOnNetwork = AllowInstallNetwork
+    InstallationLocationOnTerminalServer = AllowInstallTerminalServer
+    InstallationLocationOnDropboxFolder = AllowInstallDropbox
+    WorkspaceCompanyGroups = UseCompanyGroups
+    AccountHierarchy = AccountHierarchyCount
+    WorksheetAccountSets = UseAccountSets
+    WorkspaceCurrencies = UseMultiCurrencyReporting
+    WorksheetDrillDowns = UseDrilldown
+    JobGroups = UseJobGroups
+    WorksheetJobSets = UseJobSets
+    VersionControl = BudgetVersionCount
+    WorkspaceDataWarehouses = DataWarehouseCount
+    WorksheetBudgetDataSources = UseBudgetDataSources
+    Security = UseSecurity
+    AutoUpload = UseAutoUpload
 End Enum
 
 ''' <summary>

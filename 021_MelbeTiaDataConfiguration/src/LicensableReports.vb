@@ -287,15 +287,15 @@ Public Class LicensableReports
     End Sub
 
     ''' <summary>
-    ''' Rekeys only the name index. The caller sets ReportName on the object. Keys are lower-case,
-    ''' so the names must be passed lower-cased to match. Renamed is raised even if the rekey fails.
+    ''' Rekeys only the name index. The caller sets ReportName on the object. Renamed is raised
+    ''' even if the rekey fails.
     ''' </summary>
     Public Sub RenameLicensableReport(ByVal objLicensableReport As LicensableReport, _
                                       ByVal strOldName As String, _
                                       ByVal strNewName As String)
         On Error Resume Next
 
-        m_objLicensableReportByName.ReplaceKey(strOldName, strNewName)
+        m_objLicensableReportByName.ReplaceKey(strOldName.ToLower, strNewName.ToLower)
 
         Dim objEventArgs As New RenameEventArgs(strOldName, strNewName)
         RaiseEvent Renamed(Me, objEventArgs)

@@ -483,7 +483,7 @@ Public Class SystemProfiles
     End Sub
 
     Public Sub RenameProfile(strOldName As String, strNewName As String)
-        m_objProfilesByName.ReplaceKey(strOldName, strNewName)
+        m_objProfilesByName.ReplaceKey(strOldName.ToLower(), strNewName.ToLower())
     End Sub
 
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator

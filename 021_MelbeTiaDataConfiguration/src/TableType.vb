@@ -14,6 +14,7 @@ Public Enum TableTypeEnum As Integer
     StandardJournalsData
     StandardTotalsData
     InternalIDTable = 99
+    DataFile = NativeTransactionsTable
 End Enum
 
 Partial Public Class TableType

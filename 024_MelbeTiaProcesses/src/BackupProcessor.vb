@@ -223,10 +223,10 @@ Public Class BackupProcessor
             End If
 
             For Each objDataWarehouse In objDataWarehouses
-                ' Only Excel and MsAccess warehouses are processed. Other types are skipped
+                ' Only Access warehouses are processed. Other types are skipped
                 ' and get no progress line.
                 Select Case objDataWarehouse.DataWarehouseType.value
-                    Case DataWarehouseTypeEnum.Excel, DataWarehouseTypeEnum.MsAccess
+                    Case DataWarehouseTypeEnum.MSAccess2003, DataWarehouseTypeEnum.MSAccess2007
                         objDatabaseTimer = New PerformanceTimer()
 
                         objDatabaseTimer.CacheStartTime()

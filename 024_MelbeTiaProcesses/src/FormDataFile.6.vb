@@ -166,7 +166,7 @@ Partial Public Class FormDataFile
 					.CurrentFinancialYear = Core.ValidationWrapper.SafeInt16(txtQuickbooksCurrentFinancialYear.Text, 0)
 					.LastMonthInFinancialYear = GetLastMonthInFinancialYearFromText(txtQuickbooksLastMonthInFinancialYear.Text)
 
-				Case DataFileTypeEnum.CUSTOM1, DataFileTypeEnum.PROCESSOR1
+				Case DataFileTypeEnum.Custom, DataFileTypeEnum.Sample
 					.DatafilePath = cboCustomSampleDatafilePath.Text
 					.CurrentFinancialYear = Core.ValidationWrapper.SafeInt16(txtCustomSampleCurrentFinancialYear.Text, 0)
 					.LastMonthInFinancialYear = GetLastMonthInFinancialYearFromText(txtCustomSampleLastMonthInFinancialYear.Text)
@@ -336,8 +336,8 @@ Partial Public Class FormDataFile
 				End If
 
 				'Ask to disable samples (if master, if using samples, and there are other active samples)
-				If m_objDataFile.DataFileType.DataFileTypeID <> DataFileTypeEnum.CUSTOM1 AndAlso m_objDataFiles.ActiveSampleCount > 0 Then
-					' Any type other than CUSTOM1, including PROCESSOR1, counts as live here. Yes
+				If m_objDataFile.DataFileType.DataFileTypeID <> DataFileTypeEnum.Sample AndAlso m_objDataFiles.ActiveSampleCount > 0 Then
+					' Any type other than Sample, including Custom, counts as live here. Yes
 					' activates this file and No deactivates it, even when multiple companies are
 					' in use. The single-file prompt below runs afterwards and, when it applies,
 					' overrides this state.

@@ -694,8 +694,9 @@ OnError:
         Dim objUserOptions As UserOptions
 
         objUserOptions = ActiveWorkspace.Singleton.UserOptions
-        ' A stored size below MinimumSize (500 x 400) is raised to it by Windows Forms.
-        Me.Size = New Drawing.Size(objUserOptions.WorkspaceForm_Width, objUserOptions.WorkspaceForm_Height)
+        ' A stored size below MinimumSize (500 x 400) is raised to it, as Windows Forms does (Mono
+        ' does not, and a form of 0 x 0 never shows there).
+        Me.Size = New Drawing.Size(Math.Max(objUserOptions.WorkspaceForm_Width, Me.MinimumSize.Width), Math.Max(objUserOptions.WorkspaceForm_Height, Me.MinimumSize.Height))
 
     End Sub
 

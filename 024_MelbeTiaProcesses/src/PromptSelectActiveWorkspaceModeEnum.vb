@@ -6,4 +6,7 @@ Public Enum PromptSelectActiveWorkspaceModeEnum
     Manage
     Check
     ManageWorkspaces = Manage
+    ModeSetActive = Manage
+    ModeGetDataCurrentOrDefault = Check
+    ModeStartup = Startup
 End Enum

@@ -82,6 +82,10 @@ CREATE TABLE SYSTEM_LicensedSystemDataWarehouses (SystemEditionID INTEGER, Syste
 -- editions (Effective, Custom, Additional ...) are written by SystemEditions.Populate itself.
 INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
     VALUES (5, 1, 'GALTAREX', 'MYOB AccountRight Live (2013 or higher)', 'MYOB AccountRight Live', 'MYOB', 'GALTAREX', '', 0);
+INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
+    VALUES (8, 2, 'Sample', 'Sample Data File', 'Sample', '', 'Sample', '', 0);
+INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
+    VALUES (10, 3, 'Custom', 'Custom Data File', 'Custom', '', 'Custom', '', 0);
 
 INSERT INTO SYSTEM_SystemProducts (SystemProductID, ProductName, ProductCode, SupportWebsite)
     VALUES (1, 'BudgetLink', 1, '');
@@ -103,3 +107,7 @@ INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES
 
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 5);
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 5);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 8);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 8);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 10);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 10);
