@@ -1,5 +1,7 @@
 Imports System.Reflection
 Imports System.Threading
+Imports MelbeTia.Data.Configuration
+Imports MelbeTia.Processes
 
 ''' <summary>
 ''' The workbook customization (003) in the Excel host (excel.exe): its ribbon shown in the host
@@ -19,6 +21,8 @@ Public Class RibbonTests
         File.Copy(InstallFolder() & "System/MelbeTia.Ribbon.dll", strSystem & "MelbeTia.Ribbon.dll")
         File.Copy(InstallFolder() & "System/MelbeTia.Ribbon.xlam", strSystem & "MelbeTia.Ribbon.xlam")
         File.WriteAllText(strSystem & "Startup.xlsb", "")
+        File.WriteAllText(strSystem & "Sales.xlsx", "")
+        File.WriteAllText(strSystem & "Menu.ini", "[File1]" & vbLf & "FileName=Sales.xlsx" & vbLf & "MenuItem=Finance" & vbLf & "Sheet1=Data" & vbLf)
         Return strSystem & "Startup.xlsb"
     End Function
 
@@ -84,6 +88,36 @@ Public Class RibbonTests
     End Sub
 
     <Fact>
+    Public Sub ManageWorkspacesOpensItsScreen()
+        WithHost(Sub(objHost)
+                     objHost.MakeActiveWorkspace("Budgets")
+                     If Not objHost.Tabs.Contains("tabMelbeTiaSettings") Then objHost.Click("btnSettingsRibbon")
+                     objHost.OpenAndClose("btnManageWorkspaces", "FormWorkspaces")
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WorkbookFunctionsAnswerWithTheMenuAndTheWorkspaces()
+        WithHost(Sub(objHost)
+                     objHost.MakeActiveWorkspace("Budgets")
+                     Dim strSession As String = CStr(objHost.CallWorkbook("MenuSessionID"))
+                     Assert.NotEqual("", strSession)
+                     ' The macros count from 1: item 1 is the menu item Menu.ini names, item 2 its sheet.
+                     Assert.Equal("Finance", objHost.CallWorkbook("MenuItemName", strSession, 1))
+                     Assert.Equal(1, objHost.CallWorkbook("MenuItemLevel", strSession, 1))
+                     Assert.Equal("", objHost.CallWorkbook("MenuItemFileName", strSession, 1))
+                     Assert.Equal(2, objHost.CallWorkbook("MenuItemLevel", strSession, 2))
+                     Assert.Equal("Sales.xlsx", objHost.CallWorkbook("MenuItemFileName", strSession, 2))
+                     Assert.Equal("Data", objHost.CallWorkbook("MenuItemWorksheetName", strSession, 2))
+                     Assert.Equal("", objHost.CallWorkbook("MenuItemName", strSession, 99))
+                     Assert.Equal(1, objHost.CallWorkbook("WorkspaceCount", ""))
+                     Assert.Equal("Budgets", objHost.CallWorkbook("WorkspaceName", "", 1))
+                     Assert.Equal("", objHost.CallWorkbook("WorkspaceName", "", 2))
+                     Assert.Equal("Budgets", objHost.CallWorkbook("ActiveWorkspaceName", ""))
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CloseEndsTheHost()
         WithHost(Sub(objHost)
                      objHost.Click("btnClose")
@@ -134,12 +168,47 @@ Public Class ExcelHostDriver
 
     ''' <summary>Clicks a button of a shown tab, as the user does: its tab selected first.</summary>
     Public Sub Click(ByVal strButton As String)
-        OnForm(m_objForm, Sub()
-                              Dim cmdButton As Button = FindControl(Of Button)(m_objForm, strButton)
-                              TabStrip.SelectedTab = CType(cmdButton.Parent.Parent.Parent.Parent, TabPage)
-                              cmdButton.PerformClick()
-                          End Sub)
+        OnForm(m_objForm, Sub() Press(strButton))
     End Sub
+
+    Private Sub Press(ByVal strButton As String)
+        Dim cmdButton As Button = FindControl(Of Button)(m_objForm, strButton)
+        TabStrip.SelectedTab = CType(cmdButton.Parent.Parent.Parent.Parent, TabPage)
+        cmdButton.PerformClick()
+    End Sub
+
+    ''' <summary>Clicks a button that opens a screen of its own, waits for the screen by its type name and closes it.</summary>
+    Public Sub OpenAndClose(ByVal strButton As String, ByVal strForm As String)
+        m_objForm.BeginInvoke(New Action(Sub() Press(strButton)))
+        Dim frmScreen As Form = WaitForForm(strForm)
+        OnForm(frmScreen, Sub() frmScreen.Close())
+    End Sub
+
+    ''' <summary>
+    ''' A workspace made in the host's installation, its data warehouses installed, made the active
+    ''' one, with the licences startup issues itself (free edition, open trial).
+    ''' </summary>
+    Public Sub MakeActiveWorkspace(ByVal strName As String)
+        Dim objAppSpace As ActiveAppSpace = ActiveAppSpace.Singleton
+        objAppSpace.Licensing.ConfirmLicensing2()
+        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
+        objWorkspace.WorkspaceName = strName
+        objWorkspace.WorkspacePath = strName
+        objWorkspace.WorkspaceUNCPath = strName
+        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
+        objAppSpace.Workspaces.Add(objWorkspace)
+        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
+        Directory.CreateDirectory(MelbeTia.Data.Workspace.WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
+        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
+        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
+    End Sub
+
+    ''' <summary>Calls a public function of the customization's automation object late-bound, as the workbook's macros do.</summary>
+    Public Function CallWorkbook(ByVal strFunction As String, ParamArray objArgs() As Object) As Object
+        Dim objThisWorkbook As Object = AppDomain.CurrentDomain.GetAssemblies.First(Function(x) x.GetName.Name = "MelbeTia.Ribbon").GetType("MelbeTia.Ribbon.Globals").GetProperty("ThisWorkbook", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Dim objAutomation As Object = objThisWorkbook.GetType.GetMethod("GetAutomationObject", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(objThisWorkbook, Nothing)
+        Return CallByName(objAutomation, strFunction, CallType.Method, objArgs)
+    End Function
 
     Public Function HasExcelApplication() As Boolean
         Return MelbeTia.Core.Excel.ExcelApplication.Current IsNot Nothing
