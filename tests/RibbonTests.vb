@@ -9,7 +9,7 @@ Imports MelbeTia.Processes
 ''' </summary>
 Public Class RibbonTests
 
-    ''' <summary>A fresh system folder: the built configuration, the startup workbook and the ribbon workbook with its customization.</summary>
+    ''' <summary>A fresh system folder: the built configuration, the startup workbook, the ribbon workbook with its customization and the e-mail sender.</summary>
     Private Shared Function NewStartupWorkbook() As String
         Dim strSystem As String = NewTempFolder() & "System/"
         Dim strSource As String = InstallFolder() & "System/Resources/"
@@ -18,7 +18,9 @@ Public Class RibbonTests
             Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
             File.Copy(strFile, strTarget)
         Next
-        File.Copy(InstallFolder() & "System/MelbeTia.Ribbon.dll", strSystem & "MelbeTia.Ribbon.dll")
+        For Each strFile As String In {"MelbeTia.Ribbon.dll", "MelbeTia.Email.exe", "MelbeTia.Core.dll"}
+            File.Copy(InstallFolder() & "System/" & strFile, strSystem & strFile)
+        Next
         File.Copy(InstallFolder() & "System/MelbeTia.Ribbon.xlam", strSystem & "MelbeTia.Ribbon.xlam")
         File.WriteAllText(strSystem & "Startup.xlsb", "")
         File.WriteAllText(strSystem & "Sales.xlsx", "")
@@ -68,7 +70,7 @@ Public Class RibbonTests
                      Assert.Equal(If(bolShown, "Show Utilities Ribbon", "Hide Utilities Ribbon"), objHost.Text("btnUtilitiesRibbon"))
                      objHost.Click("btnUtilitiesRibbon")
                      Assert.Equal(bolShown, objHost.Tabs.Contains("tabMelbeTiaUtilities"))
-                     Assert.Equal("tabMelbeTiaFunctions", objHost.SelectedTab)
+                     Assert.Equal(If(bolShown, "tabMelbeTiaUtilities", "tabMelbeTiaFunctions"), objHost.SelectedTab)
                  End Sub)
     End Sub
 
@@ -92,8 +94,47 @@ Public Class RibbonTests
         WithHost(Sub(objHost)
                      objHost.MakeActiveWorkspace("Budgets")
                      If Not objHost.Tabs.Contains("tabMelbeTiaSettings") Then objHost.Click("btnSettingsRibbon")
-                     objHost.OpenAndClose("btnManageWorkspaces", "FormWorkspaces")
+                     Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManageWorkspaces", "FormWorkspaces.cmdCancel"))
                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SettingsScreensOpenFromTheRibbonAndCloseByTheirButtons()
+        WithHost(Sub(objHost)
+                     objHost.MakeActiveWorkspace("Budgets")
+                     If Not objHost.Tabs.Contains("tabMelbeTiaSettings") Then objHost.Click("btnSettingsRibbon")
+                     Dim strButtons() As String = objHost.ShownButtons("tabMelbeTiaSettings")
+                     ' With no data file, or no data warehouse of the user's own, the screen first offers to add one.
+                     Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManageDataFiles", "FormDataFile.cmdCancel", "FormDataFiles.cmdClose"))
+                     Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManageDataWarehouses", "FormDataWarehouse.cmdCancel", "FormDataWarehouses.cmdClose"))
+                     Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnUserOptions", "FormUserOptions.cmdClose"))
+                     ' Currencies and versions only where the licence shows their buttons (no shipped edition does).
+                     For Each strScreen As String In {"Currencies", "Versions"}
+                         If strButtons.Contains("btnManage" & strScreen) Then Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManage" & strScreen, "Form" & strScreen & ".cmdClose"))
+                     Next
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SendGetDataLogsLeavesAMessageWithTheChosenLogAttached()
+        Dim strMail As String = NewTempFolder()
+        Environment.SetEnvironmentVariable("MELBETIA_MAIL_FOLDER", strMail)
+        WithHost(Sub(objHost)
+                     objHost.MakeActiveWorkspace("Budgets")
+                     objHost.WriteLogs("GetData 1.log", "AutoUpload 1.log")
+                     If Not objHost.Tabs.Contains("tabMelbeTiaUtilities") Then objHost.Click("btnUtilitiesRibbon")
+                     ' Logs of both folders are offered, the last by name ticked; the user picks the other.
+                     Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnSendGetDataLogs", "OKCancelDialogForm.lstList=AutoUpload 1.log", "OKCancelDialogForm.cmdOK"))
+                 End Sub)
+        ' The e-mail sender runs as a program of its own: its message is awaited.
+        Dim objWatch As Stopwatch = Stopwatch.StartNew
+        Do While Directory.GetFiles(strMail, "message.txt", SearchOption.AllDirectories).Length = 0 AndAlso objWatch.ElapsedMilliseconds < 20000
+            Thread.Sleep(100)
+        Loop
+        Dim strMessage As String = Directory.GetFiles(strMail, "message.txt", SearchOption.AllDirectories).Single
+        Assert.Equal({"AutoUpload 1.log", "message.txt"}, Directory.GetFiles(Path.GetDirectoryName(strMessage)).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray)
+        Assert.Equal("AutoUpload 1.log", File.ReadAllText(Path.Combine(Path.GetDirectoryName(strMessage), "AutoUpload 1.log")))
+        Assert.Matches("Subject: .* Get Data Log", File.ReadAllText(strMessage))
     End Sub
 
     <Fact>
@@ -177,11 +218,48 @@ Public Class ExcelHostDriver
         cmdButton.PerformClick()
     End Sub
 
-    ''' <summary>Clicks a button that opens a screen of its own, waits for the screen by its type name and closes it.</summary>
-    Public Sub OpenAndClose(ByVal strButton As String, ByVal strForm As String)
-        m_objForm.BeginInvoke(New Action(Sub() Press(strButton)))
-        Dim frmScreen As Form = WaitForForm(strForm)
-        OnForm(frmScreen, Sub() frmScreen.Close())
+    ''' <summary>
+    ''' Clicks a ribbon button, then, as the user does, each screen's button in turn ("Form.cmdButton",
+    ''' or "Form.lstList=item" to tick that item alone), each screen awaited by its type name. Returns
+    ''' the windows still shown once the button's callback has returned (the ribbon's alone when all
+    ''' closed), or Nothing when it did not return.
+    ''' </summary>
+    Public Function OpenAndClose(ByVal strButton As String, ParamArray strScreenButtons() As String) As String()
+        Dim objReturned As New ManualResetEvent(False)
+        m_objForm.BeginInvoke(New Action(Sub()
+                                             Press(strButton)
+                                             objReturned.Set()
+                                         End Sub))
+        For Each strScreenButton As String In strScreenButtons
+            Dim frmScreen As Form = WaitForForm(strScreenButton.Split("."c)(0))
+            OnForm(frmScreen, Sub() Act(frmScreen, strScreenButton.Split({"."c}, 2)(1)))
+            Dim objWatch As Stopwatch = Stopwatch.StartNew
+            Do While frmScreen.Visible AndAlso Not strScreenButton.Contains("=") AndAlso objWatch.ElapsedMilliseconds < 20000
+                Thread.Sleep(100)
+            Loop
+        Next
+        If Not objReturned.WaitOne(20000) Then Return Nothing
+        Return Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).Select(Function(x) x.GetType.Name).ToArray
+    End Function
+
+    ''' <summary>Clicks a button, or with "list=item" ticks that item of a checked list alone.</summary>
+    Private Shared Sub Act(ByVal frmScreen As Form, ByVal strStep As String)
+        If strStep.Contains("=") Then
+            Dim lstList As CheckedListBox = FindControl(Of CheckedListBox)(frmScreen, strStep.Split("="c)(0))
+            For intItem As Integer = 0 To lstList.Items.Count - 1
+                lstList.SetItemChecked(intItem, lstList.Items(intItem).ToString = strStep.Split("="c)(1))
+            Next
+        Else
+            FindControl(Of Button)(frmScreen, strStep).PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>Writes a log (its name as its text) into the active workspace's get data and auto upload log folders.</summary>
+    Public Sub WriteLogs(ByVal strGetDataLog As String, ByVal strAutoUploadLog As String)
+        For Each strLog As String() In {({MelbeTia.Data.Workspace.WorkspaceFileSystem.GetGetDataLogFolder(), strGetDataLog}), ({MelbeTia.Data.Workspace.WorkspaceFileSystem.GetAutoUploadLogFolder(), strAutoUploadLog})}
+            Directory.CreateDirectory(strLog(0))
+            File.WriteAllText(strLog(0) & strLog(1), strLog(1))
+        Next
     End Sub
 
     ''' <summary>
@@ -219,6 +297,10 @@ Public Class ExcelHostDriver
     End Function
 
     Public Sub Quit()
+        ' A screen or message left open by a failing test is closed first, as the user would.
+        For Each objForm As Form In Application.OpenForms.Cast(Of Form).Reverse.ToArray
+            If objForm IsNot m_objForm AndAlso Not Ended(0) Then OnForm(objForm, Sub() objForm.Close())
+        Next
         If m_objForm IsNot Nothing AndAlso Not Ended(0) Then OnForm(m_objForm, Sub() m_objForm.Close())
         If m_objThread IsNot Nothing Then m_objThread.Join(20000)
     End Sub

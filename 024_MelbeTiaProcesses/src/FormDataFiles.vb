@@ -198,8 +198,8 @@ Public Class FormDataFiles
     End Sub
 
     ''' <summary>
-    ''' Hide rather than Close keeps the instance alive, so RequireGetData can still be read
-    ''' afterwards.
+    ''' Close only hides a form shown as a dialog, without disposing it, so RequireGetData can still
+    ''' be read afterwards (Hide alone never ends the dialog under Mono).
     ''' </summary>
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         '============================================================
@@ -207,7 +207,7 @@ Public Class FormDataFiles
         'Inputs: None.
         'Notes: None.
         '============================================================
-        Me.Hide()
+        Me.Close()
 
     End Sub
 
