@@ -1,13 +1,24 @@
 Imports System.Net
 Imports System.Reflection
+Imports System.Threading
 Imports MelbeTia.Core.GALTAREX
+Imports MelbeTia.Data.Configuration
+Imports MelbeTia.Data.Workspace
+Imports MelbeTia.Processes
 
-''' <summary>The web stand-in (stubs/WebServices) started on a free loopback port for the class, stopped by /shutdown.</summary>
+''' <summary>
+''' The web stand-in (stubs/WebServices) started on a free loopback port for the class, stopped by
+''' /shutdown; and the browser stand-in (stubs/Browser) made the machine's http handler while no
+''' other one is set.
+''' </summary>
 Public Class WebServicesStandIn
     Implements IDisposable
 
+    Private Const HTTP_HANDLER As String = "http\shell\open\command"
+
     Public ReadOnly Port As Integer
     Public ReadOnly BaseURL As String
+    Private ReadOnly m_bolBrowserRegistered As Boolean
 
     Public Sub New()
         Dim objProbe As New Sockets.TcpListener(IPAddress.Loopback, 0)
@@ -26,6 +37,12 @@ Public Class WebServicesStandIn
                 Threading.Thread.Sleep(200)
             End Try
         Loop
+        If Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("http") Is Nothing Then
+            Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(HTTP_HANDLER)
+                objKey.SetValue("", """" & InstallFolder() & "System/MelbeTia.Browser.StandIn.exe"" ""%1""")
+            End Using
+            m_bolBrowserRegistered = True
+        End If
     End Sub
 
     ''' <summary>A browser's GET, redirects followed.</summary>
@@ -43,6 +60,7 @@ Public Class WebServicesStandIn
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If m_bolBrowserRegistered Then Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree("http")
         Try
             Get_("/shutdown")
         Catch ex As WebException
@@ -154,5 +172,331 @@ Public Class WebServicesTests
         objProcessor.RefreshToken = strOldRefreshToken
         Assert.Equal("Fail_PermissionDenied", objProcessor.RefreshCloudAccessToken().ToString())
     End Sub
+
+#Region "Jobs of the screens"
+
+    ''' <summary>
+    ''' A fresh installation with an active workspace and the stand-in's connection ini files laid
+    ''' in with its port; the browser stand-in records into a file of the test's own, returned.
+    ''' </summary>
+    Private Function NewWorkspace() As String
+        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewAppSpace()
+        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
+        Dim strSource As String = InstallFolder() & "../stubs/WebServices/Interfaces/"
+        Dim strAddresses As String = NewTempFolder() & "addresses.txt"
+        Dim objConfiguration As New MelbeTia.Core.ADO.ADOConnection With {.Mode = ADODB.ConnectModeEnum.adModeReadWrite,
+            .ConnectionString = MelbeTia.Core.ADO.ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(AppSpaceFileSystem.GetSystemFolder() & "Resources/Configuration/MelbeTia.Configuration.mdb", "")}
+
+        ' The Xero data file type, where the installation's configuration does not offer it yet.
+        If objAppSpace.DataFileTypes.ItemByID(DataFileTypeEnum.XERO) Is Nothing Then
+            Assert.True(objConfiguration.OpenConnection(Nothing))
+            Assert.True(objConfiguration.RunStatement("INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, [Order], Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile) VALUES (9, 4, 'XERO', 'Xero', 'Xero', 'Xero', 'XERO', '', 0)", 0, 0, True))
+            Assert.True(objConfiguration.RunStatement("INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) SELECT SystemEditionID, 9 FROM SYSTEM_LicensedDataFileTypes WHERE DataFileTypeID = 5", 0, 0, True))
+            objConfiguration.CloseConnection()
+            Assert.True(objAppSpace.Populate(True))
+            objAppSpace.Licensing.ConfirmLicensing2()
+        End If
+
+        objWorkspace.WorkspaceName = "Web"
+        objWorkspace.WorkspacePath = "Web"
+        objWorkspace.WorkspaceUNCPath = "Web"
+        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
+        objAppSpace.Workspaces.Add(objWorkspace)
+        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
+        Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
+        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
+        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
+
+        For Each strFile As String In Directory.GetFiles(strSource, "*.ini", SearchOption.AllDirectories)
+            Dim strTarget As String = AppSpaceFileSystem.GetDataFileInterfacesFolder().Replace("\", "/") & strFile.Substring(strSource.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
+            File.WriteAllText(strTarget, File.ReadAllText(strFile).Replace("@PORT@", CStr(m_objStandIn.Port)))
+        Next
+
+        Environment.SetEnvironmentVariable("MELBETIA_BROWSER_FILE", strAddresses)
+        Return strAddresses
+    End Function
+
+    ''' <summary>The last address the browser stand-in recorded, once there is one.</summary>
+    Private Shared Function LastAddress(ByVal strAddresses As String) As String
+        Assert.True(WaitForFile(strAddresses), "the browser was not opened")
+        Return File.ReadAllLines(strAddresses).Last()
+    End Function
+
+    Private Shared Sub ClickLater(ByVal objForm As Form, ByVal strButton As String)
+        objForm.BeginInvoke(New Action(Sub() FindControl(Of Button)(objForm, strButton).PerformClick()))
+    End Sub
+
+    ''' <summary>Presses the button of that caption on the window of that type now shown; returns the window's title.</summary>
+    Private Shared Function Answer(ByVal strButton As String, Optional ByVal strForm As String = "MessageBoxForm") As String
+        Dim objBox As Form = WaitForForm(strForm)
+        Dim strTitle As String = Nothing
+        Dim objButtons As New List(Of Button)
+        Dim objFind As Action(Of Control) = Sub(objParent)
+                                               objButtons.AddRange(objParent.Controls.OfType(Of Button))
+                                               For Each objChild As Control In objParent.Controls
+                                                   objFind(objChild)
+                                               Next
+                                           End Sub
+        OnForm(objBox, Sub()
+                           strTitle = objBox.Text
+                           objFind(objBox)
+                       End Sub)
+        objBox.BeginInvoke(New Action(Sub() objButtons.First(Function(b) b.Text.Replace("&", "") = strButton).PerformClick()))
+        WaitClosed(objBox)
+        Return strTitle
+    End Function
+
+    Private Shared Sub WaitClosed(ByVal objForm As Form)
+        Dim objWatch As Stopwatch = Stopwatch.StartNew
+        Do While objForm.Visible AndAlso Not objForm.IsDisposed
+            Assert.True(objWatch.ElapsedMilliseconds < 30000, objForm.Name & " did not close")
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+    Private Shared Sub CloseAll()
+        For Each objForm As Form In Application.OpenForms.Cast(Of Form).Reverse.ToArray
+            Try
+                objForm.Invoke(New Action(Sub() objForm.Close()))
+            Catch ex As Exception
+            End Try
+        Next
+    End Sub
+
+    Private Shared Function Text(ByVal objForm As Form, ByVal strControl As String) As String
+        Dim strText As String = Nothing
+        OnForm(objForm, Sub() strText = FindControl(Of Control)(objForm, strControl).Text)
+        Return strText
+    End Function
+
+    ''' <summary>
+    ''' FormDataFile once shown: its Shown handler puts the focus in the name box after Load, and a
+    ''' pick made while it still loads is ignored.
+    ''' </summary>
+    Private Shared Function WaitForDataFileForm() As Form
+        Dim objForm As Form = WaitForForm("FormDataFile")
+        WaitFor(Function() CBool(objForm.Invoke(New Func(Of Boolean)(Function() objForm.ActiveControl IsNot Nothing AndAlso objForm.ActiveControl.Name = "txtDataFileName"))))
+        Return objForm
+    End Function
+
+    ''' <summary>Picks the item of a combo box whose property has the value.</summary>
+    Private Shared Sub Choose(ByVal objForm As Form, ByVal strCombo As String, ByVal strProperty As String, ByVal objValue As Object)
+        OnForm(objForm, Sub()
+                            Dim objCombo As ComboBox = FindControl(Of ComboBox)(objForm, strCombo)
+                            objCombo.SelectedItem = objCombo.Items.Cast(Of Object).First(Function(o) CInt(CallByName(o, strProperty, CallType.Get)) = CInt(objValue))
+                        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs AuthorizeDataFileForm as the user does: Authorise opens the login page in the browser,
+    ''' the user logs in there, Confirm picks the code up and OK hands it back.
+    ''' </summary>
+    Private Sub Authorise(ByVal strAddresses As String, ByVal strLoginPage As String)
+        Dim objForm As Form = WaitForForm("AuthorizeDataFileForm")
+        OnForm(objForm, Sub() FindControl(Of Button)(objForm, "cmdAuthorize").PerformClick())
+        Assert.StartsWith(m_objStandIn.BaseURL & strLoginPage & "?", LastAddress(strAddresses))
+        m_objStandIn.Get_(LastAddress(strAddresses))
+        OnForm(objForm, Sub() FindControl(Of Button)(objForm, "cmdConfirmPaste").PerformClick())
+        Assert.Equal("Authorisation Successful", Text(objForm, "txtAuthorisationNumber"))
+        ClickLater(objForm, "cmdOK")
+        WaitClosed(objForm)
+    End Sub
+
+    ''' <summary>Picks a row of the list dialog now shown, after checking the rows, and confirms it.</summary>
+    Private Shared Sub PickFromList(ByVal strRow As String, ByVal strRows As String)
+        Dim objForm As Form = WaitForForm("OKCancelDialogForm")
+        Dim objList As ListView = FindControl(Of ListView)(objForm, "lvwList")
+        Dim strShown As String = Nothing
+        OnForm(objForm, Sub()
+                            strShown = String.Join(";", objList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                            objList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = strRow).Selected = True
+                        End Sub)
+        Assert.Equal(strRows, strShown)
+        ClickLater(objForm, "cmdOK")
+        WaitClosed(objForm)
+    End Sub
+
+    <Fact>
+    Public Sub XeroDataFileIsAuthorisedAndItsOrganisationPicked()
+        Dim strAddresses As String = NewWorkspace()
+        Dim objDataFile As DataFile = Nothing
+        Try
+            StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))
+            Dim objForm As Form = WaitForDataFileForm()
+            Choose(objForm, "cboDatafileType", "DataFileTypeID", DataFileTypeEnum.XERO)
+            Choose(objForm, "cboXeroConnectionType", "Value", XeroConnectionTypeEnum.Xero20)
+            ClickLater(objForm, "cmdBrowseXeroDataFile")
+
+            Authorise(strAddresses, "/xero/identity/connect/authorize")
+            PickFromList("Ridgeway Consulting Ltd", "Harbour Bakery Pty Ltd;Ridgeway Consulting Ltd")
+            Answer("No") ' the connection test is not asked for here
+            Assert.Equal("Ridgeway Consulting Ltd", Text(objForm, "txtXeroDataFileCompanyName"))
+            Assert.Contains("9ba63cd4-ac1f-468c-8c51-67844e0e1096", Text(objForm, "txtXeroDataFileGUID"))
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    ''' <summary>The cloud company file list comes from the address GALTAREX.ini names, with the token the login gave.</summary>
+    <Fact>
+    Public Sub GALTAREXCloudDataFileIsAuthorisedAndItsCompanyFilePicked()
+        Dim strAddresses As String = NewWorkspace()
+        Dim objDataFile As DataFile = Nothing
+        Try
+            StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))
+            Dim objForm As Form = WaitForDataFileForm()
+            Choose(objForm, "cboDatafileType", "DataFileTypeID", DataFileTypeEnum.GALTAREX)
+            Choose(objForm, "cboGALTAREXConnectionType", "Value", GALTAREXConnectionTypeEnum.CloudGALTAREX)
+            ClickLater(objForm, "cmdBrowseGALTAREXDatafilePath")
+
+            Authorise(strAddresses, "/galtarex/oauth2/account/authorize")
+            PickFromList("Summit Joinery", "Northside Florist;Summit Joinery")
+            Answer("No") ' the connection test is not asked for here
+            Assert.Equal("Summit Joinery", Text(objForm, "txtGALTAREXDatafilePath"))
+            Assert.Contains("c93b91c5-44cd-48d8-8199-3916add2fade", Text(objForm, "txtGALTAREXDataFileGUID"))
+            Assert.Equal(m_objStandIn.BaseURL & "/accountright/", Text(objForm, "txtGALTAREXDataFileServerURL"))
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    ''' <summary>AuthorizeDataFileForm refuses OK until Confirm has picked a code up, and Cancel drops a code picked up, so the screen goes no further.</summary>
+    <Fact>
+    Public Sub AuthorisationNeedsAConfirmedCodeAndCancelDropsIt()
+        Dim strAddresses As String = NewWorkspace()
+        Dim objDataFile As DataFile = ActiveWorkspace.Singleton.DataFiles.CreateNewDataFile()
+        Dim objConnection As New DataFileConnection
+        Try
+            objDataFile.GALTAREXConnectionType.Value = GALTAREXConnectionTypeEnum.CloudGALTAREX
+            objConnection.PrepareGALTAREXProcessor(objDataFile)
+            StartUiThread(Sub() Call New AuthorizeDataFileDialog(objDataFile, objConnection.GALTAREXProcessor).ShowDialog())
+            Dim objForm As Form = WaitForForm("AuthorizeDataFileForm")
+
+            ClickLater(objForm, "cmdOK")
+            Assert.Equal("Authorisation Number Invalid", Answer("OK"))
+            Assert.True(objForm.Visible)
+
+            OnForm(objForm, Sub() FindControl(Of Button)(objForm, "cmdAuthorize").PerformClick())
+            m_objStandIn.Get_(LastAddress(strAddresses))
+            OnForm(objForm, Sub() FindControl(Of Button)(objForm, "cmdConfirmPaste").PerformClick())
+            Assert.NotEqual("", objConnection.GALTAREXProcessor.CloudAccessCode)
+            ClickLater(objForm, "cmdCancel")
+            WaitClosed(objForm)
+            Assert.Equal("", objConnection.GALTAREXProcessor.CloudAccessCode)
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    ''' <summary>A login of the Xero 2.0 processor as DataFileConnection prepares it for the data file, the user consenting in the browser.</summary>
+    Private Function XeroLogin(ByVal objDataFile As DataFile) As MelbeTia.Core.XeroProcessor20
+        Dim objConnection As New DataFileConnection
+        objConnection.PrepareXeroProcessor20(objDataFile)
+        With objConnection.XeroProcessor20
+            Assert.Equal(MelbeTia.Core.XeroProcessorResultEnum.Success, .InitialiseAccessCode())
+            m_objStandIn.Get_(.GetAccessCodeUrl(""))
+            Assert.Equal(MelbeTia.Core.XeroProcessorResultEnum.Success, .PickupAccessCode())
+            Assert.Equal(MelbeTia.Core.XeroProcessorResultEnum.Success, .ObtainCloudAccessToken())
+        End With
+        Return objConnection.XeroProcessor20
+    End Function
+
+    ''' <summary>The organisations a bearer token's application is connected to.</summary>
+    Private Function XeroConnections(ByVal strAccessToken As String) As String
+        Using objClient As New WebClient
+            objClient.Headers("Authorization") = "Bearer " & strAccessToken
+            Return objClient.DownloadString(m_objStandIn.BaseURL & "/xero/connections")
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub RemovingAXeroDataFileRevokesItsAccess()
+        Const TENANT As String = "9ba63cd4-ac1f-468c-8c51-67844e0e1096"
+        NewWorkspace()
+        Dim objDataFiles As DataFiles = ActiveWorkspace.Singleton.DataFiles
+        Dim objDataFile As DataFile = objDataFiles.CreateNewDataFile()
+        Dim strWatcher As String
+        Try
+            ' A Xero 2.0 data file as the screen saves it once authorised, and a second login that
+            ' watches the application's connections.
+            objDataFile.DataFileName = "Ridgeway"
+            objDataFile.DataFileType = ActiveAppSpace.Singleton.DataFileTypes.ItemByID(DataFileTypeEnum.XERO)
+            objDataFile.XeroConnectionType.Value = XeroConnectionTypeEnum.Xero20
+            objDataFile.XeroTenantID = TENANT
+            objDataFile.XeroRefreshToken = XeroLogin(objDataFile).RefreshToken
+            Assert.True(objDataFiles.SaveDataFile(objDataFile))
+            objDataFiles.AddDataFile(objDataFile)
+            strWatcher = XeroLogin(objDataFile).AccessToken
+            Assert.Contains(TENANT, XeroConnections(strWatcher))
+
+            StartUiThread(Sub() Call New FormDataFiles().ShowDialog())
+            Dim objForm As Form = WaitForForm("FormDataFiles")
+            OnForm(objForm, Sub() FindControl(Of ListView)(objForm, "lstDataFiles").Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text.StartsWith("Ridgeway")).Selected = True)
+            ClickLater(objForm, "cmdRemove")
+            Answer("Remove", "CustomDialogForm")
+            Answer("Revoke Access", "CustomDialogForm")
+
+            Dim objWatch As Stopwatch = Stopwatch.StartNew
+            Do While XeroConnections(strWatcher).Contains(TENANT)
+                Assert.True(objWatch.ElapsedMilliseconds < 20000, "the connection was not removed")
+                Thread.Sleep(100)
+            Loop
+            Assert.Contains("d76a9f52-fd8f-4982-8a4d-544ef588f7ff", XeroConnections(strWatcher))
+            Assert.Equal(0, objDataFiles.Count)
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    ''' <summary>CheckForUpgrade against the version file the product's ini names: a newer version offers the download, an equal one says it is the latest.</summary>
+    <Fact>
+    Public Sub UpgradeIsOfferedForANewerVersionOnly()
+        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewAppSpace()
+        Dim strConfiguration As String = AppSpaceFileSystem.GetSystemFolder() & "Resources/Configuration/"
+        Dim bolUpgrade As Boolean = True
+        Try
+            MelbeTia.Core.IniFileWrapper.SetValue(strConfiguration & "BudgetLink.ini", "Product", "CheckLatestVersionWebsite", m_objStandIn.BaseURL & "/version.txt")
+            MelbeTia.Core.IniFileWrapper.SetValue(strConfiguration & "BudgetLink.ini", "Product", "DownloadLatestVersionWebsite", m_objStandIn.BaseURL & "/download")
+            objAppSpace.InitialisationOptions.ReadFromFile()
+            Assert.True(Checks.CheckForUpgrade(True)) ' 1.0.0 installed, 1.1.0 served
+
+            StartUiThread(Sub() bolUpgrade = Checks.CheckForUpgrade(False))
+            Assert.Equal("Download BudgetLink?", Answer("No"))
+            WaitFor(Function() Not bolUpgrade)
+
+            MelbeTia.Core.IniFileWrapper.SetValue(strConfiguration & "Platform.ini", "Product", "ProductVersion", "1.1.0")
+            objAppSpace.InitialisationOptions.ReadFromFile()
+            Assert.False(Checks.CheckForUpgrade(True))
+            StartUiThread(Sub() Checks.CheckForUpgrade(False))
+            Assert.Equal("Latest version of BudgetLink", Answer("OK"))
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    ''' <summary>The default browser (OpenUrl) and Internet Explorer's automation object (Navigate) both reach the browser.</summary>
+    <Fact>
+    Public Sub BrowserWrappersOpenTheAddressInTheBrowser()
+        Dim strAddresses As String = NewWorkspace()
+
+        Assert.True(MelbeTia.Core.WebBrowserWrapper.OpenUrl("127.0.0.1/help?topic=1&page=2"))
+        Assert.Equal("http://127.0.0.1/help?topic=1&page=2", LastAddress(strAddresses))
+
+        Dim objBrowser As New MelbeTia.Core.InternetExplorerWrapper(False)
+        Assert.True(objBrowser.Created)
+        Assert.True(objBrowser.Navigate("http://127.0.0.1/page", "", 0))
+        Assert.Equal("http://127.0.0.1/page", File.ReadAllLines(strAddresses).Last())
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal objCondition As Func(Of Boolean))
+        Dim objWatch As Stopwatch = Stopwatch.StartNew
+        Do Until objCondition()
+            Assert.True(objWatch.ElapsedMilliseconds < 20000, "timed out")
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+#End Region
 
 End Class

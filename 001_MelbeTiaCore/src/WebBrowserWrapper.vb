@@ -50,11 +50,11 @@ Public Class WebBrowserWrapper
                     regKey.Close()
                 End If
                 If (Not (strTemp Is Nothing) And strTemp.Length > 0) Then
-                    ' Keeps only the first quoted segment, with its quotes. Example: a quote at
-                    ' index 0 and the next at 11 give Substring(0, 12).
+                    ' Keeps only the first quoted segment, without its quotes. Example: a quote at
+                    ' index 0 and the next at 11 give Substring(1, 10).
                     nQuotePosStart = strTemp.IndexOf(""""c)
                     nQuotePosEnd = strTemp.IndexOf(""""c, nQuotePosStart + 1)
-                    strTemp = strTemp.Substring(nQuotePosStart, nQuotePosEnd - nQuotePosStart + 1)
+                    strTemp = strTemp.Substring(nQuotePosStart + 1, nQuotePosEnd - nQuotePosStart - 1)
                     myProcess = System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo() With {
                         .CreateNoWindow = False,
                         .UseShellExecute = True,
@@ -81,7 +81,7 @@ Public Class WebBrowserWrapper
                 If (Not (strTemp Is Nothing) And strTemp.Length > 0) Then
                     nQuotePosStart = strTemp.IndexOf(""""c)
                     nQuotePosEnd = strTemp.IndexOf(""""c, nQuotePosStart + 1)
-                    strTemp = strTemp.Substring(nQuotePosStart, nQuotePosEnd - nQuotePosStart + 1)
+                    strTemp = strTemp.Substring(nQuotePosStart + 1, nQuotePosEnd - nQuotePosStart - 1)
                     myProcess = System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo() With {
                         .CreateNoWindow = False,
                         .UseShellExecute = True,

@@ -69,6 +69,7 @@ Public Class GALTAREXProcessor
     'Variables
     Private m_bolUseCloud As Boolean = False
     Private m_bolUseCloudFederatedLogin As Boolean = False
+    Private m_strCloudURL As String = DEFAULT_CLOUD_URL
     Private m_strApiVersion As String = "v2"
     Private m_strLocalServerName As String = "localhost"
     Private m_intLocalServerPort As Integer = 8080
@@ -224,6 +225,18 @@ Public Class GALTAREXProcessor
     Public ReadOnly Property DataFileLastMonthInFinancialYear As Byte
         Get
             Return m_intDataFileLastMonthInFinancialYear
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The cloud API's base address, ending in "/"; DEFAULT_CLOUD_URL unless set.
+    ''' </summary>
+    Public Property CloudURL As String
+        Set(value As String)
+            m_strCloudURL = value
+        End Set
+        Get
+            Return m_strCloudURL
         End Get
     End Property
 
@@ -495,7 +508,7 @@ Public Class GALTAREXProcessor
                 'Compose the URL string
                 If m_bolUseCloud = True Then
                     ' In cloud mode the listing is requested for the current data file GUID.
-                    strURL = String.Format(DEFAULT_CLOUD_URL & "{0}/?format=json", m_strDataFileGUID)
+                    strURL = String.Format(m_strCloudURL & "{0}/?format=json", m_strDataFileGUID)
                 Else
                     strURL = "http://" + m_strLocalServerName + ":" + CStr(m_intLocalServerPort) + "/AccountRight/?format=json"
                 End If
@@ -1536,7 +1549,7 @@ Public Class GALTAREXProcessor
                     If Not m_strDataFileServerURL Is Nothing AndAlso m_strDataFileServerURL.Length > 0 Then
                         strDataFileServerURL = m_strDataFileServerURL
                     Else
-                        strDataFileServerURL = DEFAULT_CLOUD_URL
+                        strDataFileServerURL = m_strCloudURL
                     End If
                     ' The slash is removed because the format below adds one between the base URL
                     ' and the GUID.
@@ -1697,7 +1710,7 @@ Public Class GALTAREXProcessor
                     If Not m_strDataFileServerURL Is Nothing AndAlso m_strDataFileServerURL.Length > 0 Then
                         strDataFileServerURL = m_strDataFileServerURL
                     Else
-                        strDataFileServerURL = DEFAULT_CLOUD_URL
+                        strDataFileServerURL = m_strCloudURL
                     End If
                     If strDataFileServerURL.EndsWith("/") Then strDataFileServerURL = strDataFileServerURL.Substring(0, strDataFileServerURL.Length - 1)
                     strURL = String.Format("{0}/{1}/?format=json", strDataFileServerURL, m_strDataFileGUID)
@@ -2213,7 +2226,7 @@ Public Class GALTAREXProcessor
                         If m_strDataFileServerURL.Length > 0 Then
                             strURL = m_strDataFileServerURL
                         Else
-                            strURL = DEFAULT_CLOUD_URL
+                            strURL = m_strCloudURL
                         End If
                     Else
                         strURL = "http://" + m_strLocalServerName + ":" + CStr(m_intLocalServerPort) + "/AccountRight/"
@@ -2378,7 +2391,7 @@ Public Class GALTAREXProcessor
                     If m_strDataFileServerURL.Length > 0 Then
                         strURL = m_strDataFileServerURL
                     Else
-                        strURL = DEFAULT_CLOUD_URL
+                        strURL = m_strCloudURL
                     End If
                 Else
                     strURL = "http://" + m_strLocalServerName + ":" + CStr(m_intLocalServerPort) + "/AccountRight/"
@@ -2482,7 +2495,7 @@ Public Class GALTAREXProcessor
                     If m_strDataFileServerURL.Length > 0 Then
                         strURL = m_strDataFileServerURL
                     Else
-                        strURL = DEFAULT_CLOUD_URL
+                        strURL = m_strCloudURL
                     End If
                 Else
                     strURL = "http://" + m_strLocalServerName + ":" + CStr(m_intLocalServerPort) + "/AccountRight/"
@@ -2760,10 +2773,10 @@ Public Class GALTAREXProcessor
                 If strInput.EndsWith("/") = False Then strInput &= "/"
                 strInput &= "accountright/"
             Else
-                strInput = DEFAULT_CLOUD_URL
+                strInput = m_strCloudURL
             End If
         Else
-            strInput = DEFAULT_CLOUD_URL
+            strInput = m_strCloudURL
         End If
         Return strInput
     End Function

@@ -426,6 +426,8 @@ Public Class DataFileConnection
             .CloudRedirectURL = objIniFile.CloudRedirectURL
             If objIniFile.CloudResponseType.Length > 0 Then .CloudResponseType = objIniFile.CloudResponseType
             If objIniFile.CloudScope.Length > 0 Then .CloudScope = objIniFile.CloudScope
+            If objIniFile.CloudURL.Length > 0 Then .CloudURL = objIniFile.CloudURL
+            If objIniFile.CloudAccessTokenURL.Length > 0 Then .CloudAccessTokenURL = objIniFile.CloudAccessTokenURL
             .TimeoutLength = objSoftwareOptions.GALTAREXTimeoutLengthInMilliseconds
             .RecordsPerPage = objSoftwareOptions.GALTAREXRecordsPerPage
             .RetryOnTimeout = objSoftwareOptions.GALTAREXTimeoutRetryCount

@@ -20,6 +20,8 @@ Public Class GALTAREXConnectionIniFile
     Private Const GALTAREX_VALUE_CLOUD_REDIRECT_URL As String = "CloudRedirectURL"
     Private Const GALTAREX_VALUE_CLOUD_RESPONSE_TYPE As String = "CloudResponseType"
     Private Const GALTAREX_VALUE_CLOUD_SCOPE As String = "CloudScope"
+    Private Const GALTAREX_VALUE_CLOUD_URL As String = "CloudURL"
+    Private Const GALTAREX_VALUE_CLOUD_ACCESS_TOKEN_URL As String = "CloudAccessTokenURL"
 
     Private Const GALTAREX_VALUE_CLOUD_CONSUMER_KEY As String = "CloudConsumerKey"
     Private Const GALTAREX_VALUE_CLOUD_CONSUMER_SECRET As String = "CloudConsumerSecret"
@@ -34,6 +36,8 @@ Public Class GALTAREXConnectionIniFile
     Private m_strCloudRedirectURL As String
     Private m_strCloudResponseType As String
     Private m_strCloudScope As String
+    Private m_strCloudURL As String
+    Private m_strCloudAccessTokenURL As String
 
     Public Sub New()
         Read()
@@ -95,6 +99,8 @@ Public Class GALTAREXConnectionIniFile
         m_strCloudRedirectURL = INIFileWrapper.GetValue(strFileName, GALTAREX_SECTION_AUTHORIZE_RESOURCE, GALTAREX_VALUE_CLOUD_REDIRECT_URL, "")
         m_strCloudResponseType = INIFileWrapper.GetValue(strFileName, GALTAREX_SECTION_AUTHORIZE_RESOURCE, GALTAREX_VALUE_CLOUD_RESPONSE_TYPE, "")
         m_strCloudScope = INIFileWrapper.GetValue(strFileName, GALTAREX_SECTION_AUTHORIZE_RESOURCE, GALTAREX_VALUE_CLOUD_SCOPE, "")
+        m_strCloudURL = INIFileWrapper.GetValue(strFileName, GALTAREX_SECTION_AUTHORIZE_RESOURCE, GALTAREX_VALUE_CLOUD_URL, "")
+        m_strCloudAccessTokenURL = INIFileWrapper.GetValue(strFileName, GALTAREX_SECTION_AUTHORIZE_RESOURCE, GALTAREX_VALUE_CLOUD_ACCESS_TOKEN_URL, "")
     End Sub
 
     ReadOnly Property CloudConsumerKey() As String
@@ -148,6 +154,18 @@ Public Class GALTAREXConnectionIniFile
     ReadOnly Property CloudScope() As String
         Get
             Return m_strCloudScope
+        End Get
+    End Property
+
+    ReadOnly Property CloudURL() As String
+        Get
+            Return m_strCloudURL
+        End Get
+    End Property
+
+    ReadOnly Property CloudAccessTokenURL() As String
+        Get
+            Return m_strCloudAccessTokenURL
         End Get
     End Property
 
