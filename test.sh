@@ -5,4 +5,6 @@ cd "$(dirname "$0")"
 dotnet build MelbeTia.slnx -nologo -v:q
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 export MONO_IOMAP=all
+# The machine part of Mono's registry (HKEY_CLASSES_ROOT, HKEY_LOCAL_MACHINE) kept to this run.
+export MONO_REGISTRY_PATH=$(mktemp -d)
 xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" out/tests/MelbeTia.Tests.dll -noshadow -parallel none "$@"
