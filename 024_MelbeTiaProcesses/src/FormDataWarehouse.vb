@@ -1351,6 +1351,9 @@ PROC_ERR:
             objLastTab.Enabled = True
             objLastTab.Visible = True
             tabs.TabPages.Insert(0, objLastTab)
+            ' Mono shows a page only when the selection moves to it, so the selection set below
+            ' must be a change.
+            tabs.SelectedIndex = -1
 
             m_objLastTab = objLastTab
         End If

@@ -514,9 +514,10 @@ Public Class FormDataWarehouses
 
         Dim objUserOptions As UserOptions = ActiveWorkspace.Singleton.UserOptions
 
-        ' MinimumSize is 700 by 400, so a smaller stored size is raised to that minimum.
-        Me.Height = objUserOptions.DataWarehousesForm_Height
-        Me.Width = objUserOptions.DataWarehousesForm_Width
+        ' A smaller stored size (0 before the first close) is raised to MinimumSize, 700 by 400;
+        ' Mono does not apply the minimum to a size set before the form is shown.
+        Me.Height = Math.Max(objUserOptions.DataWarehousesForm_Height, Me.MinimumSize.Height)
+        Me.Width = Math.Max(objUserOptions.DataWarehousesForm_Width, Me.MinimumSize.Width)
 
     End Sub
 

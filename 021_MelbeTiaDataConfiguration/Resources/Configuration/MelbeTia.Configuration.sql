@@ -95,14 +95,16 @@ INSERT INTO SYSTEM_SystemEditions (SystemEditionID, SystemProductID, EditionName
 INSERT INTO SYSTEM_SystemEditions (SystemEditionID, SystemProductID, EditionName, EditionType, EditionCode, EditionDescription, AutoTrialLength, IsMainEdition, IsFreeEdition, IsFreeEditionAutoLicensed, Rank, SubscribeURL)
     VALUES (2, 1, 'BudgetLink Standard', 'Core Edition', 102, '', 30, 1, 0, 0, 2, '');
 
--- Option 156 WorkspaceCount, 130 DataFilesCount, 128 DataWarehouseCount, 7 UseDataWarehousesAccess2003.
+-- Option 156 WorkspaceCount, 130 DataFilesCount, 128 DataWarehouseCount, 129 DataWarehouseTableCount, 7 UseDataWarehousesAccess2003.
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 156, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 130, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 128, 1);
+INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 129, 5);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 7, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 156, 5);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 130, 5);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 128, 5);
+INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 129, 20);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 7, 1);
 
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 5);
