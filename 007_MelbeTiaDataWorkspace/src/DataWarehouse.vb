@@ -142,7 +142,7 @@ Public Class DataWarehouse
                         Dim strFileExtension As String = GetEffectiveFileExtension()
 
                         ' Make sure path exists
-                        strFileName = FileSystemWrapper.SafeFolder(FileSystemWrapper.GetUNCPath(WorkspaceFileSystem.GetActiveWorkspaceFolder)) & m_strName & "." & strFileExtension
+                        strFileName = FileSystemWrapper.SafeFolder(FileSystemWrapper.GetUNCPath(WorkspaceFileSystem.GetActiveWorkspaceFolder)) & m_strName & strFileExtension
                     End If
                 ElseIf FileSystemWrapper.IsRelativePath(m_strDatabasePath) Then
                     ' Use current workspace folder + path
