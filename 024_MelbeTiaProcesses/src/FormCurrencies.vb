@@ -217,7 +217,7 @@ Public Class FormCurrencies
         bolReturnValue = False
       End If
     Catch ex As Exception
-      MessageBox.Show("Errors occurred showing data warehouse dialogue.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+      MessageBox.Show("Errors occurred showing currency dialogue.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
       bolReturnValue = False
     End Try
 

@@ -56,7 +56,7 @@ Partial Class FormCurrency
         Me.fraCurrency.Size = New System.Drawing.Size(524, 123)
         Me.fraCurrency.TabIndex = 100
         Me.fraCurrency.TabStop = False
-        Me.fraCurrency.Text = "Data Warehouse"
+        Me.fraCurrency.Text = "Currency"
         '
         'chkIsReportingCurrency
         '

@@ -179,16 +179,16 @@ Public Class FormCurrency
             Return
         End If
 
-        ' Force hide to avoid re-entrancy
+        ' Close ends the modal loop and re-enables the owner (Mono leaves it disabled after a Hide)
         Me.m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
-        ' Hiding keeps the form alive, so the caller can still read DialogResult and Currency.
-        Me.Hide()
+        ' A closed modal form is not disposed, so the caller can still read DialogResult and Currency.
+        Me.Close()
 
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
         Me.m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Cancel
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub cmdHelp_Click(sender As Object, e As EventArgs) Handles cmdHelp.Click
