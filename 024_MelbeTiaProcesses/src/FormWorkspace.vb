@@ -163,8 +163,9 @@ Public Class FormWorkspace
 
         m_intDialogResult = DialogResultEnum.Cancel
         m_bolClosing = True
-        ' The form is hidden, not closed, so its properties can still be read afterwards.
-        Me.Hide()
+        ' Closing a form shown with ShowDialog leaves it undisposed, so its properties can still be
+        ' read afterwards; a hidden one leaves its owner disabled under Mono.
+        Me.Close()
 
     End Sub
 
@@ -279,7 +280,7 @@ Public Class FormWorkspace
                     m_intDialogResult = DialogResultEnum.Cancel
                 End If
                 m_bolClosing = True
-                Me.Hide()
+                Me.Close()
 
             End If
 

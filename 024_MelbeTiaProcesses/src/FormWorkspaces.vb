@@ -597,8 +597,9 @@ Public Class FormWorkspaces
 
         objUserOptions = ActiveWorkspace.Singleton.UserOptions
 
-        Me.Height = objUserOptions.WorkspacesForm_Height
-        Me.Width = objUserOptions.WorkspacesForm_Width
+        ' Raised to the minimum here, as Windows Forms does (Mono does not and shows a bare title bar).
+        Me.Height = Math.Max(objUserOptions.WorkspacesForm_Height, Me.MinimumSize.Height)
+        Me.Width = Math.Max(objUserOptions.WorkspacesForm_Width, Me.MinimumSize.Width)
 
     End Sub
 
