@@ -19,11 +19,11 @@ Public Module TestLayout
         Return strFolder
     End Function
 
-    ''' <summary>A small program standing for an installation's MelbeTia.Startup.exe: it notes its start beside itself.</summary>
+    ''' <summary>A small program standing for an installation's MelbeTia.Startup.exe: it notes its start beside itself, whole once the file is there.</summary>
     Public Sub WriteMarkerProgram(ByVal strExePath As String)
         Dim objParameters As New CompilerParameters With {.GenerateExecutable = True, .OutputAssembly = strExePath}
         Dim objResults As CompilerResults = New Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(objParameters,
-            "class P { static void Main(string[] a) { System.IO.File.WriteAllText(System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, ""started.txt""), string.Join("" "", a)); } }")
+            "class P { static void Main(string[] a) { string f = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, ""started.txt""); System.IO.File.WriteAllText(f + "".part"", string.Join("" "", a)); System.IO.File.Move(f + "".part"", f); } }")
         Assert.False(objResults.Errors.HasErrors)
     End Sub
 
