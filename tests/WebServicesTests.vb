@@ -184,18 +184,6 @@ Public Class WebServicesTests
         Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
         Dim strSource As String = InstallFolder() & "../stubs/WebServices/Interfaces/"
         Dim strAddresses As String = NewTempFolder() & "addresses.txt"
-        Dim objConfiguration As New MelbeTia.Core.ADO.ADOConnection With {.Mode = ADODB.ConnectModeEnum.adModeReadWrite,
-            .ConnectionString = MelbeTia.Core.ADO.ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(AppSpaceFileSystem.GetSystemFolder() & "Resources/Configuration/MelbeTia.Configuration.mdb", "")}
-
-        ' The Xero data file type, where the installation's configuration does not offer it yet.
-        If objAppSpace.DataFileTypes.ItemByID(DataFileTypeEnum.XERO) Is Nothing Then
-            Assert.True(objConfiguration.OpenConnection(Nothing))
-            Assert.True(objConfiguration.RunStatement("INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, [Order], Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile) VALUES (9, 4, 'XERO', 'Xero', 'Xero', 'Xero', 'XERO', '', 0)", 0, 0, True))
-            Assert.True(objConfiguration.RunStatement("INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) SELECT SystemEditionID, 9 FROM SYSTEM_LicensedDataFileTypes WHERE DataFileTypeID = 5", 0, 0, True))
-            objConfiguration.CloseConnection()
-            Assert.True(objAppSpace.Populate(True))
-            objAppSpace.Licensing.ConfirmLicensing2()
-        End If
 
         objWorkspace.WorkspaceName = "Web"
         objWorkspace.WorkspacePath = "Web"

@@ -86,6 +86,12 @@ INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortC
     VALUES (8, 2, 'Sample', 'Sample Data File', 'Sample', '', 'Sample', '', 0);
 INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
     VALUES (10, 3, 'Custom', 'Custom Data File', 'Custom', '', 'Custom', '', 0);
+INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
+    VALUES (1, 4, 'MYOB', 'MYOB AccountRight (ODBC)', 'MYOB AccountRight', 'MYOB', 'MYOB', '', 0);
+INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
+    VALUES (6, 5, 'Quickbooks', 'QuickBooks', 'QuickBooks', 'Intuit', 'Quickbooks', '', 0);
+INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
+    VALUES (9, 6, 'XERO', 'Xero', 'Xero', 'Xero', 'XERO', '', 0);
 
 INSERT INTO SYSTEM_SystemProducts (SystemProductID, ProductName, ProductCode, SupportWebsite)
     VALUES (1, 'BudgetLink', 1, '');
@@ -113,3 +119,9 @@ INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUE
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 8);
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 10);
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 10);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 1);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 1);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 6);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 6);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 9);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 9);
