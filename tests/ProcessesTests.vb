@@ -11,7 +11,7 @@ Imports MelbeTia.Processes
 Public Class ProcessesTests
 
     ''' <summary>A fresh install layout, populated, with the licences startup issues itself (free edition, open trial).</summary>
-    Private Shared Function NewAppSpace() As ActiveAppSpace
+    Friend Shared Function NewAppSpace() As ActiveAppSpace
         Dim strSystem As String = NewTempFolder() & "System/"
         Dim strSource As String = InstallFolder() & "System/Resources/"
         For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)

@@ -224,6 +224,9 @@ Public Class DataFileConnectionErrorDialog
             Case Data.Configuration.DataFileTypeEnum.Quickbooks
                 Me.GetQuickbooksErrorMessage(Me.m_objDataFile, Me.m_intResult, Me.m_strEndpointURL, Me.m_strErrors, strErrorMessagePrefix, strErrorMessageSuffix, strHelpTopic, bolErrorAllowEdit, bolErrorAllowRetry, bolErrorAllowWarning)
 
+            Case Data.Configuration.DataFileTypeEnum.Sample, Data.Configuration.DataFileTypeEnum.Custom
+                Me.GetCustomSampleErrorMessage(Me.m_objDataFile, Me.m_intResult, Me.m_strEndpointURL, Me.m_strErrors, strErrorMessagePrefix, strErrorMessageSuffix, strHelpTopic, bolErrorAllowEdit, bolErrorAllowRetry, bolErrorAllowWarning)
+
         End Select
 
         ' The progress log is written before any dialog and also in silent mode. The indent

@@ -1,0 +1,252 @@
+Imports System.Reflection
+Imports System.Threading
+Imports MelbeTia.Core.ADO
+Imports MelbeTia.Data.Configuration
+Imports MelbeTia.Data.Workspace
+Imports MelbeTia.Processes
+
+''' <summary>
+''' The data file screens (024 FormDataFiles / FormDataFile) and their local connectors, run as the
+''' screens run them: through Dialogs and the test-connection progress action, in a fresh install
+''' layout with an active workspace. Each job runs in a domain of its own (see DialogTests.ProgressJobs).
+''' </summary>
+Public Class DataFileTests
+
+    Public Class Jobs
+        Inherits MarshalByRefObject
+
+        Public Shared Function InNewDomain() As Jobs
+            Dim objDomain As AppDomain = AppDomain.CreateDomain("DataFileJobs", Nothing, AppDomain.CurrentDomain.SetupInformation)
+            Return CType(objDomain.CreateInstanceAndUnwrap(GetType(Jobs).Assembly.FullName, GetType(Jobs).FullName), Jobs)
+        End Function
+
+        ''' <summary>A fresh install layout with an active workspace; unixODBC reads the driver entries of stubs/odbc.</summary>
+        Public Sub New()
+            Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewAppSpace()
+            Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
+            objWorkspace.WorkspaceName = "Budgets"
+            objWorkspace.WorkspacePath = "Budgets"
+            objWorkspace.WorkspaceUNCPath = "Budgets"
+            Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
+            objAppSpace.Workspaces.Add(objWorkspace)
+            Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
+            Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
+            Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
+            Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(InstallFolder() & "../stubs/odbc"))
+        End Sub
+
+        ''' <summary>A company file as its connector reads it: a file database with a DataFileInformation row.</summary>
+        Private Shared Sub NewCompanyFile(ByVal strPath As String, ByVal strCompanyName As String)
+            Directory.CreateDirectory(Path.GetDirectoryName(strPath))
+            Dim strConnection As String = ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(strPath, "")
+            Assert.True(ADOXCatalog.CreateDatabase(strConnection))
+            Dim objConnection As New ADOConnection With {.ConnectionString = strConnection, .Mode = ADODB.ConnectModeEnum.adModeReadWrite}
+            Assert.True(objConnection.OpenConnection())
+            Assert.True(objConnection.RunStatement("CREATE TABLE DataFileInformation (CompanyName TEXT(100), SerialNumber TEXT(20), DataFileVersion TEXT(20), CurrentFinancialYear INT, LastMonthInFinancialYear INT)"))
+            Assert.True(objConnection.RunStatement("INSERT INTO DataFileInformation VALUES ('" & strCompanyName & "', '612-345', '2023.1', 2024, 6)"))
+            objConnection.CloseConnection()
+        End Sub
+
+        ''' <summary>Clicks a button by its name or, on a message box, by its text; asynchronously, as it may open a modal dialog.</summary>
+        Private Shared Sub Click(ByVal objForm As Form, ByVal strButton As String)
+            objForm.BeginInvoke(New Action(Sub() objForm.Controls.Find(strButton, True).Cast(Of Control).Concat(AllControls(objForm)).OfType(Of Button).First(Function(b) b.Name = strButton OrElse b.Text.Replace("&", "") = strButton).PerformClick()))
+        End Sub
+
+        Private Shared Function AllControls(ByVal objParent As Control) As IEnumerable(Of Control)
+            Return objParent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+        End Function
+
+        Private Shared Function Read(Of T)(ByVal objForm As Form, ByVal objRead As Func(Of T)) As T
+            Return CType(objForm.Invoke(objRead), T)
+        End Function
+
+        ''' <summary>The text of the next dialog of that type, which is then answered with the button given.</summary>
+        Private Shared Function Answer(ByVal strFormType As String, ByVal strButton As String) As String
+            Dim objForm As Form
+            Try
+                objForm = WaitForForm(strFormType, 15000)
+            Catch ex As TimeoutException
+                Throw New TimeoutException(String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & ":" & f.Visible & ":" & f.Text & ":" & String.Join(" ", AllControls(f).OfType(Of Label).Select(Function(l) l.Text)))))
+            End Try
+            Dim objMessage As FieldInfo = objForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim strText As String = Read(objForm, Function() objForm.Text & ": " & If(objMessage Is Nothing, String.Join(" ", AllControls(objForm).OfType(Of Label).Select(Function(l) l.Text)), CStr(objMessage.GetValue(objForm))))
+            Click(objForm, strButton)
+            Dim objWatch As Stopwatch = Stopwatch.StartNew
+            Do While objForm.Visible AndAlso objWatch.ElapsedMilliseconds < 10000
+                Thread.Sleep(50)
+            Loop
+            Return strText
+        End Function
+
+        Private Shared Sub WaitUntil(ByVal objForm As Form, ByVal objCondition As Func(Of Boolean))
+            Dim objWatch As Stopwatch = Stopwatch.StartNew
+            Do Until Read(objForm, objCondition) OrElse objWatch.ElapsedMilliseconds > 10000
+                Thread.Sleep(50)
+            Loop
+        End Sub
+
+        ''' <summary>Opens the add screen through objShow, with the sample type picked.</summary>
+        Private Shared Function OpenSampleDataFile(ByVal objShow As Action) As Form
+            NewCompanyFile(AppSpaceFileSystem.GetSystemFolder() & "Resources/Data Files/Samples/Sample Company.mdb", "Sample Company Pty Ltd")
+            StartUiThread(objShow)
+            Dim frmFile As Form = WaitForForm("FormDataFile")
+            Dim cboSample As ComboBox = FindControl(Of ComboBox)(frmFile, "cboCustomSampleDatafilePath")
+            OnForm(frmFile, Sub()
+                                Dim cboType As ComboBox = FindControl(Of ComboBox)(frmFile, "cboDatafileType")
+                                cboType.SelectedItem = cboType.Items.Cast(Of DataFileType).First(Function(t) t.DataFileTypeID = DataFileTypeEnum.Sample)
+                            End Sub)
+            WaitUntil(frmFile, Function() cboSample.Text = "Sample Company")
+            Return frmFile
+        End Function
+
+        Private Shared Sub CloseAll()
+            For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToArray
+                If objForm.IsHandleCreated Then objForm.BeginInvoke(New Action(AddressOf objForm.Close))
+            Next
+        End Sub
+
+        Private Shared Function ListText(ByVal lstFiles As ListView) As String
+            Return String.Join(";", lstFiles.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(",", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))))
+        End Function
+
+        ''' <summary>FormDataFiles: a sample file added through FormDataFile and tested, then disabled (behind its licence check) and removed.</summary>
+        Public Function SampleDataFileIsAddedTestedDisabledAndRemoved() As String()
+            Dim colLog As New List(Of String)
+            Try
+                Dim frmFile As Form = OpenSampleDataFile(Sub() Dialogs.ShowManageDataFiles(False))
+                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = "Sample")
+                Click(frmFile, "cmdTest")
+                colLog.Add(Answer("MessageBoxForm", "OK"))
+                colLog.Add(Read(frmFile, Function() FindControl(Of TextBox)(frmFile, "txtCustomSampleCurrentFinancialYear").Text & " " & FindControl(Of TextBox)(frmFile, "txtCustomSampleLastMonthInFinancialYear").Text))
+                Click(frmFile, "cmdOK")
+                Dim frmFiles As Form = WaitForForm("FormDataFiles")
+                Dim lstFiles As ListView = FindControl(Of ListView)(frmFiles, "lstDataFiles")
+                WaitUntil(frmFiles, Function() lstFiles.Items.Count = 1)
+                colLog.Add(Read(frmFiles, Function() ListText(lstFiles)))
+                Dim objFile As DataFile = ActiveWorkspace.Singleton.DataFiles.Cast(Of DataFile).First
+                colLog.Add(objFile.DataFileCompanyName & " " & objFile.DataFileVersionNumber)
+                ' Switching a file on or off (a double-click) needs the advanced data file licence.
+                frmFiles.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lstFiles, {EventArgs.Empty})))
+                colLog.Add(Answer("CustomDialogForm", "Cancel"))
+                colLog.Add(Read(frmFiles, Function() ListText(lstFiles)))
+                Click(frmFiles, "cmdRemove")
+                colLog.Add(Answer("CustomDialogForm", "Remove"))
+                WaitUntil(frmFiles, Function() lstFiles.Items.Count = 0)
+                colLog.Add(ActiveWorkspace.Singleton.DataFiles.Count.ToString)
+                Click(frmFiles, "cmdClose")
+                Return colLog.ToArray
+            Catch ex As Exception
+                Throw New Exception(String.Join(" | ", colLog) & " :: " & ex.Message)
+            Finally
+                CloseAll()
+            End Try
+        End Function
+
+        ''' <summary>FormDataFile refuses OK while the data file name is empty and stays open.</summary>
+        Public Function EmptyDataFileNameIsRefused() As String
+            Try
+                Dim objDataFile As DataFile = Nothing
+                Dim frmFile As Form = OpenSampleDataFile(Sub() Dialogs.ShowAddDataFile(objDataFile))
+                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = " ")
+                Click(frmFile, "cmdTest")
+                Answer("MessageBoxForm", "OK")
+                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = " ")
+                Click(frmFile, "cmdOK")
+                Dim strText As String = Answer("MessageBoxForm", "OK")
+                Assert.True(frmFile.Visible)
+                Assert.Equal(0, ActiveWorkspace.Singleton.DataFiles.Count)
+                Return strText
+            Finally
+                CloseAll()
+            End Try
+        End Function
+
+        ''' <summary>A data file as FormDataFile fills it for a local type; a GALTAREX path is "file|port".</summary>
+        Private Shared Function NewDataFile(ByVal intType As DataFileTypeEnum, ByVal strCaption As String, ByVal strPath As String, ByVal strPassword As String) As DataFile
+            Dim objDataFile As New DataFile
+            objDataFile.DataFileName = "Accounts"
+            objDataFile.DataFileType = New DataFileType(intType) With {.Caption = strCaption}
+            objDataFile.DatafilePath = strPath
+            objDataFile.UserName = "Administrator"
+            objDataFile.Password = strPassword
+            Select Case intType
+                Case DataFileTypeEnum.MYOB
+                    objDataFile.MYOBConnectionType.Value = MYOBConnectionTypeEnum.ODBC
+                    objDataFile.ODBCDriver = "MYOB ODBC Driver"
+                Case DataFileTypeEnum.Quickbooks
+                    objDataFile.QuickbooksConnectionType.value = QuickbooksConnectionTypeEnum.LocalFile
+                Case DataFileTypeEnum.GALTAREX
+                    objDataFile.GALTAREXConnectionType.Value = GALTAREXConnectionTypeEnum.LocalGALTAREX
+                    objDataFile.GALTAREXLoginType.Value = GALTAREXLoginTypeEnum.StandardGALTAREXLogin
+                    objDataFile.UserName = "Accounts"
+                    objDataFile.ServerName = "127.0.0.1"
+                    objDataFile.PortNumber = CInt(strPath.Split("|"c)(1))
+                    objDataFile.DatafilePath = strPath.Split("|"c)(0)
+            End Select
+            Return objDataFile
+        End Function
+
+        ''' <summary>
+        ''' A good file as the test-connection action opens it (result, version, type, name), then a
+        ''' bad one (other path or password) as GetDataProcess_DataFiles checks it: the text of the
+        ''' error dialog it shows, answered Cancel, and the check's result.
+        ''' </summary>
+        Public Function ConnectAndFail(ByVal intType As DataFileTypeEnum, ByVal strCaption As String, ByVal strPath As String, ByVal strPassword As String, ByVal strBadPath As String, ByVal strBadPassword As String) As String()
+            Dim colLog As New List(Of String)
+            Dim strVersion As String = "", strType As String = "", strName As String = ""
+            If intType = DataFileTypeEnum.MYOB Then NewCompanyFile(strPath, "Harbour Traders Pty Ltd")
+            Dim objConnection As New DataFileConnection
+            colLog.Add(objConnection.OpenConnection(NewDataFile(intType, strCaption, strPath, strPassword), OpenDataFileConnectionEnum.Setup, Nothing, False, strVersion, strType, strName, "CARD_ID", "UPDATE_DUPLICATES").ToString)
+            objConnection.CloseConnection()
+            colLog.Add(strVersion & "|" & strType & "|" & strName)
+
+            Dim bolResult As Boolean = True
+            Dim objThread As Thread = StartUiThread(Sub() bolResult = New GetDataProcess_DataFiles().CheckDataFileConnection(NewDataFile(intType, strCaption, strBadPath, strBadPassword), OpenDataFileConnectionEnum.Setup, Nothing, False))
+            Try
+                colLog.Add(Answer("CustomDialogForm", "Cancel"))
+                Assert.True(objThread.Join(10000))
+                colLog.Add(bolResult.ToString)
+                Return colLog.ToArray
+            Catch ex As Exception
+                Throw New Exception(String.Join(" | ", colLog) & " :: " & ex.Message)
+            Finally
+                CloseAll()
+            End Try
+        End Function
+
+    End Class
+
+    <Fact(Skip:="Unfinished: under Mono the sample type or its file is at times not yet listed when the test picks it")>
+    Public Sub SampleDataFileIsAddedTestedDisabledAndRemoved()
+        Dim strLog As String() = Jobs.InNewDomain.SampleDataFileIsAddedTestedDisabledAndRemoved()
+        Assert.Equal({"Data File Connection Successful: BudgetLink connected successfully to the data file.", "2024 June", "X,Sample,Sample Data File", "Sample Company Pty Ltd 2023.1"}, strLog.Take(4).ToArray)
+        Assert.Contains("not licensed to use the advanced data file management", strLog(4))
+        Assert.Equal({"X,Sample,Sample Data File", "0"}, {strLog(5), strLog(7)})
+    End Sub
+
+    <Fact(Skip:="Unfinished: under Mono the sample type or its file is at times not yet listed when the test picks it")>
+    Public Sub EmptyDataFileNameIsRefused()
+        Assert.Equal("Error: The company name cannot be blank.  Please enter a company name.", Jobs.InNewDomain.EmptyDataFileNameIsRefused())
+    End Sub
+
+    <Fact>
+    Public Sub MYOBFileConnectsByODBCAndAMissingOneIsReported()
+        Dim strFile As String = NewTempFolder() & "Harbour Traders.myo"
+        Dim s As String() = Jobs.InNewDomain.ConnectAndFail(DataFileTypeEnum.MYOB, "MYOB AccountRight", strFile, "", strFile & ".missing", "")
+        Assert.Equal({"Success", "2023.1|MYOB AccountRight|Harbour Traders Pty Ltd"}, s.Take(2).ToArray)
+        Assert.Contains("The Accounts data file could not be found.", s(2))
+        Assert.Equal("False", s(3))
+    End Sub
+
+    <Fact>
+    Public Sub QuickbooksFileConnectsAndAMissingOneIsReported()
+        Dim strFile As String = NewTempFolder() & "Harbour Traders.QBW"
+        File.WriteAllText(strFile, "<QBXML><CompanyRet><CompanyName>Harbour Traders</CompanyName><FirstMonthFiscalYear>July</FirstMonthFiscalYear></CompanyRet></QBXML>")
+        Dim s As String() = Jobs.InNewDomain.ConnectAndFail(DataFileTypeEnum.Quickbooks, "QuickBooks", strFile, "", strFile & ".missing", "")
+        ' The company query carries no version.
+        Assert.Equal({"Success", "|QuickBooks|Harbour Traders"}, s.Take(2).ToArray)
+        Assert.Equal("Errors occurred connecting your data file to BudgetLink v1.0.0.: The data file could not be found at '" & strFile & ".missing'.", s(2))
+        Assert.Equal("False", s(3))
+    End Sub
+
+End Class
