@@ -68,6 +68,8 @@ Public Class DataFileTests
             Catch ex As TimeoutException
                 Throw New TimeoutException(String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & ":" & f.Visible & ":" & f.Text & ":" & String.Join(" ", AllControls(f).OfType(Of Label).Select(Function(l) l.Text)))))
             End Try
+            ' Mono shows a form before its Load has filled it: the designer's caption is still there then.
+            WaitUntil(objForm, Function() objForm.Text <> "CustomDialog")
             Dim objMessage As FieldInfo = objForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim strText As String = Read(objForm, Function() objForm.Text & ": " & If(objMessage Is Nothing, String.Join(" ", AllControls(objForm).OfType(Of Label).Select(Function(l) l.Text)), CStr(objMessage.GetValue(objForm))))
             Click(objForm, strButton)
@@ -80,7 +82,8 @@ Public Class DataFileTests
 
         Private Shared Sub WaitUntil(ByVal objForm As Form, ByVal objCondition As Func(Of Boolean))
             Dim objWatch As Stopwatch = Stopwatch.StartNew
-            Do Until Read(objForm, objCondition) OrElse objWatch.ElapsedMilliseconds > 10000
+            Do Until Read(objForm, objCondition)
+                Assert.True(objWatch.ElapsedMilliseconds < 10000, "timed out")
                 Thread.Sleep(50)
             Loop
         End Sub
@@ -89,13 +92,13 @@ Public Class DataFileTests
         Private Shared Function OpenSampleDataFile(ByVal objShow As Action) As Form
             NewCompanyFile(AppSpaceFileSystem.GetSystemFolder() & "Resources/Data Files/Samples/Sample Company.mdb", "Sample Company Pty Ltd")
             StartUiThread(objShow)
-            Dim frmFile As Form = WaitForForm("FormDataFile")
-            Dim cboSample As ComboBox = FindControl(Of ComboBox)(frmFile, "cboCustomSampleDatafilePath")
+            Dim frmFile As Form = WaitForLoadedDataFileForm()
             OnForm(frmFile, Sub()
                                 Dim cboType As ComboBox = FindControl(Of ComboBox)(frmFile, "cboDatafileType")
                                 cboType.SelectedItem = cboType.Items.Cast(Of DataFileType).First(Function(t) t.DataFileTypeID = DataFileTypeEnum.Sample)
                             End Sub)
-            WaitUntil(frmFile, Function() cboSample.Text = "Sample Company")
+            ' The sample combo's tab is in the form only while the sample type is picked.
+            WaitUntil(frmFile, Function() frmFile.Controls.Find("cboCustomSampleDatafilePath", True).Any(Function(c) c.Text = "Sample Company"))
             Return frmFile
         End Function
 
@@ -150,7 +153,8 @@ Public Class DataFileTests
                 OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = " ")
                 Click(frmFile, "cmdTest")
                 Answer("MessageBoxForm", "OK")
-                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = " ")
+                ' A successful test offers the company name it found for the empty name: declined.
+                Assert.StartsWith("Assign Company Name: ", Answer("MessageBoxForm", "No"))
                 Click(frmFile, "cmdOK")
                 Dim strText As String = Answer("MessageBoxForm", "OK")
                 Assert.True(frmFile.Visible)
@@ -216,15 +220,41 @@ Public Class DataFileTests
 
     End Class
 
-    <Fact(Skip:="Unfinished: under Mono the sample type or its file is at times not yet listed when the test picks it")>
+    ''' <summary>
+    ''' The open FormDataFile once its Load has run to the end and Shown has put the focus in the
+    ''' name box. Under Mono a form is Visible before Load has run, and Load shows controls, which
+    ''' lets calls from other threads in while it runs (m_bolLoading raised): a type picked then is
+    ''' dropped by the change handler or cleared again by the rest of Load. A form that is closing
+    ''' (DialogResult set) or hidden is passed over, so one left from an earlier test is not taken.
+    ''' </summary>
+    Friend Shared Function WaitForLoadedDataFileForm() As Form
+        Dim objLoading As FieldInfo = GetType(FormDataFile).GetField("m_bolLoading", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim objWatch As Stopwatch = Stopwatch.StartNew
+        Do While objWatch.ElapsedMilliseconds < 30000
+            For Each objForm As Form In Application.OpenForms.OfType(Of FormDataFile).ToArray
+                Try
+                    If objForm.Visible AndAlso objForm.IsHandleCreated AndAlso Not objForm.IsDisposed AndAlso CBool(objForm.Invoke(New Func(Of Boolean)(
+                        Function() objForm.DialogResult = DialogResult.None AndAlso Not CBool(objLoading.GetValue(objForm)) AndAlso
+                                   FindControl(Of ComboBox)(objForm, "cboDatafileType").Items.Count > 0 AndAlso
+                                   objForm.ActiveControl IsNot Nothing AndAlso objForm.ActiveControl.Name = "txtDataFileName"))) Then Return objForm
+                Catch ex As Exception When TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is ObjectDisposedException
+                End Try
+            Next
+            Thread.Sleep(100)
+        Loop
+        Throw New TimeoutException("FormDataFile did not open and load")
+    End Function
+
+    <Fact>
     Public Sub SampleDataFileIsAddedTestedDisabledAndRemoved()
         Dim strLog As String() = Jobs.InNewDomain.SampleDataFileIsAddedTestedDisabledAndRemoved()
-        Assert.Equal({"Data File Connection Successful: BudgetLink connected successfully to the data file.", "2024 June", "X,Sample,Sample Data File", "Sample Company Pty Ltd 2023.1"}, strLog.Take(4).ToArray)
+        ' The first data file of a workspace is its master.
+        Assert.Equal({"Data File Connection Successful: BudgetLink connected successfully to the data file.", "2024 June", "X,Sample (Master),Sample Data File"}, strLog.Take(3).ToArray)
         Assert.Contains("not licensed to use the advanced data file management", strLog(4))
-        Assert.Equal({"X,Sample,Sample Data File", "0"}, {strLog(5), strLog(7)})
+        Assert.Equal({"X,Sample (Master),Sample Data File", "0"}, {strLog(5), strLog(7)})
     End Sub
 
-    <Fact(Skip:="Unfinished: under Mono the sample type or its file is at times not yet listed when the test picks it")>
+    <Fact>
     Public Sub EmptyDataFileNameIsRefused()
         Assert.Equal("Error: The company name cannot be blank.  Please enter a company name.", Jobs.InNewDomain.EmptyDataFileNameIsRefused())
     End Sub

@@ -261,6 +261,8 @@ Public Class WebServicesTests
                 objForm.Invoke(New Action(Sub() objForm.Close()))
             Catch ex As Exception
             End Try
+            ' A modal form hides only once its loop has ended: wait, so the next test cannot find it.
+            WaitClosed(objForm)
         Next
     End Sub
 
@@ -270,14 +272,9 @@ Public Class WebServicesTests
         Return strText
     End Function
 
-    ''' <summary>
-    ''' FormDataFile once shown: its Shown handler puts the focus in the name box after Load, and a
-    ''' pick made while it still loads is ignored.
-    ''' </summary>
+    ''' <summary>FormDataFile once loaded and shown: a pick made while it still loads is ignored.</summary>
     Private Shared Function WaitForDataFileForm() As Form
-        Dim objForm As Form = WaitForForm("FormDataFile")
-        WaitFor(Function() CBool(objForm.Invoke(New Func(Of Boolean)(Function() objForm.ActiveControl IsNot Nothing AndAlso objForm.ActiveControl.Name = "txtDataFileName"))))
-        Return objForm
+        Return DataFileTests.WaitForLoadedDataFileForm()
     End Function
 
     ''' <summary>Picks the item of a combo box whose property has the value.</summary>
