@@ -10,7 +10,9 @@ Imports MelbeTia.Processes
 ''' The web stand-in (stubs/WebServices) started on a free loopback port for the class, stopped by
 ''' /shutdown; and the browser stand-in (stubs/Browser) made the machine's http handler while no
 ''' other one is set.
+''' Serializable, so a job run in an AppDomain of its own reaches the same stand-in.
 ''' </summary>
+<Serializable>
 Public Class WebServicesStandIn
     Implements IDisposable
 
@@ -318,6 +320,51 @@ Public Class WebServicesTests
             Answer("No") ' the connection test is not asked for here
             Assert.Equal("Ridgeway Consulting Ltd", Text(objForm, "txtXeroDataFileCompanyName"))
             Assert.Contains("9ba63cd4-ac1f-468c-8c51-67844e0e1096", Text(objForm, "txtXeroDataFileGUID"))
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    ''' <summary>Runs a screen job in an AppDomain of its own, where the progress dialog's BackgroundWorker completes under Mono.</summary>
+    Public Class DomainJobs
+        Inherits MarshalByRefObject
+
+        Public Sub XeroDataFileConnectsAfterItsOrganisationIsPicked(ByVal objStandIn As WebServicesStandIn)
+            Try
+                Call New WebServicesTests(objStandIn).ConnectPickedXeroDataFile()
+            Catch ex As Exception
+                ' xunit's assertion exceptions cannot cross the domain's edge.
+                Throw New Exception(ex.Message)
+            End Try
+        End Sub
+    End Class
+
+    ''' <summary>Once the organisation is picked the connection is tested: its name and financial year come into the form.</summary>
+    <Fact>
+    Public Sub XeroDataFileConnectsAfterItsOrganisationIsPicked()
+        Dim objDomain As AppDomain = AppDomain.CreateDomain("WebServicesJobs", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        CType(objDomain.CreateInstanceAndUnwrap(GetType(DomainJobs).Assembly.FullName, GetType(DomainJobs).FullName), DomainJobs).XeroDataFileConnectsAfterItsOrganisationIsPicked(m_objStandIn)
+    End Sub
+
+    Private Sub ConnectPickedXeroDataFile()
+        Dim strAddresses As String = NewWorkspace()
+        Dim objDataFile As DataFile = Nothing
+        Try
+            StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))
+            Dim objForm As Form = WaitForDataFileForm()
+            Choose(objForm, "cboDatafileType", "DataFileTypeID", DataFileTypeEnum.XERO)
+            Choose(objForm, "cboXeroConnectionType", "Value", XeroConnectionTypeEnum.Xero20)
+            ClickLater(objForm, "cmdBrowseXeroDataFile")
+
+            Authorise(strAddresses, "/xero/identity/connect/authorize")
+            PickFromList("Ridgeway Consulting Ltd", "Harbour Bakery Pty Ltd;Ridgeway Consulting Ltd")
+            Assert.Equal("Test Data File Connection", Answer("Yes"))
+            Assert.Equal("Data File Connection Successful", Answer("OK"))
+            Assert.Equal("Assign Company Name", Answer("Yes"))
+            Assert.Equal("Ridgeway Consulting Ltd", Text(objForm, "txtDataFileName"))
+            Assert.Equal("Ridgeway Consulting Ltd", Text(objForm, "txtXeroDataFileCompanyName"))
+            ' Ridgeway's year ends in March: after March the current year is the next one.
+            Assert.Equal(CStr(If(Today.Month > 3, Today.Year + 1, Today.Year)) & " March", Text(objForm, "txtXeroCurrentFinancialYear") & " " & Text(objForm, "txtXeroLastMonthInFinancialYear"))
         Finally
             CloseAll()
         End Try
