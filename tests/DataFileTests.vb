@@ -218,6 +218,52 @@ Public Class DataFileTests
             End Try
         End Function
 
+        ''' <summary>FormDataFile: a GALTAREX company file of the local server, picked through Browse and tested; the ini files name the server's port.</summary>
+        Public Function GALTAREXLocalDataFileIsPickedAndTested(ByVal intPort As Integer) As String()
+            Dim colLog As New List(Of String)
+            Dim strSource As String = InstallFolder() & "../stubs/WebServices/Interfaces/"
+            For Each strFile As String In Directory.GetFiles(strSource, "*.ini", SearchOption.AllDirectories)
+                Dim strTarget As String = AppSpaceFileSystem.GetDataFileInterfacesFolder().Replace("\", "/") & strFile.Substring(strSource.Length)
+                Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
+                File.WriteAllText(strTarget, File.ReadAllText(strFile).Replace("@PORT@", CStr(intPort)))
+            Next
+            Try
+                Dim objDataFile As DataFile = Nothing
+                StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))
+                Dim frmFile As Form = WaitForLoadedDataFileForm()
+                OnForm(frmFile, Sub()
+                                    Dim cboType As ComboBox = FindControl(Of ComboBox)(frmFile, "cboDatafileType")
+                                    cboType.SelectedItem = cboType.Items.Cast(Of DataFileType).First(Function(t) t.DataFileTypeID = DataFileTypeEnum.GALTAREX)
+                                End Sub)
+                OnForm(frmFile, Sub()
+                                    Dim cboConnection As ComboBox = FindControl(Of ComboBox)(frmFile, "cboGALTAREXConnectionType")
+                                    cboConnection.SelectedItem = cboConnection.Items.Cast(Of GALTAREXConnectionType).First(Function(t) t.Value = GALTAREXConnectionTypeEnum.LocalGALTAREX)
+                                    FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = "Clearwater"
+                                    FindControl(Of TextBox)(frmFile, "txtGALTAREXPortNumber").Text = CStr(intPort)
+                                    FindControl(Of TextBox)(frmFile, "txtGALTAREXUserName").Text = "Accounts"
+                                    FindControl(Of TextBox)(frmFile, "txtGALTAREXPassword").Text = "ledger7"
+                                End Sub)
+                colLog.Add(Read(frmFile, Function() FindControl(Of TextBox)(frmFile, "txtGALTAREXServerName").Text))
+                Click(frmFile, "cmdBrowseGALTAREXDatafilePath")
+                Dim frmList As Form = WaitForForm("OKCancelDialogForm", 15000)
+                Dim lvwList As ListView = FindControl(Of ListView)(frmList, "lvwList")
+                WaitUntil(frmList, Function() lvwList.Items.Count > 0)
+                colLog.Add(Read(frmList, Function() ListText(lvwList)))
+                OnForm(frmList, Sub() lvwList.Items(0).Selected = True)
+                Click(frmList, "cmdOK")
+                ' The pick offers the connection test; it is run by the Test button instead.
+                colLog.Add(Answer("MessageBoxForm", "No"))
+                Click(frmFile, "cmdTest")
+                colLog.Add(Answer("MessageBoxForm", "OK"))
+                colLog.Add(Read(frmFile, Function() String.Join("|", {"txtGALTAREXDatafilePath", "txtGALTAREXDataFileCompanyName", "txtGALTAREXDataFileVersionNumber", "txtGALTAREXCurrentFinancialYear", "txtGALTAREXLastMonthInFinancialYear"}.Select(Function(n) FindControl(Of TextBox)(frmFile, n).Text))))
+                Return colLog.ToArray
+            Catch ex As Exception
+                Throw New Exception(String.Join(" | ", colLog) & " :: " & ex.Message)
+            Finally
+                CloseAll()
+            End Try
+        End Function
+
     End Class
 
     ''' <summary>
@@ -277,6 +323,17 @@ Public Class DataFileTests
         Assert.Equal({"Success", "|QuickBooks|Harbour Traders"}, s.Take(2).ToArray)
         Assert.Equal("Errors occurred connecting your data file to BudgetLink v1.0.0.: The data file could not be found at '" & strFile & ".missing'.", s(2))
         Assert.Equal("False", s(3))
+    End Sub
+
+    <Fact>
+    Public Sub GALTAREXLocalDataFileIsPickedAndTested()
+        Using objStandIn As New WebServicesStandIn
+            Dim s As String() = Jobs.InNewDomain.GALTAREXLocalDataFileIsPickedAndTested(objStandIn.Port)
+            ' The local server's address is the form's own; Browse lists the server's company file.
+            Assert.Equal({"localhost", "Clearwater Plumbing,2023.4"}, s.Take(2).ToArray)
+            Assert.Equal("Data File Connection Successful: BudgetLink connected successfully to the data file.", s(3))
+            Assert.Equal("Clearwater Plumbing|Clearwater Plumbing Pty Ltd|2023.4|2026|June", s(4))
+        End Using
     End Sub
 
 End Class
