@@ -23,15 +23,7 @@ Public Class DataFileTests
         ''' <summary>A fresh install layout with an active workspace; unixODBC reads the driver entries of stubs/odbc.</summary>
         Public Sub New()
             Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewAppSpace()
-            Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-            objWorkspace.WorkspaceName = "Budgets"
-            objWorkspace.WorkspacePath = "Budgets"
-            objWorkspace.WorkspaceUNCPath = "Budgets"
-            Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-            objAppSpace.Workspaces.Add(objWorkspace)
-            Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
-            Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
-            Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
+            ProcessesTests.AddActiveWorkspace(objAppSpace, "Budgets")
             Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(InstallFolder() & "../stubs/odbc"))
         End Sub
 
@@ -221,12 +213,7 @@ Public Class DataFileTests
         ''' <summary>FormDataFile: a GALTAREX company file of the local server, picked through Browse and tested; the ini files name the server's port.</summary>
         Public Function GALTAREXLocalDataFileIsPickedAndTested(ByVal intPort As Integer) As String()
             Dim colLog As New List(Of String)
-            Dim strSource As String = InstallFolder() & "../stubs/WebServices/Interfaces/"
-            For Each strFile As String In Directory.GetFiles(strSource, "*.ini", SearchOption.AllDirectories)
-                Dim strTarget As String = AppSpaceFileSystem.GetDataFileInterfacesFolder().Replace("\", "/") & strFile.Substring(strSource.Length)
-                Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
-                File.WriteAllText(strTarget, File.ReadAllText(strFile).Replace("@PORT@", CStr(intPort)))
-            Next
+            WebServicesStandIn.LayOutInterfaces(intPort)
             Try
                 Dim objDataFile As DataFile = Nothing
                 StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))

@@ -13,16 +13,7 @@ Public Class DataFileTypesTests
     <Fact>
     Public Sub AddDataFileOffersEachConnectedTypeAndListsMYOBODBCDrivers()
         Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewAppSpace()
-        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-        objWorkspace.WorkspaceName = "Types"
-        objWorkspace.WorkspacePath = "Types"
-        objWorkspace.WorkspaceUNCPath = "Types"
-        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-        objAppSpace.Workspaces.Add(objWorkspace)
-        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
-        Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
-        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
-        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
+        ProcessesTests.AddActiveWorkspace(objAppSpace, "Types")
 
         Dim objDataFile As DataFile = Nothing
         Try

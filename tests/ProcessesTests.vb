@@ -30,6 +30,21 @@ Public Class ProcessesTests
         Return objAppSpace
     End Function
 
+    ''' <summary>A workspace of that name added to the layout, its data warehouses installed, made the active one.</summary>
+    Friend Shared Function AddActiveWorkspace(ByVal objAppSpace As ActiveAppSpace, ByVal strName As String) As Workspace
+        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
+        objWorkspace.WorkspaceName = strName
+        objWorkspace.WorkspacePath = strName
+        objWorkspace.WorkspaceUNCPath = strName
+        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
+        objAppSpace.Workspaces.Add(objWorkspace)
+        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
+        Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
+        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
+        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
+        Return objWorkspace
+    End Function
+
     <Fact>
     Public Sub WorkspaceIsAddedInstalledAndMadeActive()
         Dim objAppSpace As ActiveAppSpace = NewAppSpace()

@@ -13,15 +13,7 @@ Public Class ScreensTests
     ''' <summary>A fresh install layout with an installed, active workspace.</summary>
     Private Shared Function NewActiveWorkspace() As ActiveAppSpace
         Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewAppSpace()
-        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-        objWorkspace.WorkspaceName = "Budgets"
-        objWorkspace.WorkspacePath = "Budgets"
-        objWorkspace.WorkspaceUNCPath = "Budgets"
-        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-        objAppSpace.Workspaces.Add(objWorkspace)
-        Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
-        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
-        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
+        ProcessesTests.AddActiveWorkspace(objAppSpace, "Budgets")
         Return objAppSpace
     End Function
 

@@ -32,17 +32,7 @@ Public Class WarehouseTests
         objDefinitions.CloseConnection()
         objAppSpace.Tables.Populate()
 
-        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-        objWorkspace.WorkspaceName = "Budgets"
-        objWorkspace.WorkspacePath = "Budgets"
-        objWorkspace.WorkspaceUNCPath = "Budgets"
-        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-        objAppSpace.Workspaces.Add(objWorkspace)
-        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
-        Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
-        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
-        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
-        Return objWorkspace
+        Return ProcessesTests.AddActiveWorkspace(objAppSpace, "Budgets")
     End Function
 
     Private Shared Function WarehousePath(ByVal strFile As String) As String

@@ -54,6 +54,16 @@ Public Class WebServicesStandIn
         End Using
     End Function
 
+    ''' <summary>The stand-in's ini files laid into the data file interfaces folder, with its port, as the product reads them.</summary>
+    Public Shared Sub LayOutInterfaces(ByVal intPort As Integer)
+        Dim strSource As String = InstallFolder() & "../stubs/WebServices/Interfaces/"
+        For Each strFile As String In Directory.GetFiles(strSource, "*.ini", SearchOption.AllDirectories)
+            Dim strTarget As String = AppSpaceFileSystem.GetDataFileInterfacesFolder().Replace("\", "/") & strFile.Substring(strSource.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
+            File.WriteAllText(strTarget, File.ReadAllText(strFile).Replace("@PORT@", CStr(intPort)))
+        Next
+    End Sub
+
     ''' <summary>A value of one of the stand-in's ini files, laid out with its port as the product reads it.</summary>
     Public Function IniValue(ByVal strFile As String, ByVal strSection As String, ByVal strKey As String) As String
         Dim strPath As String = NewTempFolder() & Path.GetFileName(strFile)
@@ -182,26 +192,9 @@ Public Class WebServicesTests
     ''' in with its port; the browser stand-in records into a file of the test's own, returned.
     ''' </summary>
     Private Function NewWorkspace() As String
-        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewAppSpace()
-        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-        Dim strSource As String = InstallFolder() & "../stubs/WebServices/Interfaces/"
         Dim strAddresses As String = NewTempFolder() & "addresses.txt"
-
-        objWorkspace.WorkspaceName = "Web"
-        objWorkspace.WorkspacePath = "Web"
-        objWorkspace.WorkspaceUNCPath = "Web"
-        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-        objAppSpace.Workspaces.Add(objWorkspace)
-        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
-        Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
-        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
-        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
-
-        For Each strFile As String In Directory.GetFiles(strSource, "*.ini", SearchOption.AllDirectories)
-            Dim strTarget As String = AppSpaceFileSystem.GetDataFileInterfacesFolder().Replace("\", "/") & strFile.Substring(strSource.Length)
-            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
-            File.WriteAllText(strTarget, File.ReadAllText(strFile).Replace("@PORT@", CStr(m_objStandIn.Port)))
-        Next
+        ProcessesTests.AddActiveWorkspace(ProcessesTests.NewAppSpace(), "Web")
+        WebServicesStandIn.LayOutInterfaces(m_objStandIn.Port)
 
         Environment.SetEnvironmentVariable("MELBETIA_BROWSER_FILE", strAddresses)
         Return strAddresses
