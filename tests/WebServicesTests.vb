@@ -297,19 +297,25 @@ Public Class WebServicesTests
         WaitClosed(objForm)
     End Sub
 
-    <Fact>
-    Public Sub XeroDataFileIsAuthorisedAndItsOrganisationPicked()
+    ''' <summary>FormDataFile opened to add a Xero 2.0 file, authorised, and Ridgeway picked from the organisations served.</summary>
+    Private Function PickXeroOrganisation() As Form
         Dim strAddresses As String = NewWorkspace()
         Dim objDataFile As DataFile = Nothing
-        Try
-            StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))
-            Dim objForm As Form = WaitForDataFileForm()
-            Choose(objForm, "cboDatafileType", "DataFileTypeID", DataFileTypeEnum.XERO)
-            Choose(objForm, "cboXeroConnectionType", "Value", XeroConnectionTypeEnum.Xero20)
-            ClickLater(objForm, "cmdBrowseXeroDataFile")
+        StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))
+        Dim objForm As Form = WaitForDataFileForm()
+        Choose(objForm, "cboDatafileType", "DataFileTypeID", DataFileTypeEnum.XERO)
+        Choose(objForm, "cboXeroConnectionType", "Value", XeroConnectionTypeEnum.Xero20)
+        ClickLater(objForm, "cmdBrowseXeroDataFile")
 
-            Authorise(strAddresses, "/xero/identity/connect/authorize")
-            PickFromList("Ridgeway Consulting Ltd", "Harbour Bakery Pty Ltd;Ridgeway Consulting Ltd")
+        Authorise(strAddresses, "/xero/identity/connect/authorize")
+        PickFromList("Ridgeway Consulting Ltd", "Harbour Bakery Pty Ltd;Ridgeway Consulting Ltd")
+        Return objForm
+    End Function
+
+    <Fact>
+    Public Sub XeroDataFileIsAuthorisedAndItsOrganisationPicked()
+        Try
+            Dim objForm As Form = PickXeroOrganisation()
             Answer("No") ' the connection test is not asked for here
             Assert.Equal("Ridgeway Consulting Ltd", Text(objForm, "txtXeroDataFileCompanyName"))
             Assert.Contains("9ba63cd4-ac1f-468c-8c51-67844e0e1096", Text(objForm, "txtXeroDataFileGUID"))
@@ -340,17 +346,8 @@ Public Class WebServicesTests
     End Sub
 
     Private Sub ConnectPickedXeroDataFile()
-        Dim strAddresses As String = NewWorkspace()
-        Dim objDataFile As DataFile = Nothing
         Try
-            StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))
-            Dim objForm As Form = WaitForDataFileForm()
-            Choose(objForm, "cboDatafileType", "DataFileTypeID", DataFileTypeEnum.XERO)
-            Choose(objForm, "cboXeroConnectionType", "Value", XeroConnectionTypeEnum.Xero20)
-            ClickLater(objForm, "cmdBrowseXeroDataFile")
-
-            Authorise(strAddresses, "/xero/identity/connect/authorize")
-            PickFromList("Ridgeway Consulting Ltd", "Harbour Bakery Pty Ltd;Ridgeway Consulting Ltd")
+            Dim objForm As Form = PickXeroOrganisation()
             Assert.Equal("Test Data File Connection", Answer("Yes"))
             Assert.Equal("Data File Connection Successful", Answer("OK"))
             Assert.Equal("Assign Company Name", Answer("Yes"))
