@@ -72,6 +72,8 @@ Public Module TestLayout
 
     ''' <summary>A control of a form by its name, searched through all its children.</summary>
     Public Function FindControl(Of T As Control)(ByVal objParent As Control, ByVal strName As String) As T
+        ' Searched on the form's own thread: under Mono a form may still be laying in controls.
+        If objParent.InvokeRequired Then Return CType(objParent.Invoke(New Func(Of T)(Function() FindControl(Of T)(objParent, strName))), T)
         Return CType(objParent.Controls.Find(strName, True).First, T)
     End Function
 
