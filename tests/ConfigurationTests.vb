@@ -6,24 +6,9 @@ Imports MelbeTia.Data.Configuration
 ''' </summary>
 Public Class ConfigurationTests
 
-    ''' <summary>A fresh system folder holding a copy of the built Resources, made the active one.</summary>
-    Private Shared Function NewInstallation() As ActiveAppSpace
-        Dim strSystem As String = NewTempFolder() & "System/"
-        Dim strSource As String = InstallFolder() & "System/Resources/"
-        For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)
-            Dim strTarget As String = strSystem & "Resources/" & strFile.Substring(strSource.Length)
-            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
-            File.Copy(strFile, strTarget)
-        Next
-        AppSpaceFileSystem.SetSystemFolder(strSystem)
-        Dim objAppSpace As ActiveAppSpace = ActiveAppSpace.Singleton
-        Assert.True(objAppSpace.Populate(True))
-        Return objAppSpace
-    End Function
-
     <Fact>
     Public Sub PopulateReadsOptionsProductsEditionsAndWorkspacesOfAFreshInstallation()
-        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewInstallation()
         Assert.Equal("BudgetLink", objAppSpace.InitialisationOptions.ProductName)
 
         ' Each load reads Platform.ini, then the ini named after its ProductName.
@@ -51,7 +36,7 @@ Public Class ConfigurationTests
 
     <Fact>
     Public Sub WorkspaceIsAddedRenamedAndRemoved()
-        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewInstallation()
         Dim objWorkspaces As Workspaces = objAppSpace.Workspaces
 
         Dim objWorkspace As Workspace = objWorkspaces.CreateNewWorkspace()
@@ -82,7 +67,7 @@ Public Class ConfigurationTests
 
     <Fact>
     Public Sub SoftwareOptionsAreSavedAndReadBack()
-        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewInstallation()
         Dim objOptions As SoftwareOptions = objAppSpace.SoftwareOptions
 
         objOptions.BackupWorkbookCount = 7
@@ -100,7 +85,7 @@ Public Class ConfigurationTests
 
     <Fact>
     Public Sub KeyIssuedForOneSerialIsRefusedUnderAnother()
-        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewInstallation()
         Dim objLicensing As Licensing = objAppSpace.Licensing
         objLicensing.ConfirmLicensing2()
 
@@ -116,7 +101,7 @@ Public Class ConfigurationTests
 
     <Fact>
     Public Sub FirstStartGrantsAnOpenTrialThatExpires()
-        Dim objAppSpace As ActiveAppSpace = NewInstallation()
+        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewInstallation()
         Dim objLicensing As Licensing = objAppSpace.Licensing
         objLicensing.ConfirmLicensing2()
 

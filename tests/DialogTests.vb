@@ -26,47 +26,27 @@ Public Class DialogTests
 
     Private Class SimpleAction
         Implements ISimpleProgressableAction
-        Private m_objCodeEvent As New CodeEvent
-        Private m_objFinishedEvent As New SimpleEvent
         Public CodeParameter As String
-        Public ReadOnly Property CodeEvent As CodeEvent Implements ICodeable.CodeEvent
-            Get
-                Return m_objCodeEvent
-            End Get
-        End Property
-        Public ReadOnly Property FinishedEvent As SimpleEvent Implements ISimpleProgressableAction.FinishedEvent
-            Get
-                Return m_objFinishedEvent
-            End Get
-        End Property
+        Public ReadOnly Property CodeEvent As New CodeEvent Implements ICodeable.CodeEvent
+        Public ReadOnly Property FinishedEvent As New SimpleEvent Implements ISimpleProgressableAction.FinishedEvent
         Public Sub Run() Implements ISimpleProgressableAction.Run
-            m_objCodeEvent.FireEvent(Sub(o) CodeParameter = CStr(o), "checked")
-            m_objFinishedEvent.FireEvent()
+            CodeEvent.FireEvent(Sub(o) CodeParameter = CStr(o), "checked")
+            FinishedEvent.FireEvent()
         End Sub
     End Class
 
     Private Class ScrollingAction
         Implements IScrollingProgressableAction
-        Private m_objEvents As New ScrollingProgressEvents
-        Private m_strLogFilePath As String = NewTempFolder() & "Logs/Action.log"
         Public ReadOnly Property ProductName As String = "Product" Implements IScrollingProgressableAction.ProductName
         Public ReadOnly Property ActionName As String = "Action" Implements IScrollingProgressableAction.ActionName
         Public ReadOnly Property IsModal As Boolean = True Implements IScrollingProgressableAction.IsModal
-        Public ReadOnly Property LogFilePath As String Implements IScrollingProgressableAction.LogFilePath
-            Get
-                Return m_strLogFilePath
-            End Get
-        End Property
-        Public ReadOnly Property Events As ScrollingProgressEvents Implements IScrollingProgressableAction.Events
-            Get
-                Return m_objEvents
-            End Get
-        End Property
+        Public ReadOnly Property LogFilePath As String = NewTempFolder() & "Logs/Action.log" Implements IScrollingProgressableAction.LogFilePath
+        Public ReadOnly Property Events As New ScrollingProgressEvents Implements IScrollingProgressableAction.Events
         Public Sub Run() Implements IScrollingProgressableAction.Run
-            m_objEvents.AddProgressTextEvent.FireEvent("Copying files ...")
-            m_objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
-            m_objEvents.IndentProgressTextEvent.FireEvent()
-            m_objEvents.AddProgressTextEvent.FireEvent("Report.xls")
+            Events.AddProgressTextEvent.FireEvent("Copying files ...")
+            Events.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
+            Events.IndentProgressTextEvent.FireEvent()
+            Events.AddProgressTextEvent.FireEvent("Report.xls")
         End Sub
     End Class
 

@@ -13,8 +13,8 @@ Imports MelbeTia.Processes
 <Collection("ActiveAppSpace")>
 Public Class ProcessesTests
 
-    ''' <summary>A fresh install layout, populated, with the licences startup issues itself (free edition, open trial).</summary>
-    Friend Shared Function NewAppSpace() As ActiveAppSpace
+    ''' <summary>A fresh system folder holding a copy of the built Resources, made the active one and populated.</summary>
+    Friend Shared Function NewInstallation() As ActiveAppSpace
         Dim strSystem As String = NewTempFolder() & "System/"
         Dim strSource As String = InstallFolder() & "System/Resources/"
         For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)
@@ -25,6 +25,12 @@ Public Class ProcessesTests
         AppSpaceFileSystem.SetSystemFolder(strSystem)
         Dim objAppSpace As ActiveAppSpace = ActiveAppSpace.Singleton
         Assert.True(objAppSpace.Populate(True))
+        Return objAppSpace
+    End Function
+
+    ''' <summary>A fresh install layout, populated, with the licences startup issues itself (free edition, open trial).</summary>
+    Friend Shared Function NewAppSpace() As ActiveAppSpace
+        Dim objAppSpace As ActiveAppSpace = NewInstallation()
         objAppSpace.Licensing.ConfirmLicensing2()
         MelbeTia.Core.Excel.ExcelApplication.Current = New Microsoft.Office.Interop.Excel.Application
         Return objAppSpace
@@ -32,15 +38,7 @@ Public Class ProcessesTests
 
     ''' <summary>A workspace of that name added to the layout, its data warehouses installed, made the active one.</summary>
     Friend Shared Function AddActiveWorkspace(ByVal objAppSpace As ActiveAppSpace, ByVal strName As String) As Workspace
-        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-        objWorkspace.WorkspaceName = strName
-        objWorkspace.WorkspacePath = strName
-        objWorkspace.WorkspaceUNCPath = strName
-        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-        objAppSpace.Workspaces.Add(objWorkspace)
-        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
-        Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
-        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
+        Dim objWorkspace As Workspace = NewWorkspace(objAppSpace, strName, bolActive:=True)
         Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
         Return objWorkspace
     End Function
@@ -50,34 +48,28 @@ Public Class ProcessesTests
         Dim objAppSpace As ActiveAppSpace = NewAppSpace()
 
         ' As CreateDefaultWorkspace adds it once its name is entered.
-        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-        objWorkspace.WorkspaceName = "Budgets"
-        objWorkspace.WorkspacePath = "Budgets"
-        objWorkspace.WorkspaceUNCPath = "Budgets"
-        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-        objAppSpace.Workspaces.Add(objWorkspace)
-        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
-        Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
+        Dim objWorkspace As Workspace = AddActiveWorkspace(objAppSpace, "Budgets")
 
-        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
         Assert.True(WorkspaceProcessor.WorkspaceFilesExists(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace)))
-
-        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
         Assert.Equal(objWorkspace.WorkspaceID, objAppSpace.Workspaces.ActiveWorkspace.WorkspaceID)
         Assert.Equal(objAppSpace.InitialisationOptions.ProductName, ActiveWorkspace.Singleton.WorkspaceInfos.DatabaseProduct)
         Assert.Equal(0, ActiveWorkspace.Singleton.DataFiles.Count)
     End Sub
 
-    ''' <summary>A workspace saved and installed in the layout, as CreateDefaultWorkspace leaves one.</summary>
-    Private Shared Function NewWorkspace(ByVal objAppSpace As ActiveAppSpace, ByVal strName As String) As Workspace
+    ''' <summary>
+    ''' A workspace saved in the layout with its folder, as CreateDefaultWorkspace leaves one: made the
+    ''' active one when asked, then its data warehouses installed unless told not to.
+    ''' </summary>
+    Friend Shared Function NewWorkspace(ByVal objAppSpace As ActiveAppSpace, ByVal strName As String, Optional ByVal bolActive As Boolean = False, Optional ByVal bolInstall As Boolean = True) As Workspace
         Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
         objWorkspace.WorkspaceName = strName
         objWorkspace.WorkspacePath = strName
         objWorkspace.WorkspaceUNCPath = strName
         Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
         objAppSpace.Workspaces.Add(objWorkspace)
+        If bolActive Then objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
         Directory.CreateDirectory(WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
-        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
+        If bolInstall Then Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
         Return objWorkspace
     End Function
 

@@ -12,29 +12,12 @@ Public Class WorkspaceTests
     ''' active: its files copied from the template folder, then loaded as setting it active does.
     ''' </summary>
     Private Shared Function NewActiveWorkspace() As ActiveWorkspace
-        Dim strSystem As String = NewTempFolder() & "System/"
-        Dim strSource As String = InstallFolder() & "System/Resources/"
-        For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)
-            Dim strTarget As String = strSystem & "Resources/" & strFile.Substring(strSource.Length)
-            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
-            File.Copy(strFile, strTarget)
-        Next
-        AppSpaceFileSystem.SetSystemFolder(strSystem)
-        Dim objAppSpace As ActiveAppSpace = ActiveAppSpace.Singleton
-        Assert.True(objAppSpace.Populate(True))
-
-        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-        objWorkspace.WorkspaceName = "Budgets"
-        objWorkspace.WorkspacePath = "Budgets"
-        objWorkspace.WorkspaceUNCPath = "Budgets"
-        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-        objAppSpace.Workspaces.Add(objWorkspace)
+        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewInstallation()
+        Dim objWorkspace As Workspace = ProcessesTests.NewWorkspace(objAppSpace, "Budgets", bolActive:=True, bolInstall:=False)
         Dim strFolder As String = WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace)
-        Directory.CreateDirectory(strFolder)
         For Each strFile As String In Directory.GetFiles(AppSpaceFileSystem.GetWorkspaceSystemFilesResourceFolder())
             File.Copy(strFile, strFolder & Path.GetFileName(strFile))
         Next
-        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
 
         Dim objActiveWorkspace As ActiveWorkspace = ActiveWorkspace.Singleton
         objActiveWorkspace.ClearMemory(True, True, True, True, True)

@@ -9,10 +9,10 @@ Imports System.Windows.Forms
 ''' are the list's own, so widths the user drags can be read back from them after ShowDialog.
 ''' </summary>
 Public Class ListDialog
+    Inherits OKCancelDialog
 
 #Region "Members"
 
-    Private m_objForm As OKCancelDialogForm
     Private lblInstructions As New Label With {.Name = "lblInstructions", .Dock = DockStyle.Top, .Height = 39, .TextAlign = System.Drawing.ContentAlignment.BottomLeft}
     Private lvwList As New ListView With {.Name = "lvwList", .Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .MultiSelect = False, .HideSelection = False}
 
@@ -37,15 +37,6 @@ Public Class ListDialog
 #End Region ' Constructors
 
 #Region "Properties"
-
-    Public Property Title As String
-        Get
-            Return m_objForm.Text
-        End Get
-        Set(value As String)
-            m_objForm.Text = value
-        End Set
-    End Property
 
     Public Property Instructions As String
         Get
@@ -117,15 +108,6 @@ Public Class ListDialog
         End Set
     End Property
 
-    Public Property DialogWidth As Integer
-        Get
-            Return m_objForm.Width
-        End Get
-        Set(value As Integer)
-            m_objForm.Width = value
-        End Set
-    End Property
-
     Public Property DialogHeight As Integer
         Get
             Return m_objForm.Height
@@ -135,22 +117,6 @@ Public Class ListDialog
         End Set
     End Property
 
-    Public ReadOnly Property DialogResult As _Constants.DialogResultEnum
-        Get
-            Return m_objForm.DialogResult
-        End Get
-    End Property
-
 #End Region ' Properties
-
-#Region "Methods"
-
-    Public Sub ShowDialog()
-
-        m_objForm.ShowDialog()
-
-    End Sub
-
-#End Region ' Methods
 
 End Class

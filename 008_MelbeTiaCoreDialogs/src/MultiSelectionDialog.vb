@@ -9,10 +9,10 @@ Imports System.Windows.Forms
 ''' when none are ticked) and DialogResult after ShowDialog returns.
 ''' </summary>
 Public Class MultiSelectionDialog
+    Inherits OKCancelDialog
 
 #Region "Members"
 
-    Private m_objForm As OKCancelDialogForm
     Private m_objSelection As New MultiSelectionControl With {.Name = "ctlSelection", .Dock = DockStyle.Fill}
     Private m_bolMustSelect As Boolean
 
@@ -32,22 +32,13 @@ Public Class MultiSelectionDialog
 
 #Region "Properties"
 
-    Public Property Title As String
+    Public Overrides Property Title As String
         Get
             Return m_objForm.Text
         End Get
         Set(value As String)
             m_objForm.Text = value
             m_objSelection.Title = value
-        End Set
-    End Property
-
-    Public Property Icon As System.Drawing.Icon
-        Get
-            Return m_objForm.Icon
-        End Get
-        Set(value As System.Drawing.Icon)
-            m_objForm.Icon = value
         End Set
     End Property
 
@@ -60,15 +51,6 @@ Public Class MultiSelectionDialog
         End Get
         Set(value As Boolean)
             m_bolMustSelect = value
-        End Set
-    End Property
-
-    Public Property DialogWidth As Integer
-        Get
-            Return m_objForm.Width
-        End Get
-        Set(value As Integer)
-            m_objForm.Width = value
         End Set
     End Property
 
@@ -90,21 +72,9 @@ Public Class MultiSelectionDialog
         End Set
     End Property
 
-    Public ReadOnly Property DialogResult As _Constants.DialogResultEnum
-        Get
-            Return m_objForm.DialogResult
-        End Get
-    End Property
-
 #End Region ' Properties
 
 #Region "Methods"
-
-    Public Sub ShowDialog()
-
-        m_objForm.ShowDialog()
-
-    End Sub
 
     Private Function CheckSelection() As Boolean
 

@@ -10,10 +10,10 @@ Imports System.Windows.Forms
 ''' dialog open with the text selected, until it is typed right or cancelled.
 ''' </summary>
 Public Class PasswordDialog
+    Inherits OKCancelDialog
 
 #Region "Members"
 
-    Private m_objForm As OKCancelDialogForm
     Private lblInstructions As New Label With {.Name = "lblInstructions", .Dock = DockStyle.Fill}
     Private txtPassword As New TextBox With {.Name = "txtPassword", .Dock = DockStyle.Bottom, .UseSystemPasswordChar = True}
     Private m_strPassword As String = ""
@@ -36,15 +36,6 @@ Public Class PasswordDialog
 #End Region ' Constructors
 
 #Region "Properties"
-
-    Public Property Icon As System.Drawing.Icon
-        Get
-            Return m_objForm.Icon
-        End Get
-        Set(value As System.Drawing.Icon)
-            m_objForm.Icon = value
-        End Set
-    End Property
 
     Public Property Password As String
         Get
@@ -73,20 +64,14 @@ Public Class PasswordDialog
         End Set
     End Property
 
-    Public ReadOnly Property DialogResult As _Constants.DialogResultEnum
-        Get
-            Return m_objForm.DialogResult
-        End Get
-    End Property
-
 #End Region ' Properties
 
 #Region "Methods"
 
-    Public Sub ShowDialog()
+    Public Overrides Sub ShowDialog()
 
         txtPassword.Text = ""
-        m_objForm.ShowDialog()
+        MyBase.ShowDialog()
 
     End Sub
 
