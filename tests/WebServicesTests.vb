@@ -312,37 +312,29 @@ Public Class WebServicesTests
         Return objForm
     End Function
 
-    <Fact>
-    Public Sub XeroDataFileIsAuthorisedAndItsOrganisationPicked()
-        Try
-            Dim objForm As Form = PickXeroOrganisation()
-            Answer("No") ' the connection test is not asked for here
-            Assert.Equal("Ridgeway Consulting Ltd", Text(objForm, "txtXeroDataFileCompanyName"))
-            Assert.Contains("9ba63cd4-ac1f-468c-8c51-67844e0e1096", Text(objForm, "txtXeroDataFileGUID"))
-        Finally
-            CloseAll()
-        End Try
-    End Sub
-
     ''' <summary>Runs a screen job in an AppDomain of its own, where the progress dialog's BackgroundWorker completes under Mono.</summary>
     Public Class DomainJobs
         Inherits MarshalByRefObject
 
-        Public Sub XeroDataFileConnectsAfterItsOrganisationIsPicked(ByVal objStandIn As WebServicesStandIn)
+        Public Sub Run(ByVal objStandIn As WebServicesStandIn, ByVal strJob As String)
             Try
-                Call New WebServicesTests(objStandIn).ConnectPickedXeroDataFile()
-            Catch ex As Exception
+                GetType(WebServicesTests).GetMethod(strJob, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New WebServicesTests(objStandIn), Nothing)
+            Catch ex As TargetInvocationException
                 ' xunit's assertion exceptions cannot cross the domain's edge.
-                Throw New Exception(ex.Message)
+                Throw New Exception(ex.InnerException.Message)
             End Try
         End Sub
     End Class
 
+    Private Sub RunInDomain(ByVal strJob As String)
+        Dim objDomain As AppDomain = AppDomain.CreateDomain("WebServicesJobs", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        CType(objDomain.CreateInstanceAndUnwrap(GetType(DomainJobs).Assembly.FullName, GetType(DomainJobs).FullName), DomainJobs).Run(m_objStandIn, strJob)
+    End Sub
+
     ''' <summary>Once the organisation is picked the connection is tested: its name and financial year come into the form.</summary>
     <Fact>
     Public Sub XeroDataFileConnectsAfterItsOrganisationIsPicked()
-        Dim objDomain As AppDomain = AppDomain.CreateDomain("WebServicesJobs", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        CType(objDomain.CreateInstanceAndUnwrap(GetType(DomainJobs).Assembly.FullName, GetType(DomainJobs).FullName), DomainJobs).XeroDataFileConnectsAfterItsOrganisationIsPicked(m_objStandIn)
+        RunInDomain(NameOf(ConnectPickedXeroDataFile))
     End Sub
 
     Private Sub ConnectPickedXeroDataFile()
@@ -353,6 +345,7 @@ Public Class WebServicesTests
             Assert.Equal("Assign Company Name", Answer("Yes"))
             Assert.Equal("Ridgeway Consulting Ltd", Text(objForm, "txtDataFileName"))
             Assert.Equal("Ridgeway Consulting Ltd", Text(objForm, "txtXeroDataFileCompanyName"))
+            Assert.Contains("9ba63cd4-ac1f-468c-8c51-67844e0e1096", Text(objForm, "txtXeroDataFileGUID"))
             ' Ridgeway's year ends in March: after March the current year is the next one.
             Assert.Equal(CStr(If(Today.Month > 3, Today.Year + 1, Today.Year)) & " March", Text(objForm, "txtXeroCurrentFinancialYear") & " " & Text(objForm, "txtXeroLastMonthInFinancialYear"))
         Finally
@@ -360,9 +353,16 @@ Public Class WebServicesTests
         End Try
     End Sub
 
-    ''' <summary>The cloud company file list comes from the address GALTAREX.ini names, with the token the login gave.</summary>
+    ''' <summary>
+    ''' The cloud company file list comes from the address GALTAREX.ini names, with the token the
+    ''' login gave; once a file is picked the connection test refreshes that token and opens the file.
+    ''' </summary>
     <Fact>
-    Public Sub GALTAREXCloudDataFileIsAuthorisedAndItsCompanyFilePicked()
+    Public Sub GALTAREXCloudDataFileConnectsAfterItsCompanyFileIsPicked()
+        RunInDomain(NameOf(ConnectPickedGALTAREXCloudDataFile))
+    End Sub
+
+    Private Sub ConnectPickedGALTAREXCloudDataFile()
         Dim strAddresses As String = NewWorkspace()
         Dim objDataFile As DataFile = Nothing
         Try
@@ -374,8 +374,12 @@ Public Class WebServicesTests
 
             Authorise(strAddresses, "/galtarex/oauth2/account/authorize")
             PickFromList("Summit Joinery", "Northside Florist;Summit Joinery")
-            Answer("No") ' the connection test is not asked for here
-            Assert.Equal("Summit Joinery", Text(objForm, "txtGALTAREXDatafilePath"))
+            Assert.Equal("Test Data File Connection", Answer("Yes"))
+            Assert.Equal("Data File Connection Successful", Answer("OK"))
+            Assert.Equal("Assign Company Name", Answer("Yes"))
+            Assert.Equal("Summit Joinery Pty Ltd", Text(objForm, "txtDataFileName"))
+            Assert.Equal("Summit Joinery|Summit Joinery Pty Ltd|2023.4|2026|June",
+                         String.Join("|", {"txtGALTAREXDatafilePath", "txtGALTAREXDataFileCompanyName", "txtGALTAREXDataFileVersionNumber", "txtGALTAREXCurrentFinancialYear", "txtGALTAREXLastMonthInFinancialYear"}.Select(Function(n) Text(objForm, n))))
             Assert.Contains("c93b91c5-44cd-48d8-8199-3916add2fade", Text(objForm, "txtGALTAREXDataFileGUID"))
             Assert.Equal(m_objStandIn.BaseURL & "/accountright/", Text(objForm, "txtGALTAREXDataFileServerURL"))
         Finally
