@@ -53,7 +53,7 @@ Public Class DataFileTests
         End Function
 
         ''' <summary>The text of the next dialog of that type, which is then answered with the button given.</summary>
-        Private Shared Function Answer(ByVal strFormType As String, ByVal strButton As String) As String
+        Friend Shared Function Answer(ByVal strFormType As String, ByVal strButton As String) As String
             Dim objForm As Form
             Try
                 objForm = WaitForForm(strFormType, 15000)

@@ -191,7 +191,7 @@ Public Class WebServicesTests
     ''' A fresh installation with an active workspace and the stand-in's connection ini files laid
     ''' in with its port; the browser stand-in records into a file of the test's own, returned.
     ''' </summary>
-    Private Function NewWorkspace() As String
+    Friend Function NewWorkspace() As String
         Dim strAddresses As String = NewTempFolder() & "addresses.txt"
         ProcessesTests.AddActiveWorkspace(ProcessesTests.NewAppSpace(), "Web")
         WebServicesStandIn.LayOutInterfaces(m_objStandIn.Port)
@@ -201,12 +201,12 @@ Public Class WebServicesTests
     End Function
 
     ''' <summary>The last address the browser stand-in recorded, once there is one.</summary>
-    Private Shared Function LastAddress(ByVal strAddresses As String) As String
+    Friend Shared Function LastAddress(ByVal strAddresses As String) As String
         Assert.True(WaitForFile(strAddresses), "the browser was not opened")
         Return File.ReadAllLines(strAddresses).Last()
     End Function
 
-    Private Shared Sub ClickLater(ByVal objForm As Form, ByVal strButton As String)
+    Friend Shared Sub ClickLater(ByVal objForm As Form, ByVal strButton As String)
         objForm.BeginInvoke(New Action(Sub() FindControl(Of Button)(objForm, strButton).PerformClick()))
     End Sub
 
@@ -230,7 +230,7 @@ Public Class WebServicesTests
         Return strTitle
     End Function
 
-    Private Shared Sub WaitClosed(ByVal objForm As Form)
+    Friend Shared Sub WaitClosed(ByVal objForm As Form)
         Dim objWatch As Stopwatch = Stopwatch.StartNew
         Do While objForm.Visible AndAlso Not objForm.IsDisposed
             Assert.True(objWatch.ElapsedMilliseconds < 30000, objForm.Name & " did not close")
@@ -238,7 +238,7 @@ Public Class WebServicesTests
         Loop
     End Sub
 
-    Private Shared Sub CloseAll()
+    Friend Shared Sub CloseAll()
         For Each objForm As Form In Application.OpenForms.Cast(Of Form).Reverse.ToArray
             Try
                 objForm.Invoke(New Action(Sub() objForm.Close()))
@@ -249,7 +249,7 @@ Public Class WebServicesTests
         Next
     End Sub
 
-    Private Shared Function Text(ByVal objForm As Form, ByVal strControl As String) As String
+    Friend Shared Function Text(ByVal objForm As Form, ByVal strControl As String) As String
         Dim strText As String = Nothing
         OnForm(objForm, Sub() strText = FindControl(Of Control)(objForm, strControl).Text)
         Return strText
@@ -261,7 +261,7 @@ Public Class WebServicesTests
     End Function
 
     ''' <summary>Picks the item of a combo box whose property has the value.</summary>
-    Private Shared Sub Choose(ByVal objForm As Form, ByVal strCombo As String, ByVal strProperty As String, ByVal objValue As Object)
+    Friend Shared Sub Choose(ByVal objForm As Form, ByVal strCombo As String, ByVal strProperty As String, ByVal objValue As Object)
         OnForm(objForm, Sub()
                             Dim objCombo As ComboBox = FindControl(Of ComboBox)(objForm, strCombo)
                             objCombo.SelectedItem = objCombo.Items.Cast(Of Object).First(Function(o) CInt(CallByName(o, strProperty, CallType.Get)) = CInt(objValue))

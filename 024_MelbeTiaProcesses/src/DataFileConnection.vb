@@ -104,7 +104,7 @@ Public Class DataFileConnection
                 Case DataFileTypeEnum.Quickbooks
                     intResult = OpenQuickbooks(objDataFile, intOpenDataFileConnection, strDataFileName)
                 Case DataFileTypeEnum.XERO
-                    intResult = OpenXero(objDataFile, strVersion, strDataFileType, strDataFileName)
+                    intResult = OpenXero(objDataFile, objEvents, strVersion, strDataFileType, strDataFileName)
                 Case DataFileTypeEnum.Sample, DataFileTypeEnum.Custom
                     intResult = OpenCustomSample(objDataFile, strDataFileName)
                 Case Else
@@ -323,7 +323,7 @@ Public Class DataFileConnection
         Return SystemResultEnum.Success
     End Function
 
-    Private Function OpenXero(ByVal objDataFile As DataFile, ByRef strURL As String, ByRef strHeaders As String, ByRef strErrors As String) As SystemResultEnum
+    Private Function OpenXero(ByVal objDataFile As DataFile, ByVal objEvents As ScrollingProgressEvents, ByRef strURL As String, ByRef strHeaders As String, ByRef strErrors As String) As SystemResultEnum
         Dim intResult As Core.XeroProcessorResultEnum
         Dim objXeroDataFileInformation As Core.XeroDataFileInformation = Nothing
         Dim objIniFile As XeroConnectionIniFile10a
@@ -365,8 +365,10 @@ Public Class DataFileConnection
                     .ConsumerSecret = objIniFile.ConsumerSecret
                     .AccessToken = objDataFile.XeroAccessToken
                     .AccessTokenSecret = objDataFile.XeroAccessTokenSecret
+                    ' A file not yet authorised: request token, the user's authorisation number, access token.
+                    If .AccessToken.Length = 0 Then intResult = AuthoriseXero10a(objDataFile, objIniFile, objEvents)
                 End If
-                intResult = .SendRequest(objIniFile.TestMethod, objIniFile.TestUrl, Date.MinValue, strResult)
+                If intResult = Core.XeroProcessorResultEnum.Success Then intResult = .SendRequest(objIniFile.TestMethod, objIniFile.TestUrl, Date.MinValue, strResult)
             End With
             If intResult = Core.XeroProcessorResultEnum.Success Then
                 ReadXeroOrganisation(objDataFile, strResult)
@@ -377,6 +379,33 @@ Public Class DataFileConnection
         End If
 
         Return GetXeroSystemResult(intResult)
+    End Function
+
+    ''' <summary>
+    ''' The three-legged 1.0a flow: AuthorizeDataFileDialog (on the progress dialog's thread when
+    ''' there is one) takes the number the user is given; the access token goes into the data file.
+    ''' </summary>
+    Private Function AuthoriseXero10a(ByVal objDataFile As DataFile, ByVal objIniFile As XeroConnectionIniFile10a, ByVal objEvents As ScrollingProgressEvents) As Core.XeroProcessorResultEnum
+        Dim intResult As Core.XeroProcessorResultEnum
+        Dim objAuthorizeDataFileDialog As AuthorizeDataFileDialog
+
+        With m_objXeroProcessor10a
+            intResult = .ObtainTemporaryRequestToken(objIniFile.TemporaryTokenMethod, objIniFile.TemporaryTokenUrl)
+            If intResult <> Core.XeroProcessorResultEnum.Success Then Return intResult
+            .AuthorisationURL = objIniFile.AuthoriseUrl & "?" & objIniFile.AuthoriseParameterOAuthToken & "=" & .TemporaryToken
+            If objIniFile.AuthoriseParameterScope.Length > 0 Then .AuthorisationURL &= "&" & objIniFile.AuthoriseParameterScope
+            objAuthorizeDataFileDialog = New AuthorizeDataFileDialog(objDataFile, m_objXeroProcessor10a)
+            If objEvents IsNot Nothing Then
+                objEvents.CodeEvent.FireEvent(AddressOf objAuthorizeDataFileDialog.ShowDialog, Nothing)
+            Else
+                objAuthorizeDataFileDialog.ShowDialog()
+            End If
+            If .VerificationCode.Length = 0 Then Return Core.XeroProcessorResultEnum.Cancel
+            intResult = .ObtainAccessToken(objIniFile.AccessTokenMethod, objIniFile.AccessTokenUrl)
+            objDataFile.XeroAccessToken = .AccessToken
+            objDataFile.XeroAccessTokenSecret = .AccessTokenSecret
+        End With
+        Return intResult
     End Function
 
     Private Sub ReadXeroOrganisation(ByVal objDataFile As DataFile, ByVal strResult As String)

@@ -4,12 +4,16 @@ Imports System.Security.Cryptography
 ''' Stands for Xero's API: the connections of a client (listed, removed) and the Organisation and
 ''' TrackingCategories resources of a connected organisation, reached with an OAuth 2.0 bearer token
 ''' and the Xero-tenant-id header, or with an OAuth 1.0a signed header (HMAC-SHA1 for public
-''' applications, RSA-SHA1 for private ones) for a token of the data set.
+''' applications, RSA-SHA1 for private ones) for a token of the data set or one it issued; and the
+''' OAuth 1.0a flow of a public application (request token, authorise page, access token) and the
+''' private applications' setup page.
 ''' </summary>
 Public Module Xero
 
     Private ReadOnly m_objConnections As New Dictionary(Of String, List(Of JObject))
     Private ReadOnly m_objNonces As New HashSet(Of String)
+    Private ReadOnly m_objRequestTokens As New List(Of JObject)
+    Private ReadOnly m_objAccessTokens As New List(Of JObject)
 
     Private Function Organisations() As JArray
         Return CType(Program.Data("Xero")("Organisations"), JArray)
@@ -40,14 +44,19 @@ Public Module Xero
         Dim objConnections As List(Of JObject) = Nothing
         Dim strTenantID As String
         Dim strProblem As String = ""
+        Dim objEntry As JObject
 
-        If strHeader.StartsWith("OAuth ", StringComparison.OrdinalIgnoreCase) Then
-            ' OAuth 1.0a: the token of the data set names its organisation.
-            strTenantID = Check10a(objRequest, strHeader.Substring(6), strProblem)
-            If strTenantID Is Nothing Then
-                Reply(objContext, 401, "text/plain", "oauth_problem=" & strProblem & "&oauth_problem_advice=" & Uri.EscapeDataString("The request was refused."))
+        If strPath.StartsWith("/oauth/") Then
+            Handle10aFlow(objContext, strPath)
+            Exit Sub
+        ElseIf strHeader.StartsWith("OAuth ", StringComparison.OrdinalIgnoreCase) Then
+            ' OAuth 1.0a: the token names its organisation.
+            objEntry = Check10a(objRequest, strHeader.Substring(6), CType(Program.Data("Xero")("OAuth10a"), JArray).Children(Of JObject)().Concat(m_objAccessTokens), strProblem)
+            If objEntry Is Nothing Then
+                Refuse10a(objContext, strProblem)
                 Exit Sub
             End If
+            strTenantID = CStr(objEntry("TenantID"))
         Else
             objGrant = Identity.FindAccessToken(objRequest, "Xero")
             If objGrant Is Nothing Then
@@ -119,10 +128,62 @@ Public Module Xero
     End Sub
 
     ''' <summary>
-    ''' Checks an OAuth 1.0a header against the data set's tokens; the tenant of the token, or
-    ''' Nothing with the oauth_problem set.
+    ''' The 1.0a flow of a public application: a request token for a call signed with the consumer
+    ''' secret alone; the authorise page, where the user's login gives the authorisation number (the
+    ''' verifier) the user types back; and one access token for the request token and its verifier.
     ''' </summary>
-    Private Function Check10a(ByVal objRequest As HttpListenerRequest, ByVal strHeader As String, ByRef strProblem As String) As String
+    Private Sub Handle10aFlow(ByVal objContext As HttpListenerContext, ByVal strPath As String)
+        Dim strHeader As String = If(objContext.Request.Headers("Authorization"), "OAuth ").Substring(6)
+        Dim strProblem As String = ""
+        Dim objToken As JObject
+
+        Select Case strPath
+            Case "/oauth/requesttoken"
+                objToken = Check10a(objContext.Request, strHeader, (From o In CType(Program.Data("Xero")("OAuth10a"), JArray).Children(Of JObject)()
+                                                                  Where o("ConsumerSecret") IsNot Nothing
+                                                                  Select New JObject(New JProperty("ConsumerKey", o("ConsumerKey")), New JProperty("ConsumerSecret", o("ConsumerSecret")),
+                                                                                     New JProperty("Token", ""), New JProperty("TokenSecret", ""), New JProperty("TenantID", o("TenantID")))), strProblem)
+                If objToken Is Nothing Then Refuse10a(objContext, strProblem) : Exit Sub
+                objToken("Token") = NewSecret()
+                objToken("TokenSecret") = NewSecret()
+                objToken("Verifier") = ""
+                m_objRequestTokens.Add(objToken)
+                Reply(objContext, 200, "application/x-www-form-urlencoded", "oauth_token=" & CStr(objToken("Token")) & "&oauth_token_secret=" & CStr(objToken("TokenSecret")) & "&oauth_callback_confirmed=true")
+            Case "/oauth/authorize"
+                objToken = m_objRequestTokens.FirstOrDefault(Function(o) CStr(o("Token")) = ParseForm(objContext.Request.Url.Query).FirstOrDefault(Function(p) p.Key = "oauth_token").Value)
+                If objToken Is Nothing Then Reply(objContext, 400, "text/html", "<html><body>This authorisation request is not known.</body></html>") : Exit Sub
+                objToken("Verifier") = CStr(New Random().Next(1000000, 10000000))
+                Reply(objContext, 200, "text/html", "<html><body>Your authorisation number is <b>" & CStr(objToken("Verifier")) & "</b>. Enter it in the application.</body></html>")
+            Case "/oauth/accesstoken"
+                objToken = Check10a(objContext.Request, strHeader, m_objRequestTokens, strProblem)
+                If objToken Is Nothing Then Refuse10a(objContext, strProblem) : Exit Sub
+                ' A request token serves one exchange; the access token lasts AccessTokenSeconds (30 minutes).
+                m_objRequestTokens.Remove(objToken)
+                objToken.Remove("Verifier")
+                objToken("Token") = NewSecret()
+                objToken("TokenSecret") = NewSecret()
+                objToken("Expires") = Date.UtcNow.AddSeconds(CInt(Program.Data("AccessTokenSeconds")))
+                m_objAccessTokens.Add(objToken)
+                Reply(objContext, 200, "application/x-www-form-urlencoded", "oauth_token=" & CStr(objToken("Token")) & "&oauth_token_secret=" & CStr(objToken("TokenSecret")) & "&oauth_expires_in=" & CStr(Program.Data("AccessTokenSeconds")))
+            Case "/oauth/setup"
+                ' The private applications' page: the consumer key of each (its key pair is in the data set).
+                Reply(objContext, 200, "text/html", "<html><body>" & String.Join("", From o In CType(Program.Data("Xero")("OAuth10a"), JArray).Children(Of JObject)()
+                                                                                       Where o("PublicKey") IsNot Nothing Select "<p>Consumer key: <b>" & CStr(o("ConsumerKey")) & "</b></p>") & "</body></html>")
+            Case Else
+                Reply(objContext, 404, "text/plain", "Not found")
+        End Select
+    End Sub
+
+    Private Sub Refuse10a(ByVal objContext As HttpListenerContext, ByVal strProblem As String)
+        Reply(objContext, 401, "text/plain", "oauth_problem=" & strProblem & "&oauth_problem_advice=" & Uri.EscapeDataString("The request was refused."))
+    End Sub
+
+    ''' <summary>
+    ''' Checks an OAuth 1.0a header against the tokens given (a call without a token matches an
+    ''' empty one); the entry of the token, or Nothing with the oauth_problem set. A request token
+    ''' passes only with the verifier its authorisation gave.
+    ''' </summary>
+    Private Function Check10a(ByVal objRequest As HttpListenerRequest, ByVal strHeader As String, ByVal objTokens As IEnumerable(Of JObject), ByRef strProblem As String) As JObject
         Dim objParameters As New Dictionary(Of String, String)
         Dim objEntry As JObject
         Dim strSignature As String = ""
@@ -142,9 +203,9 @@ Public Module Xero
             If objParameters.ContainsKey(strName) AndAlso objParameters(strName).Length = 0 Then objParameters.Remove(strName)
         Next
 
-        objEntry = CType(Program.Data("Xero")("OAuth10a"), JArray).Children(Of JObject)().FirstOrDefault(
-            Function(o) objParameters.ContainsKey("oauth_token") AndAlso CStr(o("Token")) = objParameters("oauth_token"))
+        objEntry = objTokens.FirstOrDefault(Function(o) CStr(o("Token")) = If(objParameters.ContainsKey("oauth_token"), objParameters("oauth_token"), ""))
         If objEntry Is Nothing Then strProblem = "token_rejected" : Return Nothing
+        If objEntry("Expires") IsNot Nothing AndAlso Date.UtcNow > CDate(objEntry("Expires")) Then strProblem = "token_expired" : Return Nothing
         If Not objParameters.ContainsKey("oauth_consumer_key") OrElse CStr(objEntry("ConsumerKey")) <> objParameters("oauth_consumer_key") Then strProblem = "consumer_key_unknown" : Return Nothing
         If Not objParameters.ContainsKey("oauth_timestamp") OrElse Not Long.TryParse(objParameters("oauth_timestamp"), lngTimestamp) OrElse
            Math.Abs(lngTimestamp - CLng((Date.UtcNow - New Date(1970, 1, 1)).TotalSeconds)) > 600 Then strProblem = "timestamp_refused" : Return Nothing
@@ -169,7 +230,9 @@ Public Module Xero
             Case Else
                 strProblem = "signature_method_rejected" : Return Nothing
         End Select
-        Return CStr(objEntry("TenantID"))
+        If objEntry("Verifier") IsNot Nothing AndAlso (CStr(objEntry("Verifier")).Length = 0 OrElse Not objParameters.ContainsKey("oauth_verifier") OrElse
+                                                       objParameters("oauth_verifier") <> CStr(objEntry("Verifier"))) Then strProblem = "permission_denied" : Return Nothing
+        Return objEntry
     End Function
 
 End Module
