@@ -27,11 +27,13 @@ Public Class DataFileTests
             Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(InstallFolder() & "../stubs/odbc"))
         End Sub
 
-        ''' <summary>A company file as its connector reads it: a file database with a DataFileInformation row.</summary>
-        Private Shared Sub NewCompanyFile(ByVal strPath As String, ByVal strCompanyName As String)
-            Directory.CreateDirectory(Path.GetDirectoryName(strPath))
-            Dim strConnection As String = ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(strPath, "")
-            Assert.True(ADOXCatalog.CreateDatabase(strConnection))
+        ''' <summary>A company file as its connector reads it: a file database (or, given a connection string, a server catalog) with a DataFileInformation row.</summary>
+        Private Shared Sub NewCompanyFile(ByVal strPath As String, ByVal strCompanyName As String, Optional ByVal strConnection As String = Nothing)
+            If strConnection Is Nothing Then
+                Directory.CreateDirectory(Path.GetDirectoryName(strPath))
+                strConnection = ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(strPath, "")
+                Assert.True(ADOXCatalog.CreateDatabase(strConnection))
+            End If
             Dim objConnection As New ADOConnection With {.ConnectionString = strConnection, .Mode = ADODB.ConnectModeEnum.adModeReadWrite}
             Assert.True(objConnection.OpenConnection())
             Assert.True(objConnection.RunStatement("CREATE TABLE DataFileInformation (CompanyName TEXT(100), SerialNumber TEXT(20), DataFileVersion TEXT(20), CurrentFinancialYear INT, LastMonthInFinancialYear INT)"))
@@ -83,14 +85,20 @@ Public Class DataFileTests
         ''' <summary>Opens the add screen through objShow, with the sample type picked.</summary>
         Private Shared Function OpenSampleDataFile(ByVal objShow As Action) As Form
             NewCompanyFile(AppSpaceFileSystem.GetSystemFolder() & "Resources/Data Files/Samples/Sample Company.mdb", "Sample Company Pty Ltd")
-            StartUiThread(objShow)
-            Dim frmFile As Form = WaitForLoadedDataFileForm()
-            OnForm(frmFile, Sub()
-                                Dim cboType As ComboBox = FindControl(Of ComboBox)(frmFile, "cboDatafileType")
-                                cboType.SelectedItem = cboType.Items.Cast(Of DataFileType).First(Function(t) t.DataFileTypeID = DataFileTypeEnum.Sample)
-                            End Sub)
+            Dim frmFile As Form = OpenDataFile(objShow, DataFileTypeEnum.Sample)
             ' The sample combo's tab is in the form only while the sample type is picked.
             WaitUntil(frmFile, Function() frmFile.Controls.Find("cboCustomSampleDatafilePath", True).Any(Function(c) c.Text = "Sample Company"))
+            Return frmFile
+        End Function
+
+        ''' <summary>Opens FormDataFile through objShow and picks the type, posted: a pick may answer with a message box first.</summary>
+        Private Shared Function OpenDataFile(ByVal objShow As Action, ByVal intType As DataFileTypeEnum) As Form
+            StartUiThread(objShow)
+            Dim frmFile As Form = WaitForLoadedDataFileForm()
+            frmFile.BeginInvoke(New Action(Sub()
+                                               Dim cboType As ComboBox = FindControl(Of ComboBox)(frmFile, "cboDatafileType")
+                                               cboType.SelectedItem = cboType.Items.Cast(Of DataFileType).First(Function(t) t.DataFileTypeID = intType)
+                                           End Sub))
             Return frmFile
         End Function
 
@@ -183,19 +191,68 @@ Public Class DataFileTests
         End Function
 
         ''' <summary>
-        ''' A good file as the test-connection action opens it (result, version, type, name), then a
-        ''' bad one (other path or password) as GetDataProcess_DataFiles checks it: the text of the
-        ''' error dialog it shows, answered Cancel, and the check's result.
+        ''' FormDataFile: a file of that type added and tested as the user does it (strPath: the MYOB or
+        ''' QuickBooks file, the Mac export folder, the EXO database): the success box's text and the
+        ''' details the form then shows.
         ''' </summary>
-        Public Function ConnectAndFail(ByVal intType As DataFileTypeEnum, ByVal strCaption As String, ByVal strPath As String, ByVal strPassword As String, ByVal strBadPath As String, ByVal strBadPassword As String) As String()
+        Public Function ConnectFromForm(ByVal intType As DataFileTypeEnum, ByVal strPath As String) As String()
             Dim colLog As New List(Of String)
-            Dim strVersion As String = "", strType As String = "", strName As String = ""
-            If intType = DataFileTypeEnum.MYOB Then NewCompanyFile(strPath, "Harbour Traders Pty Ltd")
-            Dim objConnection As New DataFileConnection
-            colLog.Add(objConnection.OpenConnection(NewDataFile(intType, strCaption, strPath, strPassword), OpenDataFileConnectionEnum.Setup, Nothing, False, strVersion, strType, strName, "CARD_ID", "UPDATE_DUPLICATES").ToString)
-            objConnection.CloseConnection()
-            colLog.Add(strVersion & "|" & strType & "|" & strName)
+            Dim strFields As String() = {}
+            Try
+                Dim objDataFile As DataFile = Nothing
+                Dim frmFile As Form = OpenDataFile(Sub() Dialogs.ShowAddDataFile(objDataFile), intType)
+                Select Case intType
+                    Case DataFileTypeEnum.MYOB
+                        ' The MYOB pick warns that its ODBC driver is 32-bit where the system is 64-bit.
+                        If Environment.Is64BitProcess Then Answer("MessageBoxForm", "OK")
+                        NewCompanyFile(strPath, "Harbour Traders Pty Ltd")
+                        OnForm(frmFile, Sub()
+                                            Dim cboConnection As ComboBox = FindControl(Of ComboBox)(frmFile, "cboMYOBConnectionType")
+                                            cboConnection.SelectedItem = cboConnection.Items.Cast(Of MYOBConnectionType).First(Function(t) t.Value = MYOBConnectionTypeEnum.ODBC)
+                                            FindControl(Of TextBox)(frmFile, "txtMYOBDatafilePath").Text = strPath
+                                            FindControl(Of ComboBox)(frmFile, "cboMYOBODBCDriver").Text = "MYOB ODBC Driver"
+                                            FindControl(Of TextBox)(frmFile, "txtMYOBUserName").Text = "Administrator"
+                                        End Sub)
+                        strFields = {"txtMYOBDataFileCompanyName", "txtMYOBDataFileVersionNumber", "txtMYOBCurrentFinancialYear", "txtMYOBLastMonthInFinancialYear"}
+                    Case DataFileTypeEnum.Quickbooks
+                        OnForm(frmFile, Sub()
+                                            Dim cboConnection As ComboBox = FindControl(Of ComboBox)(frmFile, "cboQuickbooksConnectionType")
+                                            cboConnection.SelectedItem = cboConnection.Items.Cast(Of QuickbooksConnectionType).First(Function(t) t.Value = QuickbooksConnectionTypeEnum.LocalFile)
+                                            FindControl(Of TextBox)(frmFile, "txtQuickbooksDataFilePath").Text = strPath
+                                        End Sub)
+                        strFields = {"txtQuickbooksDataFileCompanyName", "txtQuickbooksCurrentFinancialYear", "txtQuickbooksLastMonthInFinancialYear"}
+                    Case DataFileTypeEnum.MYOBMAC
+                        OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtMACDatafilePath").Text = strPath)
+                        strFields = {"cboMACCurrentFinancialYear", "cboMACLastMonthInFinancialYear"}
+                    Case DataFileTypeEnum.MYOBEXO
+                        ' The SQL Server stand-in keeps each catalog as a file of its folder.
+                        Environment.SetEnvironmentVariable(ADODB.Connection.SQL_SERVER_FOLDER_VARIABLE, NewTempFolder())
+                        NewCompanyFile("", "Harbour Traders Pty Ltd", ConnectionStringWrapper.CreateSQLServerOLEDBConnectionString("localhost", strPath, "", "", True))
+                        OnForm(frmFile, Sub()
+                                            FindControl(Of TextBox)(frmFile, "txtEXOServerName").Text = "localhost"
+                                            FindControl(Of TextBox)(frmFile, "txtEXODatabaseName").Text = strPath
+                                        End Sub)
+                        strFields = {"txtExoDataFileCompanyName", "txtExoCurrentFinancialYear", "txtExoLastMonthInFinancialYear"}
+                End Select
+                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = "Accounts")
+                Click(frmFile, "cmdTest")
+                colLog.Add(Answer("MessageBoxForm", "OK"))
+                colLog.Add(Read(frmFile, Function() String.Join("|", strFields.Select(Function(n) FindControl(Of Control)(frmFile, n).Text))))
+                Return colLog.ToArray
+            Catch ex As Exception
+                Throw New Exception(String.Join(" | ", colLog) & " :: " & ex.Message)
+            Finally
+                CloseAll()
+            End Try
+        End Function
 
+        ''' <summary>
+        ''' A good file added and tested through FormDataFile (ConnectFromForm), then a bad one (other
+        ''' path or password) as GetDataProcess_DataFiles checks it: the text of the error dialog it
+        ''' shows, answered Cancel, and the check's result.
+        ''' </summary>
+        Public Function ConnectAndFail(ByVal intType As DataFileTypeEnum, ByVal strCaption As String, ByVal strPath As String, ByVal strBadPath As String, ByVal strBadPassword As String) As String()
+            Dim colLog As New List(Of String)(ConnectFromForm(intType, strPath))
             Dim bolResult As Boolean = True
             Dim objThread As Thread = StartUiThread(Sub() bolResult = New GetDataProcess_DataFiles().CheckDataFileConnection(NewDataFile(intType, strCaption, strBadPath, strBadPassword), OpenDataFileConnectionEnum.Setup, Nothing, False))
             Try
@@ -216,12 +273,7 @@ Public Class DataFileTests
             WebServicesStandIn.LayOutInterfaces(intPort)
             Try
                 Dim objDataFile As DataFile = Nothing
-                StartUiThread(Sub() Dialogs.ShowAddDataFile(objDataFile))
-                Dim frmFile As Form = WaitForLoadedDataFileForm()
-                OnForm(frmFile, Sub()
-                                    Dim cboType As ComboBox = FindControl(Of ComboBox)(frmFile, "cboDatafileType")
-                                    cboType.SelectedItem = cboType.Items.Cast(Of DataFileType).First(Function(t) t.DataFileTypeID = DataFileTypeEnum.GALTAREX)
-                                End Sub)
+                Dim frmFile As Form = OpenDataFile(Sub() Dialogs.ShowAddDataFile(objDataFile), DataFileTypeEnum.GALTAREX)
                 OnForm(frmFile, Sub()
                                     Dim cboConnection As ComboBox = FindControl(Of ComboBox)(frmFile, "cboGALTAREXConnectionType")
                                     cboConnection.SelectedItem = cboConnection.Items.Cast(Of GALTAREXConnectionType).First(Function(t) t.Value = GALTAREXConnectionTypeEnum.LocalGALTAREX)
@@ -278,11 +330,13 @@ Public Class DataFileTests
         Throw New TimeoutException("FormDataFile did not open and load")
     End Function
 
+    Private Const CONNECTED As String = "Data File Connection Successful: BudgetLink connected successfully to the data file."
+
     <Fact>
     Public Sub SampleDataFileIsAddedTestedDisabledAndRemoved()
         Dim strLog As String() = Jobs.InNewDomain.SampleDataFileIsAddedTestedDisabledAndRemoved()
         ' The first data file of a workspace is its master.
-        Assert.Equal({"Data File Connection Successful: BudgetLink connected successfully to the data file.", "2024 June", "X,Sample (Master),Sample Data File"}, strLog.Take(3).ToArray)
+        Assert.Equal({CONNECTED, "2024 June", "X,Sample (Master),Sample Data File"}, strLog.Take(3).ToArray)
         Assert.Contains("not licensed to use the advanced data file management", strLog(4))
         Assert.Equal({"X,Sample (Master),Sample Data File", "0"}, {strLog(5), strLog(7)})
     End Sub
@@ -295,8 +349,8 @@ Public Class DataFileTests
     <Fact>
     Public Sub MYOBFileConnectsByODBCAndAMissingOneIsReported()
         Dim strFile As String = NewTempFolder() & "Harbour Traders.myo"
-        Dim s As String() = Jobs.InNewDomain.ConnectAndFail(DataFileTypeEnum.MYOB, "MYOB AccountRight", strFile, "", strFile & ".missing", "")
-        Assert.Equal({"Success", "2023.1|MYOB AccountRight|Harbour Traders Pty Ltd"}, s.Take(2).ToArray)
+        Dim s As String() = Jobs.InNewDomain.ConnectAndFail(DataFileTypeEnum.MYOB, "MYOB AccountRight", strFile, strFile & ".missing", "")
+        Assert.Equal({CONNECTED, "Harbour Traders Pty Ltd|2023.1|2024|June"}, s.Take(2).ToArray)
         Assert.Contains("The Accounts data file could not be found.", s(2))
         Assert.Equal("False", s(3))
     End Sub
@@ -305,11 +359,18 @@ Public Class DataFileTests
     Public Sub QuickbooksFileConnectsAndAMissingOneIsReported()
         Dim strFile As String = NewTempFolder() & "Harbour Traders.QBW"
         File.WriteAllText(strFile, "<QBXML><CompanyRet><CompanyName>Harbour Traders</CompanyName><FirstMonthFiscalYear>July</FirstMonthFiscalYear></CompanyRet></QBXML>")
-        Dim s As String() = Jobs.InNewDomain.ConnectAndFail(DataFileTypeEnum.Quickbooks, "QuickBooks", strFile, "", strFile & ".missing", "")
-        ' The company query carries no version.
-        Assert.Equal({"Success", "|QuickBooks|Harbour Traders"}, s.Take(2).ToArray)
+        Dim s As String() = Jobs.InNewDomain.ConnectAndFail(DataFileTypeEnum.Quickbooks, "QuickBooks", strFile, strFile & ".missing", "")
+        ' The fiscal year starts in July: it ends in June.
+        Assert.Equal({CONNECTED, "Harbour Traders|" & If(Date.Today.Month > 6, Date.Today.Year + 1, Date.Today.Year) & "|June"}, s.Take(2).ToArray)
         Assert.Equal("Errors occurred connecting your data file to BudgetLink v1.0.0.: The data file could not be found at '" & strFile & ".missing'.", s(2))
         Assert.Equal("False", s(3))
+    End Sub
+
+    <Fact>
+    Public Sub MYOBMacAndEXOFilesAreAddedAndConnect()
+        ' A Mac file is a folder of export files: its financial year is the form's own (this year, June).
+        Assert.Equal({CONNECTED, Date.Today.Year & "|June"}, Jobs.InNewDomain.ConnectFromForm(DataFileTypeEnum.MYOBMAC, NewTempFolder()))
+        Assert.Equal({CONNECTED, "Harbour Traders Pty Ltd|2024|June"}, Jobs.InNewDomain.ConnectFromForm(DataFileTypeEnum.MYOBEXO, "Harbour"))
     End Sub
 
     <Fact>
@@ -318,7 +379,7 @@ Public Class DataFileTests
             Dim s As String() = Jobs.InNewDomain.GALTAREXLocalDataFileIsPickedAndTested(objStandIn.Port)
             ' The local server's address is the form's own; Browse lists the server's company file.
             Assert.Equal({"localhost", "Clearwater Plumbing,2023.4"}, s.Take(2).ToArray)
-            Assert.Equal("Data File Connection Successful: BudgetLink connected successfully to the data file.", s(3))
+            Assert.Equal(CONNECTED, s(3))
             Assert.Equal("Clearwater Plumbing|Clearwater Plumbing Pty Ltd|2023.4|2026|June", s(4))
         End Using
     End Sub

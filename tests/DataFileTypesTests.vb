@@ -31,6 +31,8 @@ Public Class DataFileTypesTests
             Assert.Contains(DataFileTypeEnum.MYOB, objOffered)
             Assert.Contains(DataFileTypeEnum.Quickbooks, objOffered)
             Assert.Contains(DataFileTypeEnum.XERO, objOffered)
+            Assert.Contains(DataFileTypeEnum.MYOBMAC, objOffered)
+            Assert.Contains(DataFileTypeEnum.MYOBEXO, objOffered)
 
             ' MYOB warns that its ODBC driver is 32-bit where the system is 64-bit.
             objForm.BeginInvoke(New Action(Sub() objTypes.SelectedItem = objTypes.Items.Cast(Of DataFileType).First(Function(o) o.DataFileTypeID = DataFileTypeEnum.MYOB)))

@@ -99,6 +99,7 @@ Public Class DataFileConnection
                     End If
                 Case DataFileTypeEnum.MYOBEXO
                     intResult = OpenADO(ConnectionStringWrapper.CreateSQLServerOLEDBConnectionString(objDataFile.ServerName, objDataFile.DatabaseName, objDataFile.UserName, objDataFile.Password, objDataFile.UseTrustedConnection), SystemResultEnum.Invalid_Username_Password, strDataFileName)
+                    If intResult = SystemResultEnum.Success Then ReadDataFileInformation(objDataFile)
                 Case DataFileTypeEnum.GALTAREX
                     intResult = OpenGALTAREX(objDataFile, strVersion, strDataFileType, strDataFileName)
                 Case DataFileTypeEnum.Quickbooks

@@ -92,6 +92,10 @@ INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortC
     VALUES (6, 5, 'Quickbooks', 'QuickBooks', 'QuickBooks', 'Intuit', 'Quickbooks', '', 0);
 INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
     VALUES (9, 6, 'XERO', 'Xero', 'Xero', 'Xero', 'XERO', '', 0);
+INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
+    VALUES (3, 7, 'MYOBMAC', 'MYOB AccountRight (Mac)', 'MYOB AccountRight Mac', 'MYOB', 'MYOBMAC', '', 0);
+INSERT INTO SYSTEM_DataFileTypes (DataFileTypeID, "Order", Name, Caption, ShortCaption, Publisher, FolderName, DatabaseFileName, HasSchemaIniFile)
+    VALUES (4, 8, 'MYOBEXO', 'MYOB EXO Business', 'MYOB EXO', 'MYOB', 'MYOBEXO', '', 0);
 
 INSERT INTO SYSTEM_SystemProducts (SystemProductID, ProductName, ProductCode, SupportWebsite)
     VALUES (1, 'BudgetLink', 1, '');
@@ -125,3 +129,7 @@ INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUE
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 6);
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 9);
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 9);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 3);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 3);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 4);
+INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 4);
