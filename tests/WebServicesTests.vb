@@ -316,9 +316,9 @@ Public Class WebServicesTests
     Public Class DomainJobs
         Inherits MarshalByRefObject
 
-        Public Sub Run(ByVal objStandIn As WebServicesStandIn, ByVal strJob As String)
+        Public Sub Run(ByVal objStandIn As WebServicesStandIn, ByVal objTests As Type, ByVal strJob As String)
             Try
-                GetType(WebServicesTests).GetMethod(strJob, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New WebServicesTests(objStandIn), Nothing)
+                objTests.GetMethod(strJob, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Activator.CreateInstance(objTests, objStandIn), Nothing)
             Catch ex As TargetInvocationException
                 ' xunit's assertion exceptions cannot cross the domain's edge.
                 Throw New Exception(ex.InnerException.Message)
@@ -326,15 +326,16 @@ Public Class WebServicesTests
         End Sub
     End Class
 
-    Private Sub RunInDomain(ByVal strJob As String)
+    ''' <summary>Runs the private job of that test class, made with the stand-in, in an AppDomain of its own.</summary>
+    Friend Shared Sub RunInDomain(ByVal objStandIn As WebServicesStandIn, ByVal objTests As Type, ByVal strJob As String)
         Dim objDomain As AppDomain = AppDomain.CreateDomain("WebServicesJobs", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        CType(objDomain.CreateInstanceAndUnwrap(GetType(DomainJobs).Assembly.FullName, GetType(DomainJobs).FullName), DomainJobs).Run(m_objStandIn, strJob)
+        CType(objDomain.CreateInstanceAndUnwrap(GetType(DomainJobs).Assembly.FullName, GetType(DomainJobs).FullName), DomainJobs).Run(objStandIn, objTests, strJob)
     End Sub
 
     ''' <summary>Once the organisation is picked the connection is tested: its name and financial year come into the form.</summary>
     <Fact>
     Public Sub XeroDataFileConnectsAfterItsOrganisationIsPicked()
-        RunInDomain(NameOf(ConnectPickedXeroDataFile))
+        RunInDomain(m_objStandIn, GetType(WebServicesTests), NameOf(ConnectPickedXeroDataFile))
     End Sub
 
     Private Sub ConnectPickedXeroDataFile()
@@ -359,7 +360,7 @@ Public Class WebServicesTests
     ''' </summary>
     <Fact>
     Public Sub GALTAREXCloudDataFileConnectsAfterItsCompanyFileIsPicked()
-        RunInDomain(NameOf(ConnectPickedGALTAREXCloudDataFile))
+        RunInDomain(m_objStandIn, GetType(WebServicesTests), NameOf(ConnectPickedGALTAREXCloudDataFile))
     End Sub
 
     Private Sub ConnectPickedGALTAREXCloudDataFile()

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports MelbeTia.Data.Configuration
 Imports MelbeTia.Data.Workspace
@@ -17,24 +16,6 @@ Public Class XeroOAuth10aTests
 
     Public Sub New(ByVal objStandIn As WebServicesStandIn)
         m_objStandIn = objStandIn
-    End Sub
-
-    Public Class DomainJobs
-        Inherits MarshalByRefObject
-
-        Public Sub Run(ByVal objStandIn As WebServicesStandIn, ByVal strJob As String)
-            Try
-                GetType(XeroOAuth10aTests).GetMethod(strJob, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New XeroOAuth10aTests(objStandIn), Nothing)
-            Catch ex As TargetInvocationException
-                ' xunit's assertion exceptions cannot cross the domain's edge.
-                Throw New Exception(ex.InnerException.Message)
-            End Try
-        End Sub
-    End Class
-
-    Private Sub InNewDomain(ByVal strJob As String)
-        Dim objDomain As AppDomain = AppDomain.CreateDomain("XeroOAuth10aJobs", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        CType(objDomain.CreateInstanceAndUnwrap(GetType(DomainJobs).Assembly.FullName, GetType(DomainJobs).FullName), DomainJobs).Run(m_objStandIn, strJob)
     End Sub
 
     ''' <summary>FormDataFile opened to add a Xero file, the connection type picked; the browser's record file is returned.</summary>
@@ -75,7 +56,7 @@ Public Class XeroOAuth10aTests
     ''' <summary>A public file: Browse authorises it (request token, the user's number, access token) and connects to the organisation of the login.</summary>
     <Fact>
     Public Sub PublicDataFileIsAuthorisedAndConnects()
-        InNewDomain("AuthoriseAndConnectPublicDataFile")
+        WebServicesTests.RunInDomain(m_objStandIn, GetType(XeroOAuth10aTests), NameOf(AuthoriseAndConnectPublicDataFile))
     End Sub
 
     Private Sub AuthoriseAndConnectPublicDataFile()
@@ -93,7 +74,7 @@ Public Class XeroOAuth10aTests
     ''' <summary>A private application: its consumer key from the setup page and its RSA key pasted in, Browse connects with RSA-SHA1 signed calls.</summary>
     <Fact>
     Public Sub PrivateApplicationDataFileConnects()
-        InNewDomain("ConnectPrivateApplicationDataFile")
+        WebServicesTests.RunInDomain(m_objStandIn, GetType(XeroOAuth10aTests), NameOf(ConnectPrivateApplicationDataFile))
     End Sub
 
     Private Sub ConnectPrivateApplicationDataFile()
@@ -117,7 +98,7 @@ Public Class XeroOAuth10aTests
     ''' <summary>A number other than the one the login gave is refused for the access token: the error dialog asks for the right number and nothing comes into the form.</summary>
     <Fact>
     Public Sub WrongAuthorisationNumberIsPermissionDenied()
-        InNewDomain("EnterWrongAuthorisationNumber")
+        WebServicesTests.RunInDomain(m_objStandIn, GetType(XeroOAuth10aTests), NameOf(EnterWrongAuthorisationNumber))
     End Sub
 
     Private Sub EnterWrongAuthorisationNumber()
