@@ -17,11 +17,6 @@ Public Class ScreensTests
         Return objAppSpace
     End Function
 
-    ''' <summary>Clicks a button without waiting, since the click may open a modal window.</summary>
-    Private Shared Sub ClickLater(ByVal objForm As Form, ByVal strButton As String)
-        objForm.BeginInvoke(New Action(Sub() FindControl(Of Button)(objForm, strButton).PerformClick()))
-    End Sub
-
     ''' <summary>Answers the message box now shown with the button of that caption; returns its text (Mono's MessageBoxForm keeps it in msgbox_text).</summary>
     Private Shared Function Answer(ByVal strButton As String) As String
         Dim objBox As Form = WaitForForm("MessageBoxForm")

@@ -59,19 +59,6 @@ Public Class SystemAdminTests
         WaitClosed(objForm)
     End Sub
 
-    Private Shared Sub WaitClosed(ByVal objForm As Form)
-        Dim objWatch As Stopwatch = Stopwatch.StartNew
-        Do While objForm.Visible AndAlso Not objForm.IsDisposed
-            Assert.True(objWatch.ElapsedMilliseconds < 30000, objForm.Name & " did not close")
-            Thread.Sleep(100)
-        Loop
-    End Sub
-
-    ''' <summary>Clicks a button without waiting, since the click opens a modal window.</summary>
-    Private Shared Sub ClickLater(ByVal objForm As Form, ByVal strButton As String)
-        objForm.BeginInvoke(New Action(Sub() FindControl(Of Button)(objForm, strButton).PerformClick()))
-    End Sub
-
     ''' <summary>Answers the message box now shown with the button of that caption.</summary>
     Private Shared Sub Answer(ByVal strButton As String)
         Dim objBox As Form = WaitForForm("MessageBoxForm")

@@ -82,4 +82,18 @@ Public Module TestLayout
         objForm.Invoke(objAction)
     End Sub
 
+    ''' <summary>Clicks a button without waiting, since the click may open a modal window.</summary>
+    Public Sub ClickLater(ByVal objForm As Form, ByVal strButton As String)
+        objForm.BeginInvoke(New Action(Sub() FindControl(Of Button)(objForm, strButton).PerformClick()))
+    End Sub
+
+    ''' <summary>Waits until the form has closed; a modal form hides only once its loop has ended.</summary>
+    Public Sub WaitClosed(ByVal objForm As Form)
+        Dim objWatch As Stopwatch = Stopwatch.StartNew
+        Do While objForm.Visible AndAlso Not objForm.IsDisposed
+            Assert.True(objWatch.ElapsedMilliseconds < 30000, objForm.Name & " did not close")
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
 End Module

@@ -206,10 +206,6 @@ Public Class WebServicesTests
         Return File.ReadAllLines(strAddresses).Last()
     End Function
 
-    Friend Shared Sub ClickLater(ByVal objForm As Form, ByVal strButton As String)
-        objForm.BeginInvoke(New Action(Sub() FindControl(Of Button)(objForm, strButton).PerformClick()))
-    End Sub
-
     ''' <summary>Presses the button of that caption on the window of that type now shown; returns the window's title.</summary>
     Private Shared Function Answer(ByVal strButton As String, Optional ByVal strForm As String = "MessageBoxForm") As String
         Dim objBox As Form = WaitForForm(strForm)
@@ -229,14 +225,6 @@ Public Class WebServicesTests
         WaitClosed(objBox)
         Return strTitle
     End Function
-
-    Friend Shared Sub WaitClosed(ByVal objForm As Form)
-        Dim objWatch As Stopwatch = Stopwatch.StartNew
-        Do While objForm.Visible AndAlso Not objForm.IsDisposed
-            Assert.True(objWatch.ElapsedMilliseconds < 30000, objForm.Name & " did not close")
-            Thread.Sleep(100)
-        Loop
-    End Sub
 
     Friend Shared Sub CloseAll()
         For Each objForm As Form In Application.OpenForms.Cast(Of Form).Reverse.ToArray

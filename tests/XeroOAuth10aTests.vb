@@ -39,8 +39,8 @@ Public Class XeroOAuth10aTests
         Assert.StartsWith(m_objStandIn.BaseURL & "/xero/oauth/Authorize?oauth_token=", WebServicesTests.LastAddress(strAddresses))
         Dim strNumber As String = Regex.Match(m_objStandIn.Get_(WebServicesTests.LastAddress(strAddresses)), "<b>(\d+)</b>").Groups(1).Value
         OnForm(objForm, Sub() FindControl(Of TextBox)(objForm, "txtAuthorisationNumber").Text = If(bolRightNumber, strNumber, "0000000"))
-        WebServicesTests.ClickLater(objForm, "cmdOK")
-        WebServicesTests.WaitClosed(objForm)
+        ClickLater(objForm, "cmdOK")
+        WaitClosed(objForm)
     End Sub
 
     ''' <summary>The connection test's success box, the offer of the organisation's name, and the details that came into the form.</summary>
@@ -63,7 +63,7 @@ Public Class XeroOAuth10aTests
         Try
             Dim objForm As Form = Nothing
             Dim strAddresses As String = OpenXeroDataFile(XeroConnectionTypeEnum.Xero10a_Public, objForm)
-            WebServicesTests.ClickLater(objForm, "cmdBrowseXeroDataFile")
+            ClickLater(objForm, "cmdBrowseXeroDataFile")
             Authorise(strAddresses, True)
             AssertConnected(objForm, "Harbour Bakery Pty Ltd", 6, "June")
         Finally
@@ -88,7 +88,7 @@ Public Class XeroOAuth10aTests
                                 FindControl(Of TextBox)(objForm, "txtXeroConsumerKey").Text = strKey
                                 FindControl(Of TextBox)(objForm, "txtXeroRsaSha1PrivateKey").Text = strPem
                             End Sub)
-            WebServicesTests.ClickLater(objForm, "cmdBrowseXeroDataFile")
+            ClickLater(objForm, "cmdBrowseXeroDataFile")
             AssertConnected(objForm, "Ridgeway Consulting Ltd", 3, "March")
         Finally
             WebServicesTests.CloseAll()
@@ -106,7 +106,7 @@ Public Class XeroOAuth10aTests
             Dim objForm As Form = Nothing
             Dim strAddresses As String = OpenXeroDataFile(XeroConnectionTypeEnum.Xero10a_Public, objForm)
             Dim strBefore As String = WebServicesTests.Text(objForm, "txtXeroDataFileCompanyName")
-            WebServicesTests.ClickLater(objForm, "cmdBrowseXeroDataFile")
+            ClickLater(objForm, "cmdBrowseXeroDataFile")
             Authorise(strAddresses, False)
             Assert.Contains("Permission denied. Ensure you entered in the correct authorisation number", DataFileTests.Jobs.Answer("CustomDialogForm", "Cancel"))
             Assert.Equal(strBefore, WebServicesTests.Text(objForm, "txtXeroDataFileCompanyName"))
