@@ -65,6 +65,9 @@ Public Class StartupProcess
 			'copy the ribbon (CUSTOMUI) package
 			Processes.StartupProcesses.CopyRibbonLocally(startPath)
 
+			'confirm the licensing (automatic trial and free edition keys)
+			Data.Configuration.ActiveAppSpace.Singleton().Licensing.ConfirmLicensing2()
+
 			'start the startup workbook and perform further intialisation
 			startupWorkbook.LaunchStartupXls(startPath)
 
