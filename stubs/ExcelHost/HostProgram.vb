@@ -1,12 +1,15 @@
 ' Stands for Excel's program, excel.exe, started as "excel.exe /x <workbook>": it opens the
 ' workbook in the in-memory Excel stand-in, then loads the workbook customization kept beside it
 ' (MelbeTia.Ribbon.xlam with MelbeTia.Ribbon.dll) as VSTO does: its ThisWorkbook is made with the
-' host items, initialised and started, and the ribbon it gives is shown by RibbonForm. Closing
-' the window shuts the customization down and quits.
+' host items, initialised and started, and the ribbon it gives is shown by RibbonForm. Opened
+' with the startup workbook, it then does what that workbook's own start (its macros are not
+' here) does: the active workspace is selected. Closing the window shuts the customization down
+' and quits.
 
 Public Module HostProgram
 
     Private Const CUSTOMIZATION_NAME As String = "MelbeTia.Ribbon"
+    Private Const STARTUP_WORKBOOK_NAME As String = "Startup"
 
     Public Sub Main(ByVal strArgs() As String)
         Dim objApplication As New Excel.Application With {.Visible = True}
@@ -28,6 +31,9 @@ Public Module HostProgram
                 objAddIn = OpenCustomization(objApplication, Path.GetDirectoryName(Path.GetFullPath(strWorkbook)), objCustomization)
                 ' An add-in never becomes the active workbook.
                 objWorkbook.Activate()
+                If objCustomization IsNot Nothing AndAlso String.Equals(Path.GetFileNameWithoutExtension(strWorkbook), STARTUP_WORKBOOK_NAME, StringComparison.OrdinalIgnoreCase) Then
+                    CallHidden(objCustomization, "DotNetBridge_Startup_PromptSelectActiveWorkspace", False, False)
+                End If
             End If
             If objCustomization IsNot Nothing Then objRibbon = CallHidden(objCustomization, "CreateRibbonExtensibilityObject")
         Catch ex As Exception
