@@ -31,11 +31,12 @@ Public Module HostProgram
                 objAddIn = OpenCustomization(objApplication, Path.GetDirectoryName(Path.GetFullPath(strWorkbook)), objCustomization)
                 ' An add-in never becomes the active workbook.
                 objWorkbook.Activate()
-                If objCustomization IsNot Nothing AndAlso String.Equals(Path.GetFileNameWithoutExtension(strWorkbook), STARTUP_WORKBOOK_NAME, StringComparison.OrdinalIgnoreCase) Then
-                    CallHidden(objCustomization, "DotNetBridge_Startup_PromptSelectActiveWorkspace", False, False)
-                End If
             End If
             If objCustomization IsNot Nothing Then objRibbon = CallHidden(objCustomization, "CreateRibbonExtensibilityObject")
+            ' The add-in and its ribbon are loaded before the startup workbook's own start runs.
+            If objCustomization IsNot Nothing AndAlso String.Equals(Path.GetFileNameWithoutExtension(strWorkbook), STARTUP_WORKBOOK_NAME, StringComparison.OrdinalIgnoreCase) Then
+                CallHidden(objCustomization, "DotNetBridge_Startup_PromptSelectActiveWorkspace", False, False)
+            End If
         Catch ex As Exception
             MessageBox.Show(If(ex.InnerException, ex).Message, objApplication.Caption, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
