@@ -99,26 +99,4 @@ Public Class ConfigurationTests
         Assert.Equal(RegistrationKeyResultEnum.Invalid_Serial_Number, objLicensing.ValidateNewRegistrationKey(objKey))
     End Sub
 
-    <Fact>
-    Public Sub FirstStartGrantsAnOpenTrialThatExpires()
-        Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewInstallation()
-        Dim objLicensing As Licensing = objAppSpace.Licensing
-        objLicensing.ConfirmLicensing2()
-
-        Assert.True(objLicensing.IsTrialling)
-        Assert.Equal(1, objAppSpace.RegistrationKeys.TrialCount)
-        Assert.Equal(Date.Today.AddDays(30), objLicensing.LatestTrialExpiryDate.Date)
-
-        ' The trial was started 40 days ago: the next start finds it over.
-        Dim objTrialKey As RegistrationKey = objAppSpace.RegistrationKeys.TrialByPosition(0)
-        objTrialKey.DateActivated = Date.Now.AddDays(-40)
-        Assert.True(objAppSpace.RegistrationKeys.SaveRegistrationKey(objTrialKey))
-
-        objAppSpace.Populate(True)
-        objLicensing.ConfirmLicensing2()
-        Assert.False(objLicensing.IsTrialling)
-        Assert.True(objAppSpace.RegistrationKeys.TrialByPosition(0).IsExpired)
-        Assert.Equal(1, objAppSpace.RegistrationKeys.TrialCount)
-    End Sub
-
 End Class

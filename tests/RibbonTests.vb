@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Threading
 Imports MelbeTia.Data.Configuration
-Imports MelbeTia.Processes
 
 ''' <summary>
 ''' The workbook customization (003) in the Excel host (excel.exe): its ribbon shown in the host
@@ -47,7 +46,8 @@ Public Class RibbonTests
     <Fact>
     Public Sub RibbonAppearsInTheHostWindowWithItsCallbacksRead()
         WithHost(Sub(objHost)
-                     Assert.Equal("Excel - Startup.xlsb", objHost.Text(Nothing))
+                     ' The caption names the licence Startup issued: the automatic trial of the standard edition.
+                     Assert.Matches("^BudgetLink Standard v[0-9.]+ \(On Trial\) - Startup\.xlsb$", objHost.Text(Nothing))
                      ' ThisWorkbook's Startup handed the customization the Excel application.
                      Assert.True(objHost.HasExcelApplication)
                      ' Ribbon_Load activates the functions tab, labelled with the product's short name.
@@ -92,7 +92,6 @@ Public Class RibbonTests
     <Fact>
     Public Sub ManageWorkspacesOpensItsScreen()
         WithHost(Sub(objHost)
-                     objHost.MakeActiveWorkspace("Budgets")
                      If Not objHost.Tabs.Contains("tabMelbeTiaSettings") Then objHost.Click("btnSettingsRibbon")
                      Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManageWorkspaces", "FormWorkspaces.cmdCancel"))
                  End Sub)
@@ -101,7 +100,6 @@ Public Class RibbonTests
     <Fact>
     Public Sub SettingsScreensOpenFromTheRibbonAndCloseByTheirButtons()
         WithHost(Sub(objHost)
-                     objHost.MakeActiveWorkspace("Budgets")
                      If Not objHost.Tabs.Contains("tabMelbeTiaSettings") Then objHost.Click("btnSettingsRibbon")
                      Dim strButtons() As String = objHost.ShownButtons("tabMelbeTiaSettings")
                      ' With no data file, or no data warehouse of the user's own, the screen first offers to add one.
@@ -120,7 +118,6 @@ Public Class RibbonTests
         Dim strMail As String = NewTempFolder()
         Environment.SetEnvironmentVariable("MELBETIA_MAIL_FOLDER", strMail)
         WithHost(Sub(objHost)
-                     objHost.MakeActiveWorkspace("Budgets")
                      objHost.WriteLogs("GetData 1.log", "AutoUpload 1.log")
                      If Not objHost.Tabs.Contains("tabMelbeTiaUtilities") Then objHost.Click("btnUtilitiesRibbon")
                      ' Logs of both folders are offered, the last by name ticked; the user picks the other.
@@ -140,7 +137,6 @@ Public Class RibbonTests
     <Fact>
     Public Sub WorkbookFunctionsAnswerWithTheMenuAndTheWorkspaces()
         WithHost(Sub(objHost)
-                     objHost.MakeActiveWorkspace("Budgets")
                      Dim strSession As String = CStr(objHost.CallWorkbook("MenuSessionID"))
                      Assert.NotEqual("", strSession)
                      ' The macros count from 1: item 1 is the menu item Menu.ini names, item 2 its sheet.
@@ -180,9 +176,19 @@ Public Class ExcelHostDriver
     Private m_objThread As Thread
     Private m_objForm As Form
 
+    ''' <summary>
+    ''' Starts the host as Startup leaves the installation, with the licences it issues itself (free
+    ''' edition, open trial); the startup workbook's start asks for the first workspace's name, and
+    ''' the user gives "Budgets", which becomes the active workspace.
+    ''' </summary>
     Public Sub Start(ByVal strWorkbook As String)
+        AppSpaceFileSystem.SetSystemFolder(Path.GetDirectoryName(strWorkbook) & "/")
+        ActiveAppSpace.Singleton.Licensing.ConfirmLicensing2()
         Dim objMain As MethodInfo = [Assembly].LoadFrom(InstallFolder() & "System/excel.exe").EntryPoint
         m_objThread = StartUiThread(Sub() objMain.Invoke(Nothing, New Object() {New String() {"/x", strWorkbook}}))
+        Dim frmName As Form = WaitForForm("TextDialogForm")
+        OnForm(frmName, Sub() FindControl(Of TextBox)(frmName, "txtValue").Text = "Budgets")
+        ClickLater(frmName, "cmdOK")
         m_objForm = WaitForForm("RibbonForm")
     End Sub
 
@@ -260,25 +266,6 @@ Public Class ExcelHostDriver
             Directory.CreateDirectory(strLog(0))
             File.WriteAllText(strLog(0) & strLog(1), strLog(1))
         Next
-    End Sub
-
-    ''' <summary>
-    ''' A workspace made in the host's installation, its data warehouses installed, made the active
-    ''' one, with the licences startup issues itself (free edition, open trial).
-    ''' </summary>
-    Public Sub MakeActiveWorkspace(ByVal strName As String)
-        Dim objAppSpace As ActiveAppSpace = ActiveAppSpace.Singleton
-        objAppSpace.Licensing.ConfirmLicensing2()
-        Dim objWorkspace As Workspace = objAppSpace.Workspaces.CreateNewWorkspace()
-        objWorkspace.WorkspaceName = strName
-        objWorkspace.WorkspacePath = strName
-        objWorkspace.WorkspaceUNCPath = strName
-        Assert.True(objAppSpace.Workspaces.Save(objWorkspace))
-        objAppSpace.Workspaces.Add(objWorkspace)
-        objAppSpace.Workspaces.ActiveWorkspace = objWorkspace
-        Directory.CreateDirectory(MelbeTia.Data.Workspace.WorkspaceFileSystem.GetWorkspaceFolder(objWorkspace))
-        Assert.True(WorkspaceProcessor.InstallDataWarehouses(objWorkspace))
-        Assert.True(WorkspaceProcessor.SetActiveWorkspace(objWorkspace, False, True))
     End Sub
 
     ''' <summary>Calls a public function of the customization's automation object late-bound, as the workbook's macros do.</summary>

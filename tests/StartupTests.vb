@@ -6,8 +6,9 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' The programs of the ribbon path run as processes from a fresh install layout: Startup (014)
-''' starting Excel with the startup workbook, GetData (023) running its macros in a hidden Excel,
-''' and the e-mail sender (MelbeTia.Email.exe) handing a message on to the mail folder.
+''' issuing the automatic trial and starting Excel with the startup workbook, GetData (023)
+''' running its macros in a hidden Excel, and the e-mail sender (MelbeTia.Email.exe) handing a
+''' message on to the mail folder.
 ''' </summary>
 Public Class StartupTests
 
@@ -32,9 +33,8 @@ Public Class StartupTests
         Return strSystem
     End Function
 
-    <Fact>
-    Public Sub StartupStartsExcelWithTheStartupWorkbook()
-        Dim strSystem As String = NewInstallation()
+    ''' <summary>Runs the installation's Startup to its end; returns the command line the Excel host was started with.</summary>
+    Private Shared Function RunStartup(ByVal strSystem As String) As String
         ' Mono's shell execute finds excel.exe in the current folder: a marker program stands for the host there.
         Dim strBin As String = NewTempFolder()
         WriteMarkerProgram(strBin & "excel.exe")
@@ -45,7 +45,33 @@ Public Class StartupTests
             Assert.Equal(0, objProcess.ExitCode)
         End Using
         Assert.True(WaitForFile(strBin & "started.txt"))
-        Assert.Equal("/x " & strSystem & "Startup.xlsb", File.ReadAllText(strBin & "started.txt"))
+        Return File.ReadAllText(strBin & "started.txt")
+    End Function
+
+    <Fact>
+    Public Sub StartupStartsExcelWithTheStartupWorkbook()
+        Dim strSystem As String = NewInstallation()
+        Assert.Equal("/x " & strSystem & "Startup.xlsb", RunStartup(strSystem))
+    End Sub
+
+    <Fact>
+    Public Sub FirstStartIssuesTheTrialAndAStartAfterItEndsIssuesNoOther()
+        Dim strSystem As String = NewInstallation()
+        RunStartup(strSystem)
+        Dim objAppSpace As ActiveAppSpace = ActiveAppSpace.Singleton
+        objAppSpace.Populate(True)
+        Assert.True(objAppSpace.Licensing.IsTrialling)
+        Assert.Equal(Date.Today.AddDays(30), objAppSpace.Licensing.LatestTrialExpiryDate.Date)
+
+        ' The trial was started 40 days ago: the next start finds it over and issues no new one.
+        Dim objTrialKey As RegistrationKey = objAppSpace.RegistrationKeys.TrialByPosition(0)
+        objTrialKey.DateActivated = Date.Now.AddDays(-40)
+        Assert.True(objAppSpace.RegistrationKeys.SaveRegistrationKey(objTrialKey))
+        RunStartup(strSystem)
+        objAppSpace.Populate(True)
+        Assert.False(objAppSpace.Licensing.IsTrialling)
+        Assert.Equal(1, objAppSpace.RegistrationKeys.TrialCount)
+        Assert.True(objAppSpace.RegistrationKeys.TrialByPosition(0).IsExpired)
     End Sub
 
     <Theory>
