@@ -227,6 +227,7 @@ Public Class DataFileTests
                     Case DataFileTypeEnum.MYOBEXO
                         ' The SQL Server stand-in keeps each catalog as a file of its folder.
                         Environment.SetEnvironmentVariable(ADODB.Connection.SQL_SERVER_FOLDER_VARIABLE, NewTempFolder())
+                        NewSqlServerCatalog(strPath)
                         NewCompanyFile("", "Harbour Traders Pty Ltd", ConnectionStringWrapper.CreateSQLServerOLEDBConnectionString("localhost", strPath, "", "", True))
                         OnForm(frmFile, Sub()
                                             FindControl(Of TextBox)(frmFile, "txtEXOServerName").Text = "localhost"

@@ -126,8 +126,15 @@ Public Class DatabaseTests
     <Fact>
     Public Sub WarehouseTableIsCreatedFromItsDefinitionInASqlServerCatalog()
         Dim objDefinitions As ADOConnection = OpenDatabase(NewDatabase("Definitions.mdb"))
-        Environment.SetEnvironmentVariable(ADODB.Connection.SQL_SERVER_FOLDER_VARIABLE, NewTempFolder())
+        Dim strServer As String = NewTempFolder()
+        Environment.SetEnvironmentVariable(ADODB.Connection.SQL_SERVER_FOLDER_VARIABLE, strServer)
         Dim objWarehouse As New ADOConnection With {.ConnectionString = ConnectionStringWrapper.CreateSQLServerOLEDBConnectionString("SQLOLEDB", "server", "Warehouse", "user", "password", False)}
+        ' A catalog not yet made is refused as the server's login refuses it, and nothing is left.
+        Dim objErrors As ADODB.Errors = Nothing
+        Assert.False(objWarehouse.OpenConnection(objErrors))
+        Assert.Equal("Cannot open database ""Warehouse"" requested by the login. The login failed.", objErrors(0).Description)
+        Assert.Empty(Directory.GetFiles(strServer))
+        NewSqlServerCatalog("Warehouse")
         Assert.True(objWarehouse.OpenConnection())
 
         Assert.False(objWarehouse.VerifyTable(objDefinitions, "Items", "Items_1"))

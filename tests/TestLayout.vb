@@ -19,6 +19,14 @@ Public Module TestLayout
         Return strFolder
     End Function
 
+    ''' <summary>A catalog of the SQL Server stand-in, made as on a server: CREATE DATABASE sent through master.</summary>
+    Public Sub NewSqlServerCatalog(ByVal strCatalog As String)
+        Dim objServer As New MelbeTia.Core.ADO.ADOConnection With {.ConnectionString = MelbeTia.Core.ADO.ConnectionStringWrapper.CreateSQLServerOLEDBConnectionString("localhost", "master", "", "", True)}
+        Assert.True(objServer.OpenConnection())
+        Assert.True(objServer.RunStatement("CREATE DATABASE " & strCatalog))
+        objServer.CloseConnection()
+    End Sub
+
     ''' <summary>A small program standing for an installation's MelbeTia.Startup.exe: it notes its start beside itself, whole once the file is there.</summary>
     Public Sub WriteMarkerProgram(ByVal strExePath As String)
         Dim objParameters As New CompilerParameters With {.GenerateExecutable = True, .OutputAssembly = strExePath}

@@ -5,7 +5,8 @@
 ' - ODBC strings (Driver=..., DSN=..., Provider=MSDASQL) are handed on to System.Data.Odbc (unixODBC).
 ' - SQL Server (the other OLE DB providers: SQLOLEDB and the SQL Server clients; ODBC drivers named
 '   "...SQL Server...") keeps each catalog as the SQLite file <Initial Catalog or Database>.db in the
-'   folder named by the MELBETIA_SQLSERVER_FOLDER environment variable (default: <temp>/MelbeTia SQL Server/).
+'   folder named by the MELBETIA_SQLSERVER_FOLDER environment variable (default: <temp>/MelbeTia SQL Server/),
+'   made by CREATE DATABASE (master is always there); another catalog is refused as SQL Server's login refuses it.
 ' - A linked Jet table is a row of MSysLinkedTables (Name, DatabasePath, ForeignName); each open
 '   attaches the linked file and shows the table as a temporary view of that name.
 Imports System.Text.RegularExpressions
@@ -112,9 +113,15 @@ Namespace ADODB
             Return """" & strName & """"
         End Function
 
-        ''' <summary>The Jet SQL the product sends, in SQLite's form: DELETE * / DELETE t.* FROM, AutoNumber (COUNTER) columns and seeds, #m/d/yyyy# dates, the reserved word Order as a qualified column name.</summary>
+        ''' <summary>The Jet SQL the product sends, in SQLite's form: DELETE * / DELETE t.* FROM, AutoNumber (COUNTER) columns and seeds, #m/d/yyyy# dates, the reserved word Order as a qualified column name.
+        ''' SQL Server's CREATE DATABASE makes the catalog's file.</summary>
         Friend Function Translate(ByVal strSQL As String) As String
             If Not IsSqlite Then Return strSQL
+            Dim objCreate As Match = Regex.Match(strSQL, "^\s*CREATE DATABASE \[?(\w+)\]?\s*$", RegexOptions.IgnoreCase)
+            If objCreate.Success AndAlso Not Regex.IsMatch(ConnectionString, "Provider\s*=\s*Microsoft\.(Jet|ACE)\.OLEDB", RegexOptions.IgnoreCase) Then
+                If File.Exists(CatalogPath(objCreate.Groups(1).Value)) Then Throw New Exception("Database '" & objCreate.Groups(1).Value & "' already exists. Choose a different database name.")
+                Return "ATTACH DATABASE '" & CatalogPath(objCreate.Groups(1).Value).Replace("'", "''") & "' AS new_catalog; DETACH DATABASE new_catalog"
+            End If
             strSQL = Regex.Replace(strSQL, "\.(Order)\b", ".[$1]", RegexOptions.IgnoreCase)
             strSQL = Regex.Replace(strSQL, "^(\s*DELETE)\s+(\[?\w+\]?\.)?\*\s+FROM\b", "$1 FROM", RegexOptions.IgnoreCase)
             If Regex.IsMatch(strSQL, "^\s*CREATE TABLE", RegexOptions.IgnoreCase) Then
@@ -155,12 +162,20 @@ Namespace ADODB
                 objParts.Remove("Provider")
                 Return New OdbcConnection(String.Join(";", objParts.Select(Function(p) p.Key & "=" & p.Value)))
             Else
-                Dim strFolder As String = Environment.GetEnvironmentVariable(SQL_SERVER_FOLDER_VARIABLE)
-                If String.IsNullOrEmpty(strFolder) Then strFolder = Path.Combine(Path.GetTempPath, "MelbeTia SQL Server")
-                Directory.CreateDirectory(strFolder)
-                objBuilder.DataSource = Path.Combine(strFolder, If(objParts.ContainsKey("Initial Catalog"), objParts("Initial Catalog"), objParts("Database")) & ".db")
+                Dim strCatalog As String = If(objParts.ContainsKey("Initial Catalog"), objParts("Initial Catalog"), objParts("Database"))
+                objBuilder.DataSource = CatalogPath(strCatalog)
+                ' As SQL Server: only master and the catalogs that CREATE DATABASE made are there.
+                If Not File.Exists(objBuilder.DataSource) AndAlso Not strCatalog.Equals("master", StringComparison.OrdinalIgnoreCase) Then Throw New Exception("Cannot open database """ & strCatalog & """ requested by the login. The login failed.")
             End If
             Return New SqliteConnection(objBuilder.ConnectionString)
+        End Function
+
+        ''' <summary>The SQLite file that keeps a SQL Server catalog.</summary>
+        Friend Shared Function CatalogPath(ByVal strCatalog As String) As String
+            Dim strFolder As String = Environment.GetEnvironmentVariable(SQL_SERVER_FOLDER_VARIABLE)
+            If String.IsNullOrEmpty(strFolder) Then strFolder = Path.Combine(Path.GetTempPath, "MelbeTia SQL Server")
+            Directory.CreateDirectory(strFolder)
+            Return Path.Combine(strFolder, strCatalog & ".db")
         End Function
 
         ''' <summary>Shows each linked table of a SQLite file as a temporary view over its attached file.</summary>
