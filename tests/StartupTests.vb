@@ -69,7 +69,7 @@ Public Class StartupTests
         MelbeTia.Core._Constants.EXECUTING_ASSEMBLY_PATH = InstallFolder() & "System/"
         Try
             Dim objEmail As New EmailWrapper With {.EmailTo = "support@vendor.example", .Subject = "BudgetLink Get Data Log",
-                                                   .Body = "Here is the log file.", .Attachments = {strFolder & "GetData 1.log"}}
+                                                   .Body = "Hello," & Environment.NewLine & "Here is the log file." & Environment.NewLine & "Support", .Attachments = {strFolder & "GetData 1.log"}}
             objEmail.SendMail(True)
         Finally
             MelbeTia.Core._Constants.EXECUTING_ASSEMBLY_PATH = ""
@@ -80,7 +80,8 @@ Public Class StartupTests
         Dim strText As String = File.ReadAllText(strMessage & "message.txt")
         Assert.Contains("To: support@vendor.example", strText)
         Assert.Contains("Subject: BudgetLink Get Data Log", strText)
-        Assert.Contains("Here is the log file.", strText)
+        ' The body keeps its three lines.
+        Assert.Contains("Hello," & Environment.NewLine & "Here is the log file." & Environment.NewLine & "Support", strText)
     End Sub
 
 End Class

@@ -86,10 +86,9 @@ Public Class EmailWrapper
                 If strLines.Length > 4 Then m_strSubject = strLines(4).Trim()
 
                 m_strBody = ""
-                ' Body lines are joined without line breaks, so a multi-line body does not come
-                ' back as it was written.
                 For intLoop = 5 To strLines.GetUpperBound(0)
                     strLine = strLines(intLoop)
+                    If intLoop > 5 Then m_strBody &= System.Environment.NewLine
                     m_strBody &= strLine
                 Next
             End If
