@@ -7,4 +7,4 @@ packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //'
 export MONO_IOMAP=all
 # The machine part of Mono's registry (HKEY_CLASSES_ROOT, HKEY_LOCAL_MACHINE) kept to this run.
 export MONO_REGISTRY_PATH=$(mktemp -d)
-xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" out/tests/MelbeTia.Tests.dll -noshadow -parallel none "$@"
+xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/bin/MelbeTia.Tests.dll -noshadow -parallel none "$@"

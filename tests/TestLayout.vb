@@ -8,9 +8,9 @@ Imports System.Threading
 ''' </summary>
 Public Module TestLayout
 
-    ''' <summary>The main folder of the built install layout: the launcher, with System\ below it.</summary>
+    ''' <summary>The main folder of the built install layout (out/ of the checkout, the tests being built in tests/bin/): the launcher, with System\ below it.</summary>
     Public Function InstallFolder() As String
-        Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(TestLayout).Assembly.Location), "..")) & "/"
+        Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(TestLayout).Assembly.Location), "../../out")) & "/"
     End Function
 
     Public Function NewTempFolder() As String
