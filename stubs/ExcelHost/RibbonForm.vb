@@ -1,6 +1,8 @@
 ' Stands for Excel's window with its ribbon: the tabs, groups and buttons of the customization's
 ' ribbon XML (GetCustomUI) shown as a TabControl of group boxes holding buttons, each wired to the
 ' callbacks it names on the ribbon object (onAction, getLabel, getVisible, getEnabled, getImage).
+' As on Office's ribbon, a large button takes a column of its group and small ones (a 16-pixel
+' image beside the label) stack three to a column, so that a tab's groups fit the window's width.
 ' As IRibbonUI, Invalidate reads the get callbacks again and ActivateTab selects a tab. The window
 ' closes when the customization's workbook is closed.
 
@@ -16,11 +18,13 @@ Public Class RibbonForm
     Private m_dicElements As New Dictionary(Of Control, XElement)
     Private WithEvents tabRibbon As New TabControl With {.Name = "tabRibbon", .Dock = DockStyle.Top, .Height = 150}
     Private WithEvents tmrAddIn As New Timer With {.Interval = 250}
+    Private m_lstShown As New HashSet(Of Control)
+    Private Const SMALL_BUTTON_HEIGHT As Integer = 24
 
     Public Sub New(ByVal objApplication As Excel.Application, ByVal objRibbon As Object, ByVal objAddIn As Excel.Workbook)
         Dim xNamespace As XNamespace
         Dim pnlGroups As FlowLayoutPanel
-        Dim pnlButtons As FlowLayoutPanel
+        Dim pnlButtons As Panel
 
         m_objApplication = objApplication
         m_objRibbon = objRibbon
@@ -41,13 +45,13 @@ Public Class RibbonForm
             m_lstTabPages.Add(objPage)
             m_dicElements.Add(objPage, xTab)
             For Each xGroup As XElement In xTab.Elements(xNamespace + "group")
-                Dim grpGroup As New GroupBox With {.Name = ControlId(xGroup), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
-                pnlButtons = New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
+                Dim grpGroup As New GroupBox With {.Name = ControlId(xGroup)}
+                pnlButtons = New Panel With {.Location = New Point(3, 16)}
                 grpGroup.Controls.Add(pnlButtons)
                 pnlGroups.Controls.Add(grpGroup)
                 m_dicElements.Add(grpGroup, xGroup)
                 For Each xButton As XElement In xGroup.Elements(xNamespace + "button")
-                    Dim cmdButton As New Button With {.Name = ControlId(xButton), .AutoSize = True, .TextImageRelation = TextImageRelation.ImageAboveText}
+                    Dim cmdButton As New Button With {.Name = ControlId(xButton), .TextImageRelation = If(xButton.@size = "large", TextImageRelation.ImageAboveText, TextImageRelation.ImageBeforeText)}
                     AddHandler cmdButton.Click, Sub(sender, e) Callback(m_dicElements(DirectCast(sender, Control)), "onAction", Nothing)
                     pnlButtons.Controls.Add(cmdButton)
                     m_dicElements.Add(cmdButton, xButton)
@@ -76,19 +80,62 @@ Public Class RibbonForm
             Dim xElement As XElement = objPair.Value
             objPair.Key.Text = CStr(Callback(xElement, "getLabel", If(xElement.@label, If(xElement.@idMso, "").Replace("Tab", ""))))
             objPair.Key.Enabled = CBool(Callback(xElement, "getEnabled", True))
-            If TypeOf objPair.Key Is Button Then DirectCast(objPair.Key, Button).Image = CType(Callback(xElement, "getImage", Nothing), Image)
+            If TypeOf objPair.Key Is Button Then DirectCast(objPair.Key, Button).Image = ButtonImage(xElement, CType(Callback(xElement, "getImage", Nothing), Image))
             If TypeOf objPair.Key Is TabPage Then
                 If CBool(Callback(xElement, "getVisible", True)) Then lstVisible.Add(DirectCast(objPair.Key, TabPage))
             Else
-                objPair.Key.Visible = CBool(Callback(xElement, "getVisible", True))
+                ' Visible reads False while the tab is not shown: the layout goes by what the callback said.
+                If CBool(Callback(xElement, "getVisible", True)) Then m_lstShown.Add(objPair.Key) Else m_lstShown.Remove(objPair.Key)
+                objPair.Key.Visible = m_lstShown.Contains(objPair.Key)
             End If
+        Next
+        For Each pnlButtons As Panel In m_dicElements.Keys.OfType(Of GroupBox).Select(Function(x) x.Controls(0))
+            LayOutButtons(pnlButtons)
         Next
 
         If Not lstVisible.SequenceEqual(tabRibbon.TabPages.Cast(Of TabPage)) Then
+            ' The clicked button's focus leaves the pages first: Mono's TabControl fails when a page
+            ' holding the focus is removed.
+            Me.ActiveControl = tabRibbon
             tabRibbon.TabPages.Clear()
             tabRibbon.TabPages.AddRange(lstVisible.ToArray)
             If lstVisible.Contains(objSelected) Then tabRibbon.SelectedTab = objSelected
         End If
+    End Sub
+
+    ''' <summary>
+    ''' A small button's image at Office's small size, 16 pixels.
+    ''' </summary>
+    Private Shared Function ButtonImage(ByVal xButton As XElement, ByVal objImage As Image) As Image
+        If objImage Is Nothing OrElse xButton.@size = "large" Then Return objImage
+        Return New Bitmap(objImage, 16, 16)
+    End Function
+
+    ''' <summary>
+    ''' Places a group's shown buttons in columns, as Office's ribbon does: a large button takes a
+    ''' column of its own, small buttons stack three to a column. The group takes the buttons' width.
+    ''' </summary>
+    Private Sub LayOutButtons(ByVal pnlButtons As Panel)
+        Dim intX As Integer = 0
+        Dim intRow As Integer = 0
+        Dim intColumnWidth As Integer = 0
+
+        For Each cmdButton As Button In pnlButtons.Controls.OfType(Of Button).Where(AddressOf m_lstShown.Contains)
+            Dim bolLarge As Boolean = (m_dicElements(cmdButton).@size = "large")
+            If intRow > 0 AndAlso (bolLarge OrElse intRow = 3) Then
+                intX += intColumnWidth + 3
+                intRow = 0
+                intColumnWidth = 0
+            End If
+            ' The label's width, and a small button's image beside it (Mono's PreferredSize leaves the image out).
+            cmdButton.Size = New Size(TextRenderer.MeasureText(cmdButton.Text, cmdButton.Font).Width + 16 + If(bolLarge OrElse cmdButton.Image Is Nothing, 0, 20),
+                                      If(bolLarge, 3 * SMALL_BUTTON_HEIGHT + 6, SMALL_BUTTON_HEIGHT))
+            cmdButton.Location = New Point(intX, intRow * (SMALL_BUTTON_HEIGHT + 3))
+            intColumnWidth = Math.Max(intColumnWidth, cmdButton.Width)
+            intRow = If(bolLarge, 3, intRow + 1)
+        Next
+        pnlButtons.Size = New Size(intX + intColumnWidth, 3 * SMALL_BUTTON_HEIGHT + 6)
+        pnlButtons.Parent.Size = New Size(pnlButtons.Width + 6, pnlButtons.Height + 22)
     End Sub
 
     ''' <summary>
