@@ -3,12 +3,10 @@ Imports System.Reflection
 ''' <summary>The launcher (010): installations found, sorted, picked, remembered and started.</summary>
 Public Class LauncherTests
 
-    ''' <summary>A main folder holding the built launcher and two installations.</summary>
+    ''' <summary>A main folder holding the built launcher alone, as Setup installs it (the kernel32 stand-in found where it is installed), and two installations.</summary>
     Private Shared Function NewMainFolder() As String
         Dim strMain As String = NewTempFolder()
-        For Each strFile As String In New String() {"MelbeTia.Launcher.exe", "libkernel32.so"}
-            File.Copy(InstallFolder() & strFile, strMain & strFile)
-        Next
+        File.Copy(InstallFolder() & "MelbeTia.Launcher.exe", strMain & "MelbeTia.Launcher.exe")
         For Each strVersion As String In New String() {"1.5", "2.0"}
             Directory.CreateDirectory(strMain & strVersion & "/Products/System")
             WriteMarkerProgram(strMain & strVersion & "/MelbeTia.Startup.exe")

@@ -1,6 +1,7 @@
 /*
  * Stand-in for the Windows kernel32 functions that the product declares (Lib "kernel32").
- * Mono resolves "kernel32" to libkernel32.so beside the assembly; the build makes it with gcc.
+ * Mono resolves "kernel32" to libkernel32.so beside the assembly, else in the system's library
+ * folder; the build makes it with gcc beside every output, the README's install step in /usr/local/lib.
  * Only the called functions are here, doing the real work: INI files are really read and
  * written (Windows profile-string rules: case-insensitive sections and keys, values trimmed,
  * NULL key or value deletes), ticks come from the monotonic clock, the system time from the
