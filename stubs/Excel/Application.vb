@@ -2,7 +2,8 @@
 ' spreadsheet application holding the workbooks, sheets, names and values the code puts there.
 ' CreateObject("Excel.Application") finds it by its ProgId. Macros of workbooks (Run) can't be
 ' executed here: a login prompt answers as a workbook with security off does (logged in), any
-' other macro does nothing and returns Nothing.
+' other macro does nothing and returns Nothing. Of the functions of the product's VBA workbook,
+' "Book.xls!GetSystemFolder()" answers the folder that the open workbook it names lies in.
 
 Imports System.Globalization
 Imports System.Runtime.InteropServices
@@ -112,6 +113,9 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Property
 
         Public Function Evaluate(ByVal Name As Object) As Object
+            Dim objMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(CStr(Name), "^'?(.+?)'?!GetSystemFolder\(\)$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            Dim objWorkbook As Workbook = If(objMatch.Success, m_objWorkbooks.m_lstWorkbooks.Find(Function(x) String.Compare(x.Name, objMatch.Groups(1).Value, True) = 0), Nothing)
+            If objWorkbook IsNot Nothing Then Return objWorkbook.FullName.Substring(0, Math.Max(0, objWorkbook.FullName.Length - objWorkbook.Name.Length - 1))
             Return EvaluateOn(TryCast(ActiveSheet, Worksheet), CStr(Name))
         End Function
 

@@ -1,6 +1,7 @@
 ' Stand-in for Excel's Workbooks, Workbook, Windows and document properties
-' (Microsoft.Office.Interop.Excel). Open takes the named file as an empty in-memory workbook with
-' one sheet; nothing is read from or written to the file.
+' (Microsoft.Office.Interop.Excel). Open takes the named file as an empty in-memory workbook: its
+' sheets named as in the file where it is an Office Open XML workbook, else one sheet; nothing else
+' is read from the file and nothing is written to it.
 
 Imports System.Runtime.InteropServices
 
@@ -91,8 +92,27 @@ Namespace Global.Microsoft.Office.Interop.Excel
             m_objNames = New Names
             m_objSheets = New Sheets(Me)
             m_objWindows.m_lstWindows.Add(New Window)
-            m_objActiveSheet = m_objSheets.AddSheet("Sheet1")
+            For Each strSheet As String In SheetNames(strFullName)
+                m_objSheets.AddSheet(strSheet)
+            Next
+            m_objActiveSheet = m_objSheets.m_lstSheets(0)
         End Sub
+
+        ''' <summary>
+        ''' The sheets an Office Open XML workbook names in xl/workbook.xml; any other file (an empty
+        ''' placeholder) or a new workbook has one, Sheet1.
+        ''' </summary>
+        Private Shared Function SheetNames(ByVal strFile As String) As String()
+            Try
+                Using objPackage As System.IO.Compression.ZipArchive = System.IO.Compression.ZipFile.OpenRead(strFile)
+                    Using objStream As System.IO.Stream = objPackage.GetEntry("xl/workbook.xml").Open
+                        Return XDocument.Load(objStream).Descendants.Where(Function(x) x.Name.LocalName = "sheet").Select(Function(x) x.@name).ToArray
+                    End Using
+                End Using
+            Catch ex As Exception
+                Return {"Sheet1"}
+            End Try
+        End Function
 
         Public ReadOnly Property Application As Application
             Get

@@ -1,5 +1,6 @@
 ' Stands for Excel's program, excel.exe, started as "excel.exe /x <workbook>": it opens the
-' workbook in the in-memory Excel stand-in, then loads the workbook customization kept beside it
+' workbook in the in-memory Excel stand-in (and BudgetLink.xls beside it, as the startup workbook's
+' start does), then loads the workbook customization kept beside it
 ' (MelbeTia.Ribbon.xlam with MelbeTia.Ribbon.dll) as VSTO does: its ThisWorkbook is made with the
 ' host items, initialised and started, and the ribbon it gives is shown by RibbonForm. Closing
 ' the window shuts the customization down and quits.
@@ -25,6 +26,8 @@ Public Module HostProgram
         Try
             If strWorkbook.Length > 0 Then
                 objWorkbook = objApplication.Workbooks.Open(strWorkbook)
+                ' As the startup workbook's start does, the product's VBA workbook beside it is opened too.
+                If File.Exists(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(strWorkbook)), "BudgetLink.xls")) Then objApplication.Workbooks.Open(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(strWorkbook)), "BudgetLink.xls"))
                 objAddIn = OpenCustomization(objApplication, Path.GetDirectoryName(Path.GetFullPath(strWorkbook)), objCustomization)
                 ' An add-in never becomes the active workbook.
                 objWorkbook.Activate()
