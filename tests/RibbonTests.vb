@@ -9,8 +9,8 @@ Imports MelbeTia.Processes
 ''' </summary>
 Public Class RibbonTests
 
-    ''' <summary>A fresh system folder: the built configuration, the startup workbook, the ribbon workbook with its customization and the e-mail sender.</summary>
-    Private Shared Function NewStartupWorkbook() As String
+    ''' <summary>A fresh system folder: the built configuration, the startup and ribbon workbooks with the customization and the e-mail sender; on request the product's and the menu workbook and a system admin guide.</summary>
+    Private Shared Function NewStartupWorkbook(ByVal bolProductWorkbooks As Boolean) As String
         Dim strSystem As String = NewTempFolder() & "System/"
         Dim strSource As String = InstallFolder() & "System/Resources/"
         For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)
@@ -18,8 +18,9 @@ Public Class RibbonTests
             Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
             File.Copy(strFile, strTarget)
         Next
-        For Each strFile As String In {"MelbeTia.Ribbon.dll", "MelbeTia.Email.exe", "MelbeTia.Core.dll"}
-            File.Copy(InstallFolder() & "System/" & strFile, strSystem & strFile)
+        For Each strFile As String In {"MelbeTia.Ribbon.dll", "MelbeTia.Email.exe", "MelbeTia.Core.dll"}.Concat(If(bolProductWorkbooks, {"BudgetLink.xls", "Menu.xlsm", "Help/SystemAdmin.pdf"}, {}))
+            Directory.CreateDirectory(Path.GetDirectoryName(strSystem & strFile))
+            If strFile.EndsWith(".pdf") Then File.WriteAllText(strSystem & strFile, "") Else File.Copy(InstallFolder() & "System/" & strFile, strSystem & strFile)
         Next
         File.Copy(InstallFolder() & "System/MelbeTia.Ribbon.xlam", strSystem & "MelbeTia.Ribbon.xlam")
         File.WriteAllText(strSystem & "Startup.xlsb", "")
@@ -32,11 +33,11 @@ Public Class RibbonTests
     ''' Runs the host on a fresh installation, in an application domain of its own as VSTO gives each
     ''' customization (its Globals take their values once a domain), and unloads it after.
     ''' </summary>
-    Private Shared Sub WithHost(ByVal objTest As Action(Of ExcelHostDriver))
+    Private Shared Sub WithHost(ByVal objTest As Action(Of ExcelHostDriver), Optional ByVal bolProductWorkbooks As Boolean = False)
         Dim objDomain As AppDomain = AppDomain.CreateDomain("excel", Nothing, New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory})
         Dim objHost As ExcelHostDriver = CType(objDomain.CreateInstanceAndUnwrap(GetType(ExcelHostDriver).Assembly.FullName, GetType(ExcelHostDriver).FullName), ExcelHostDriver)
         Try
-            objHost.Start(NewStartupWorkbook())
+            objHost.Start(NewStartupWorkbook(bolProductWorkbooks))
             objTest(objHost)
         Finally
             objHost.Quit()
@@ -156,6 +157,27 @@ Public Class RibbonTests
                      Assert.Equal("", objHost.CallWorkbook("WorkspaceName", "", 2))
                      Assert.Equal("Budgets", objHost.CallWorkbook("ActiveWorkspaceName", ""))
                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReportsOpensTheMenuWorkbookOfTheSystemFolderAtItsMenuSheet()
+        WithHost(Sub(objHost)
+                     Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnReports"))
+                     Assert.Equal("Menu.xlsm!Menu", objHost.ActiveSheet)
+                 End Sub, True)
+    End Sub
+
+    <Fact>
+    Public Sub SystemAdminGuideOpensTheGuideOfTheSystemFolder()
+        Dim strAddresses As String = NewTempFolder() & "addresses.txt"
+        ' The desktop's opener (xdg-open) hands a file it has no application for to $BROWSER: the browser stand-in.
+        Environment.SetEnvironmentVariable("BROWSER", "mono " & InstallFolder() & "System/MelbeTia.Browser.StandIn.exe")
+        Environment.SetEnvironmentVariable("MELBETIA_BROWSER_FILE", strAddresses)
+        WithHost(Sub(objHost)
+                     Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnSystemAdminGuide"))
+                 End Sub, True)
+        Assert.True(WaitForFile(strAddresses))
+        Assert.Matches("/System/Help/SystemAdmin\.pdf$", File.ReadAllText(strAddresses).Trim)
     End Sub
 
     <Fact>
@@ -286,6 +308,11 @@ Public Class ExcelHostDriver
         Dim objThisWorkbook As Object = AppDomain.CurrentDomain.GetAssemblies.First(Function(x) x.GetName.Name = "MelbeTia.Ribbon").GetType("MelbeTia.Ribbon.Globals").GetProperty("ThisWorkbook", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
         Dim objAutomation As Object = objThisWorkbook.GetType.GetMethod("GetAutomationObject", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(objThisWorkbook, Nothing)
         Return CallByName(objAutomation, strFunction, CallType.Method, objArgs)
+    End Function
+
+    ''' <summary>The host's active workbook and sheet, as "Book!Sheet".</summary>
+    Public Function ActiveSheet() As String
+        Return MelbeTia.Core.Excel.ExcelApplication.Current.ActiveWorkbook.Name & "!" & MelbeTia.Core.Excel.ExcelApplication.Current.ActiveSheet.Name
     End Function
 
     Public Function HasExcelApplication() As Boolean

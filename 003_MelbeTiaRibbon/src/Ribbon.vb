@@ -824,6 +824,8 @@ Public Class Ribbon
                 objProcess.StartInfo.FileName = strPath & strTag
                 ' Started through the shell, so the file opens in whatever application is
                 ' registered for its type.
+                ' Mono's shell start gives up before it reaches the desktop's opener: there xdg-open is started itself.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then objProcess.StartInfo = New ProcessStartInfo("xdg-open", """" & objProcess.StartInfo.FileName.Replace("\", "/") & """")
                 objProcess.Start()
             End If
 
@@ -842,6 +844,8 @@ Public Class Ribbon
             ' A URL opens in the default browser through the shell. An empty string throws and
             ' shows the message; the Help and Support buttons are hidden when their address is
             ' empty.
+            ' Mono's shell start gives up before it reaches the desktop's opener: there xdg-open is started itself.
+            If Environment.OSVersion.Platform = PlatformID.Unix AndAlso strTag.Length > 0 Then objProcess.StartInfo = New ProcessStartInfo("xdg-open", """" & strTag & """")
             objProcess.Start()
         Catch ex As Exception
             'Failed to open URL.
