@@ -192,10 +192,10 @@ Public Class DataFileTests
 
         ''' <summary>
         ''' FormDataFile: a file of that type added and tested as the user does it (strPath: the MYOB or
-        ''' QuickBooks file, the Mac export folder, the EXO database): the success box's text and the
-        ''' details the form then shows.
+        ''' QuickBooks file, the Mac export folder, the EXO database; strDriver: the MYOB driver picked):
+        ''' the success box's text and the details the form then shows; saved by OK when asked.
         ''' </summary>
-        Public Function ConnectFromForm(ByVal intType As DataFileTypeEnum, ByVal strPath As String) As String()
+        Public Function ConnectFromForm(ByVal intType As DataFileTypeEnum, ByVal strPath As String, Optional ByVal strDriver As String = "MYOB ODBC Driver", Optional ByVal bolSave As Boolean = False) As String()
             Dim colLog As New List(Of String)
             Dim strFields As String() = {}
             Try
@@ -210,7 +210,7 @@ Public Class DataFileTests
                                             Dim cboConnection As ComboBox = FindControl(Of ComboBox)(frmFile, "cboMYOBConnectionType")
                                             cboConnection.SelectedItem = cboConnection.Items.Cast(Of MYOBConnectionType).First(Function(t) t.Value = MYOBConnectionTypeEnum.ODBC)
                                             FindControl(Of TextBox)(frmFile, "txtMYOBDatafilePath").Text = strPath
-                                            FindControl(Of ComboBox)(frmFile, "cboMYOBODBCDriver").Text = "MYOB ODBC Driver"
+                                            FindControl(Of ComboBox)(frmFile, "cboMYOBODBCDriver").Text = strDriver
                                             FindControl(Of TextBox)(frmFile, "txtMYOBUserName").Text = "Administrator"
                                         End Sub)
                         strFields = {"txtMYOBDataFileCompanyName", "txtMYOBDataFileVersionNumber", "txtMYOBCurrentFinancialYear", "txtMYOBLastMonthInFinancialYear"}
@@ -238,6 +238,10 @@ Public Class DataFileTests
                 Click(frmFile, "cmdTest")
                 colLog.Add(Answer("MessageBoxForm", "OK"))
                 colLog.Add(Read(frmFile, Function() String.Join("|", strFields.Select(Function(n) FindControl(Of Control)(frmFile, n).Text))))
+                If bolSave Then
+                    Click(frmFile, "cmdOK")
+                    WaitClosed(frmFile)
+                End If
                 Return colLog.ToArray
             Catch ex As Exception
                 Throw New Exception(String.Join(" | ", colLog) & " :: " & ex.Message)
@@ -265,6 +269,23 @@ Public Class DataFileTests
             Finally
                 CloseAll()
             End Try
+        End Function
+
+        ''' <summary>
+        ''' A MYOB file left on "(Auto Detect)", tested and saved through FormDataFile while MYOBODBC.ini
+        ''' lists a driver that is not installed first, then read back and checked again as get data
+        ''' checks it, with another installed driver listed first: its driver and the driver kept each time.
+        ''' </summary>
+        Public Function MYOBAutoDetectedDriverIsKept(ByVal strPath As String) As String()
+            Dim strIni As String = AppSpaceFileSystem.GetMYOBODBCConfigurationFile()
+            File.WriteAllText(strIni, "[MYOB ODBC Drivers]" & vbLf & "Driver1=MYOB ODBC Driver v19" & vbLf & "Driver2=MYOB ODBC Driver" & vbLf)
+            Dim colLog As New List(Of String)(ConnectFromForm(DataFileTypeEnum.MYOB, strPath, "(Auto Detect)", True))
+            ActiveWorkspace.Singleton.DataFiles.Populate()
+            Dim objDataFile As DataFile = ActiveWorkspace.Singleton.DataFiles.Cast(Of DataFile).First
+            colLog.Add(objDataFile.ODBCDriver & "|" & objDataFile.AutoDetectedODBCDriver)
+            File.WriteAllText(strIni, "[MYOB ODBC Drivers]" & vbLf & "Driver1=Acclivity ODBC Driver" & vbLf & "Driver2=MYOB ODBC Driver" & vbLf)
+            colLog.Add(New GetDataProcess_DataFiles().CheckDataFileConnection(objDataFile, OpenDataFileConnectionEnum.GetData, Nothing, True) & "|" & objDataFile.AutoDetectedODBCDriver)
+            Return colLog.ToArray
         End Function
 
         ''' <summary>FormDataFile: a GALTAREX company file of the local server, picked through Browse and tested; the ini files name the server's port.</summary>
@@ -353,6 +374,13 @@ Public Class DataFileTests
         Assert.Equal({CONNECTED, "Harbour Traders Pty Ltd|2023.1|2024|June"}, s.Take(2).ToArray)
         Assert.Contains("The Accounts data file could not be found.", s(2))
         Assert.Equal("False", s(3))
+    End Sub
+
+    <Fact>
+    Public Sub MYOBFileOnAutoDetectConnectsAndKeepsItsDriver()
+        Dim s As String() = Jobs.InNewDomain.MYOBAutoDetectedDriverIsKept(NewTempFolder() & "Harbour Traders.myo")
+        ' The listed driver that opened the file is saved with it and tried first the next time.
+        Assert.Equal({CONNECTED, "Harbour Traders Pty Ltd|2023.1|2024|June", "(Auto Detect)|MYOB ODBC Driver", "True|MYOB ODBC Driver"}, s)
     End Sub
 
     <Fact>

@@ -164,11 +164,34 @@ Public Class DataFileConnection
             If objDataFile.DatafilePath.Length = 0 Then Return SystemResultEnum.Invalid_MYOB_File_Not_Specified
             If Not FileSystemWrapper.FileExists(objDataFile.DatafilePath) Then Return SystemResultEnum.Invalid_MYOB_File_Not_Found
             If objDataFile.GetEffectiveODBCDriverName.Length = 0 Then Return SystemResultEnum.Invalid_MYOB_ODBC_Driver
+            If String.Compare(objDataFile.GetEffectiveODBCDriverName, DataFile.DATAFILE_ODBC_DRIVER_NAME_MYOB_AUTO_DETECT, True) = 0 Then Return OpenMYOBAutoDetect(objDataFile, bolAllowWrite, strIdentifyBy, strInsertType, strErrors)
             strConnectionString = ConnectionStringWrapper.CreateMYOBConnectionString(objDataFile.DatafilePath, objDataFile.UserName, objDataFile.Password, objDataFile.NetworkProtocol, objDataFile.GetEffectiveODBCDriverName, False, bolAllowWrite, strIdentifyBy, strInsertType, objDataFile.MYOBExePath)
         End If
 
         intResult = OpenADO(strConnectionString, SystemResultEnum.Invalid_MYOB_ODBC_Driver, strErrors)
         If intResult = SystemResultEnum.Success Then ReadDataFileInformation(objDataFile)
+        Return intResult
+    End Function
+
+    ''' <summary>
+    ''' "(Auto Detect)" tries the drivers MYOBODBC.ini lists for the file's type, the one found last
+    ''' time first, until one opens the file, and keeps that one in AutoDetectedODBCDriver.
+    ''' </summary>
+    Private Function OpenMYOBAutoDetect(ByVal objDataFile As DataFile, ByVal bolAllowWrite As Boolean, ByVal strIdentifyBy As String, ByVal strInsertType As String, ByRef strErrors As String) As SystemResultEnum
+        Dim objConfigurationFile As New MYOBODBCConfigurationFile
+        Dim strDrivers As New List(Of String)(If(objDataFile.DataFileType.DataFileTypeID = DataFileTypeEnum.MYOBUS, objConfigurationFile.AcclivityODBCDrivers, objConfigurationFile.MYOBODBCDrivers))
+        Dim strDriver As String
+        Dim intResult As SystemResultEnum = SystemResultEnum.Invalid_MYOB_ODBC_Driver
+
+        If strDrivers.Remove(objDataFile.AutoDetectedODBCDriver) Then strDrivers.Insert(0, objDataFile.AutoDetectedODBCDriver)
+        For Each strDriver In strDrivers
+            intResult = OpenADO(ConnectionStringWrapper.CreateMYOBConnectionString(objDataFile.DatafilePath, objDataFile.UserName, objDataFile.Password, objDataFile.NetworkProtocol, strDriver, False, bolAllowWrite, strIdentifyBy, strInsertType, objDataFile.MYOBExePath), SystemResultEnum.Invalid_MYOB_ODBC_Driver, strErrors)
+            If intResult = SystemResultEnum.Success Then
+                objDataFile.AutoDetectedODBCDriver = strDriver
+                ReadDataFileInformation(objDataFile)
+                Exit For
+            End If
+        Next
         Return intResult
     End Function
 

@@ -620,6 +620,7 @@ Partial Public Class FormDataFile
         PopulateXeroTrackingCategories(m_objDataFile.XeroTrackingCategoryJobs, m_objDataFile.XeroTrackingCategoryCostCentres)
         CacheGALTAREXAccessRefreshToken(m_objDataFile.GALTAREXAccessToken, m_objDataFile.GALTAREXRefreshToken)
         CacheXeroPublicAccessTokenSecret(m_objDataFile.XeroAccessToken, m_objDataFile.XeroAccessTokenSecret, m_objDataFile.XeroRefreshToken)
+        m_strAutoDetectedODBCDriver = m_objDataFile.AutoDetectedODBCDriver
         PopulateDataFileCompanyName(m_objDataFile.DataFileCompanyName)
         PopulateDataFileSerialNumber(m_objDataFile.DataFileSerialNumber)
         PopulateDataFileVersionNumber(m_objDataFile.DataFileVersionNumber)

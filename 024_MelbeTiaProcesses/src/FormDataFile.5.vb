@@ -725,6 +725,7 @@ Partial Public Class FormDataFile
 				PopulateLastMonthInFinancialYear(objTestDataFile.LastMonthInFinancialYear)
 				CacheGALTAREXAccessRefreshToken(objTestDataFile.GALTAREXAccessToken, objTestDataFile.GALTAREXRefreshToken)
 				CacheXeroPublicAccessTokenSecret(objTestDataFile.XeroAccessToken, objTestDataFile.XeroAccessTokenSecret, objTestDataFile.XeroRefreshToken)
+				m_strAutoDetectedODBCDriver = objTestDataFile.AutoDetectedODBCDriver
 				MessageBox.Show(
 				 m_objInitialisationOptions.ProductName & " connected successfully to the data file.", "Data File Connection Successful", MessageBoxButtons.OK, MessageBoxIcon.Warning
 				 )

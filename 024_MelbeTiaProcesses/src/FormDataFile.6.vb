@@ -230,8 +230,8 @@ Partial Public Class FormDataFile
 			'Set the elimination data file flag
 			.IsElimination = chkIsElimination.Checked
 
-			'Reset everything else
-			.AutoDetectedODBCDriver = ""
+			'The driver the last test found for "(Auto Detect)"
+			.AutoDetectedODBCDriver = m_strAutoDetectedODBCDriver
 			'Update advanced options
 
 			'New implementation

@@ -107,6 +107,9 @@ Partial Public Class FormDataFile
     Private m_strXeroAccessTokenSecret As String
     Private m_strXeroRefreshToken As String
 
+    ' The driver a connection test found for "(Auto Detect)", saved with the data file.
+    Private m_strAutoDetectedODBCDriver As String
+
     Private m_objXeroTrackingCategories As XeroTrackingCategories
 
     'Flag for detecting if we need to delete the old archive
