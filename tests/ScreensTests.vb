@@ -173,6 +173,11 @@ Public Class ScreensTests
         Return CBool(objForm.Invoke(New Func(Of Boolean)(Function() FindControl(Of CheckBox)(objForm, "chkShowGridLines").Checked)))
     End Function
 
+    ''' <summary>The default row height and column width boxes, "height|width".</summary>
+    Private Shared Function RowHeightAndColumnWidth(ByVal objForm As Form) As String
+        Return CStr(objForm.Invoke(New Func(Of String)(Function() FindControl(Of TextBox)(objForm, "txtDefaultRowHeight").Text & "|" & FindControl(Of TextBox)(objForm, "txtDefaultColumnWidth").Text)))
+    End Function
+
     Private Shared Function SavedGridLines() As Boolean
         Dim objOptions As New SoftwareOptions
         objOptions.ReadFromDatabase()
@@ -181,7 +186,12 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub UserOptionChangedIsSeenAfterReopenAndReset()
-        NewActiveWorkspace()
+        Dim objAppSpace As ActiveAppSpace = NewActiveWorkspace()
+        ' The edition on trial offers styles, as set on SystemAdmin's edition screen: the default
+        ' row height and column width boxes are open to change.
+        Dim objEdition As SystemEdition = objAppSpace.SystemEditions.ItemByName("BudgetLink Standard")
+        objEdition.SystemOptions.UseStyles = True
+        Assert.True(objAppSpace.SystemEditions.SaveEdition(objEdition))
         Dim objForm As Form = Nothing
         Dim bolClosed As Boolean
         Dim bolDefault As Boolean
@@ -189,6 +199,8 @@ Public Class ScreensTests
         Try
             bolDefault = GridLines(objForm)
             OnForm(objForm, Sub() FindControl(Of CheckBox)(objForm, "chkShowGridLines").Checked = Not bolDefault)
+            SetText(objForm, "txtDefaultRowHeight", "20.25")
+            SetText(objForm, "txtDefaultColumnWidth", "10.5")
             ClickLater(objForm, "cmdSave")
             Assert.Equal("Options saved.", Answer("OK"))
             Assert.Equal(Not bolDefault, SavedGridLines())
@@ -200,6 +212,7 @@ Public Class ScreensTests
         objThread = OpenUserOptions(objForm)
         Try
             Assert.Equal(Not bolDefault, GridLines(objForm))
+            Assert.Equal("20.25|10.5", RowHeightAndColumnWidth(objForm))
             ClickLater(objForm, "cmdReset")
             Answer("Yes")
             Answer("OK")

@@ -145,6 +145,14 @@ Partial Public Class FormUserOptions
         If Me.chkShowFullScreen.Enabled Then
             Me.m_objSoftwareOptions.ShowExcelFullScreen = Me.chkShowFullScreen.Checked
         End If
+
+        If Me.txtDefaultColumnWidth.Enabled Then
+            Me.m_objSoftwareOptions.DefaultColumnWidth = ValidationWrapper.SafeDouble(Me.txtDefaultColumnWidth.Text, 0)
+        End If
+
+        If Me.txtDefaultRowHeight.Enabled Then
+            Me.m_objSoftwareOptions.DefaultRowHeight = ValidationWrapper.SafeDouble(Me.txtDefaultRowHeight.Text, 0)
+        End If
     End Sub
 
     Private Sub SaveFormLinkOptions()
