@@ -136,6 +136,8 @@ Public Class DataFileTests
                 colLog.Add(Answer("CustomDialogForm", "Remove"))
                 WaitUntil(frmFiles, Function() lstFiles.Items.Count = 0)
                 colLog.Add(ActiveWorkspace.Singleton.DataFiles.Count.ToString)
+                ' Both screens open at least at their minimum size, though no size is stored yet.
+                colLog.Add(Read(frmFiles, Function() (frmFile.Height >= frmFile.MinimumSize.Height AndAlso frmFiles.Height >= frmFiles.MinimumSize.Height).ToString))
                 Click(frmFiles, "cmdClose")
                 Return colLog.ToArray
             Catch ex As Exception
@@ -360,7 +362,7 @@ Public Class DataFileTests
         ' The first data file of a workspace is its master.
         Assert.Equal({CONNECTED, "2024 June", "X,Sample (Master),Sample Data File"}, strLog.Take(3).ToArray)
         Assert.Contains("not licensed to use the advanced data file management", strLog(4))
-        Assert.Equal({"X,Sample (Master),Sample Data File", "0"}, {strLog(5), strLog(7)})
+        Assert.Equal({"X,Sample (Master),Sample Data File", "0", "True"}, {strLog(5), strLog(7), strLog(8)})
     End Sub
 
     <Fact>

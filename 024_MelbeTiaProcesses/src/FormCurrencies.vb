@@ -305,9 +305,9 @@ Public Class FormCurrencies
   End Sub
 
   Private Sub SetFormSize()
-    ' Saved sizes below MinimumSize (700 x 400) are raised to that minimum by the form.
-    Me.Height = Me.m_objUserOptions.CurrenciesForm_Height
-    Me.Width = Me.m_objUserOptions.CurrenciesForm_Width
+    ' Saved sizes below MinimumSize (700 x 400) are raised to that minimum here, as Windows Forms does (Mono does not).
+    Me.Height = Math.Max(Me.m_objUserOptions.CurrenciesForm_Height, Me.MinimumSize.Height)
+    Me.Width = Math.Max(Me.m_objUserOptions.CurrenciesForm_Width, Me.MinimumSize.Width)
   End Sub
 
   Private Sub SaveFormSize()

@@ -100,8 +100,9 @@ Partial Public Class FormDataFile
 
     Private Sub SetFormSize()
         Dim objOptions As UserOptions = ActiveWorkspace.Singleton.UserOptions
-        Me.Height = objOptions.DataFileForm_Height
-        Me.Width = objOptions.DataFileForm_Width
+        ' Raised to the minimum here, as Windows Forms does (Mono does not).
+        Me.Height = Math.Max(objOptions.DataFileForm_Height, Me.MinimumSize.Height)
+        Me.Width = Math.Max(objOptions.DataFileForm_Width, Me.MinimumSize.Width)
     End Sub
 
     ''' <summary>

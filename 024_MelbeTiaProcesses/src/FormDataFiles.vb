@@ -924,12 +924,12 @@ Public Class FormDataFiles
 
         ' Called from the constructor, so the stored size is applied before the form is first
         ' shown. A Height or Width smaller than the designer MinimumSize of 700 x 400 is raised to
-        ' that minimum.
+        ' that minimum here, as Windows Forms does (Mono does not).
         objUserDefaults = ActiveWorkspace.Singleton.UserOptions
 
         'Set form size
-        Me.Height = objUserDefaults.DataFilesForm_Height
-        Me.Width = objUserDefaults.DataFilesForm_Width
+        Me.Height = Math.Max(objUserDefaults.DataFilesForm_Height, Me.MinimumSize.Height)
+        Me.Width = Math.Max(objUserDefaults.DataFilesForm_Width, Me.MinimumSize.Width)
 
     End Sub
 
