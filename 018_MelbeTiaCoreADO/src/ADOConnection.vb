@@ -251,9 +251,9 @@ Public Class ADOConnection
         End Select
     End Function
 
-    ''' <summary>A table or column name quoted for this connection: backticks for MySQL, brackets otherwise.</summary>
+    ''' <summary>A table or column name quoted for this connection: backticks for MySQL (or its MariaDB driver), brackets otherwise.</summary>
     Private Function QuoteName(ByVal strName As String) As String
-        If ConnectionString.IndexOf("MySQL", StringComparison.OrdinalIgnoreCase) >= 0 Then Return "`" & strName & "`"
+        If ConnectionString.IndexOf("MySQL", StringComparison.OrdinalIgnoreCase) >= 0 OrElse ConnectionString.IndexOf("MariaDB", StringComparison.OrdinalIgnoreCase) >= 0 Then Return "`" & strName & "`"
         Return "[" & strName & "]"
     End Function
 

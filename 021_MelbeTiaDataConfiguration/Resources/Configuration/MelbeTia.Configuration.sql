@@ -105,7 +105,8 @@ INSERT INTO SYSTEM_SystemEditions (SystemEditionID, SystemProductID, EditionName
 INSERT INTO SYSTEM_SystemEditions (SystemEditionID, SystemProductID, EditionName, EditionType, EditionCode, EditionDescription, AutoTrialLength, IsMainEdition, IsFreeEdition, IsFreeEditionAutoLicensed, Rank, SubscribeURL)
     VALUES (2, 1, 'BudgetLink Standard', 'Core Edition', 102, '', 30, 1, 0, 0, 2, '');
 
--- Option 156 WorkspaceCount, 130 DataFilesCount, 128 DataWarehouseCount, 129 DataWarehouseTableCount, 7 UseDataWarehousesAccess2003.
+-- Option 156 WorkspaceCount, 130 DataFilesCount, 128 DataWarehouseCount, 129 DataWarehouseTableCount, 7 UseDataWarehousesAccess2003,
+-- 126 UseDataWarehousesSQLServer and 155 UseDataWarehousesMySQL (Standard only).
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 156, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 130, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 128, 1);
@@ -116,6 +117,8 @@ INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 128, 5);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 129, 20);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 7, 1);
+INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 126, 1);
+INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 155, 1);
 
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 5);
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 5);
