@@ -49,8 +49,9 @@ Public Class WarehouseTests
     Private Shared Function WaitForLoadedForm(ByVal strTypeName As String) As Form
         Dim objForm As Form = WaitForForm(strTypeName)
         Assert.True(SpinWait.SpinUntil(Function() objForm.IsHandleCreated, 10000))
-        OnForm(objForm, Sub()
-                        End Sub)
+        ' Queued, not invoked: under Mono a form shown from another form's Load may answer Invoke on the caller's thread.
+        objForm.EndInvoke(objForm.BeginInvoke(New Action(Sub()
+                                                          End Sub)))
         Return objForm
     End Function
 
@@ -124,6 +125,156 @@ Public Class WarehouseTests
         End Try
         ActiveWorkspace.Singleton.DataWarehouses.Populate(Nothing, True)
         Assert.False(ActiveWorkspace.Singleton.DataWarehouses.Exists("Sales"))
+    End Sub
+
+    ''' <summary>
+    ''' A MariaDB server of its own for a MySQL warehouse: a new data folder, a free port on
+    ''' 127.0.0.1, a database and a user with a password; stopped and its folder removed at the end.
+    ''' </summary>
+    Private NotInheritable Class MariaDBServer
+        Implements IDisposable
+
+        Public ReadOnly Port As Integer
+        Private ReadOnly m_strFolder As String = NewTempFolder()
+        Private ReadOnly m_objServer As Process
+
+        Public Sub New(ByVal strDatabase As String, ByVal strUser As String, ByVal strPassword As String)
+            Dim objListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            objListener.Start()
+            Port = CType(objListener.LocalEndpoint, Net.IPEndPoint).Port
+            objListener.Stop()
+            ' --user names the account the server runs as, which root (as in CI) must give.
+            Dim strOptions As String = "--no-defaults --datadir=" & m_strFolder & "data --user=" & Environment.UserName
+            Assert.NotNull(Run("mariadb-install-db", strOptions & " --auth-root-authentication-method=normal --skip-test-db"))
+            m_objServer = Process.Start(New ProcessStartInfo("/usr/sbin/mariadbd", strOptions & " --port=" & Port & " --bind-address=127.0.0.1 --socket=" & m_strFolder & "sock --pid-file=" & m_strFolder & "pid --log-error=" & m_strFolder & "error.log") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            m_objServer.BeginOutputReadLine()
+            m_objServer.BeginErrorReadLine()
+            Assert.True(SpinWait.SpinUntil(Function() Run("mariadb", "--no-defaults -S " & m_strFolder & "sock -u root -e ""SELECT 1""") IsNot Nothing, 60000))
+            Client("CREATE DATABASE " & strDatabase & "; CREATE USER '" & strUser & "'@'localhost' IDENTIFIED BY '" & strPassword & "'; GRANT ALL ON " & strDatabase & ".* TO '" & strUser & "'@'localhost'")
+        End Sub
+
+        ''' <summary>Runs SQL in the mariadb client as the server's root: its output, a line a row.</summary>
+        Public Function Client(ByVal strSQL As String) As String
+            Dim strOutput As String = Run("mariadb", "--no-defaults -S " & m_strFolder & "sock -u root -N -e """ & strSQL & """")
+            Assert.NotNull(strOutput)
+            Return strOutput.Trim
+        End Function
+
+        ''' <summary>A program's standard output, or Nothing when it fails.</summary>
+        Private Shared Function Run(ByVal strProgram As String, ByVal strArguments As String) As String
+            Using objProcess As Process = Process.Start(New ProcessStartInfo(strProgram, strArguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+                objProcess.BeginErrorReadLine()
+                Dim strOutput As String = objProcess.StandardOutput.ReadToEnd
+                objProcess.WaitForExit()
+                Return If(objProcess.ExitCode = 0, strOutput, Nothing)
+            End Using
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            m_objServer.Kill()
+            m_objServer.WaitForExit()
+            Directory.Delete(m_strFolder, True)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub MySqlWarehouseOnAMariaDBServerIsAddedTestedAndItsTableDroppedFromItsScreens()
+        NewActiveWorkspace()
+        ' unixODBC finds the driver that MySQL.ini lists among the project's driver entries.
+        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(InstallFolder() & "../stubs/odbc"))
+        Using objServer As New MariaDBServer("warehouse", "budget", "secret")
+            Dim objThread As Thread = StartUiThread(Sub() Dialogs.ShowManageDataWarehouses())
+            Try
+                Dim objAdd As Form = WaitForLoadedForm("FormDataWarehouse")
+                OnForm(objAdd, Sub()
+                                   Dim cboType As ComboBox = FindControl(Of ComboBox)(objAdd, "cboDataWarehouseType")
+                                   cboType.SelectedItem = cboType.Items.Cast(Of DataWarehouseType).First(Function(t) t.value = DataWarehouseTypeEnum.MySQL)
+                                   ' The MySQL page offers the driver and the port of MySQL.ini.
+                                   Assert.Equal("MariaDB Unicode", FindControl(Of ComboBox)(objAdd, "cboMySQLOdbcDriverName").Text)
+                                   Dim txtPort As TextBox = FindControl(Of TextBox)(objAdd, "txtMySQLPortNumber")
+                                   Assert.Equal("3306", txtPort.Text)
+                                   txtPort.Text = objServer.Port.ToString
+                                   FindControl(Of TextBox)(objAdd, "txtMySQLServerName").Text = "127.0.0.1"
+                                   FindControl(Of TextBox)(objAdd, "txtMySQLDatabaseName").Text = "warehouse"
+                                   FindControl(Of TextBox)(objAdd, "txtMySQLUserName").Text = "budget"
+                                   FindControl(Of TextBox)(objAdd, "txtMySQLPassword").Text = "secret"
+                                   FindControl(Of TextBox)(objAdd, "txtName").Text = "Sales"
+                                   Dim lstTables As CheckedListBox = FindControl(Of CheckedListBox)(objAdd, "lstTables")
+                                   lstTables.SetItemChecked(lstTables.FindStringExact(TABLE_NAME), True)
+                               End Sub)
+                ClickLater(objAdd, "cmdOK")
+                WaitClosed(objAdd)
+                Dim objList As Form = WaitForLoadedForm("FormDataWarehouses")
+                Assert.Equal(TABLE_NAME, objServer.Client("SHOW TABLES FROM warehouse"))
+
+                ClickLater(objList, "cmdEdit")
+                Dim objEdit As Form = WaitForLoadedForm("FormDataWarehouse")
+                ClickLater(objEdit, "cmdTest")
+                Assert.Equal("Data warehouse connected successfully.", Answer("OK"))
+                OnForm(objEdit, Sub() FindControl(Of TextBox)(objEdit, "txtMySQLPassword").Text = "wrong")
+                ClickLater(objEdit, "cmdTest")
+                Assert.Equal("Errors occurred testing data warehouse connection.", Answer("OK"))
+                ' Unticked and saved (going on with no table left), the table is dropped.
+                OnForm(objEdit, Sub()
+                                    FindControl(Of TextBox)(objEdit, "txtMySQLPassword").Text = "secret"
+                                    Dim lstTables As CheckedListBox = FindControl(Of CheckedListBox)(objEdit, "lstTables")
+                                    lstTables.SetItemChecked(lstTables.FindStringExact(TABLE_NAME), False)
+                                End Sub)
+                ClickLater(objEdit, "cmdOK")
+                Answer("No")
+                WaitClosed(objEdit)
+                Assert.Equal("", objServer.Client("SHOW TABLES FROM warehouse"))
+
+                ClickLater(objList, "cmdRemove")
+                Answer("Yes")
+                Assert.True(SpinWait.SpinUntil(Function() ListedNames(objList).Length = 0, 10000))
+                OnForm(objList, Sub() objList.Close())
+                Assert.True(objThread.Join(30000))
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>A SQL Server warehouse added with an ODBC driver, then an OLE DB provider, of SQLServer.ini: its table is made in the server's catalog.</summary>
+    <Theory>
+    <InlineData("SQL Server")>
+    <InlineData("SQLOLEDB")>
+    Public Sub SqlServerWarehouseIsAddedWithADriverOfTheShippedList(ByVal strDriver As String)
+        NewActiveWorkspace()
+        ' The SQL Server stand-in keeps each catalog as a file of its folder; the catalog is there already.
+        Dim strFolder As String = NewTempFolder()
+        Environment.SetEnvironmentVariable(ADODB.Connection.SQL_SERVER_FOLDER_VARIABLE, strFolder)
+        File.Create(strFolder & "Warehouse.db").Dispose()
+        Dim objDataWarehouses As DataWarehouses = ActiveWorkspace.Singleton.DataWarehouses
+        Dim bolResult As Boolean
+        Dim objThread As Thread = StartUiThread(Sub() bolResult = Dialogs.ShowAddDataWarehouse(objDataWarehouses, New DataWarehouse))
+        Try
+            Dim objForm As Form = WaitForLoadedForm("FormDataWarehouse")
+            OnForm(objForm, Sub()
+                                Dim cboType As ComboBox = FindControl(Of ComboBox)(objForm, "cboDataWarehouseType")
+                                cboType.SelectedItem = cboType.Items.Cast(Of DataWarehouseType).First(Function(t) t.value = DataWarehouseTypeEnum.MSSQLServer)
+                                Dim cboDriver As ComboBox = FindControl(Of ComboBox)(objForm, "cboSQLServerODBCDriverName")
+                                cboDriver.SelectedItem = strDriver
+                                Assert.Equal(strDriver, cboDriver.Text)
+                                FindControl(Of TextBox)(objForm, "txtSQLServerServerName").Text = "localhost"
+                                FindControl(Of TextBox)(objForm, "txtSQLServerDatabaseName").Text = "Warehouse"
+                                FindControl(Of TextBox)(objForm, "txtSQLServerUserName").Text = "budget"
+                                FindControl(Of TextBox)(objForm, "txtName").Text = "Sales"
+                                Dim lstTables As CheckedListBox = FindControl(Of CheckedListBox)(objForm, "lstTables")
+                                lstTables.SetItemChecked(lstTables.FindStringExact(TABLE_NAME), True)
+                            End Sub)
+            ClickLater(objForm, "cmdOK")
+            Assert.True(objThread.Join(30000))
+        Finally
+            CloseAll()
+        End Try
+        Assert.True(bolResult)
+        Dim objDataWarehouse As DataWarehouse = objDataWarehouses.ItemByName("Sales")
+        Assert.Equal(strDriver, objDataWarehouse.ODBCDriverName)
+        Assert.True(objDataWarehouse.OpenConnection())
+        Assert.True(objDataWarehouse.GetConnection.HasTable(TABLE_NAME))
+        objDataWarehouse.CloseConnection()
     End Sub
 
     <Fact>
