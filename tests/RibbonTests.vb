@@ -79,14 +79,14 @@ Public Class RibbonTests
     Public Sub OptionNoEditionOffersStaysHidden()
         WithHost(Sub(objHost)
                      If Not objHost.Tabs.Contains("tabMelbeTiaSettings") Then objHost.Click("btnSettingsRibbon")
-                     ' The shipped editions offer data warehouses but no multi-currency reporting.
+                     ' The shipped editions offer data warehouses and currencies but no company groups.
                      Dim strButtons() As String = objHost.ShownButtons("tabMelbeTiaSettings")
                      Assert.Contains("btnManageDataWarehouses", strButtons)
-                     Assert.DoesNotContain("btnManageCurrencies", strButtons)
+                     Assert.DoesNotContain("btnManageCompanyGroups", strButtons)
                      ' Read again after a toggle, it stays hidden.
                      objHost.Click("btnDeveloperRibbon")
                      objHost.Click("btnDeveloperRibbon")
-                     Assert.DoesNotContain("btnManageCurrencies", objHost.ShownButtons("tabMelbeTiaSettings"))
+                     Assert.DoesNotContain("btnManageCompanyGroups", objHost.ShownButtons("tabMelbeTiaSettings"))
                  End Sub)
     End Sub
 
@@ -102,15 +102,13 @@ Public Class RibbonTests
     Public Sub SettingsScreensOpenFromTheRibbonAndCloseByTheirButtons()
         WithHost(Sub(objHost)
                      If Not objHost.Tabs.Contains("tabMelbeTiaSettings") Then objHost.Click("btnSettingsRibbon")
-                     Dim strButtons() As String = objHost.ShownButtons("tabMelbeTiaSettings")
                      ' With no data file, or no data warehouse of the user's own, the screen first offers to add one.
                      Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManageDataFiles", "FormDataFile.cmdCancel", "FormDataFiles.cmdClose"))
                      Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManageDataWarehouses", "FormDataWarehouse.cmdCancel", "FormDataWarehouses.cmdClose"))
                      Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnUserOptions", "FormUserOptions.cmdClose"))
-                     ' Currencies and versions only where the licence shows their buttons (no shipped edition does).
-                     For Each strScreen As String In {"Currencies", "Versions"}
-                         If strButtons.Contains("btnManage" & strScreen) Then Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManage" & strScreen, "Form" & strScreen & ".cmdClose"))
-                     Next
+                     ' The trial edition offers currencies and versions.
+                     Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnManageCurrencies", "FormCurrencies.cmdClose"))
+                     Assert.Contains("btnManageVersions", objHost.ShownButtons("tabMelbeTiaSettings"))
                  End Sub)
     End Sub
 

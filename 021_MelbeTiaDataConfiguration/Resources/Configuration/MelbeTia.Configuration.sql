@@ -106,7 +106,8 @@ INSERT INTO SYSTEM_SystemEditions (SystemEditionID, SystemProductID, EditionName
     VALUES (2, 1, 'BudgetLink Standard', 'Core Edition', 102, '', 30, 1, 0, 0, 2, '');
 
 -- Option 156 WorkspaceCount, 130 DataFilesCount, 128 DataWarehouseCount, 129 DataWarehouseTableCount, 7 UseDataWarehousesAccess2003,
--- 126 UseDataWarehousesSQLServer and 155 UseDataWarehousesMySQL (Standard only).
+-- 126 UseDataWarehousesSQLServer, 155 UseDataWarehousesMySQL, 99 UseMultiCurrencyReporting (currencies) and
+-- 153 BudgetVersionCount (versions) (Standard only).
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 156, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 130, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (1, 128, 1);
@@ -119,6 +120,8 @@ INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 7, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 126, 1);
 INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 155, 1);
+INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 99, 1);
+INSERT INTO SYSTEM_SystemOptions (SystemEditionID, SystemOptionID, Value) VALUES (2, 153, 5);
 
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (1, 5);
 INSERT INTO SYSTEM_LicensedDataFileTypes (SystemEditionID, DataFileTypeID) VALUES (2, 5);
