@@ -243,9 +243,8 @@ Public Class WarehouseTests
     Public Sub SqlServerWarehouseIsAddedWithADriverOfTheShippedList(ByVal strDriver As String)
         NewActiveWorkspace()
         ' The SQL Server stand-in keeps each catalog as a file of its folder; the catalog is there already.
-        Dim strFolder As String = NewTempFolder()
-        Environment.SetEnvironmentVariable(ADODB.Connection.SQL_SERVER_FOLDER_VARIABLE, strFolder)
-        File.Create(strFolder & "Warehouse.db").Dispose()
+        Environment.SetEnvironmentVariable(ADODB.Connection.SQL_SERVER_FOLDER_VARIABLE, NewTempFolder())
+        NewSqlServerCatalog("Warehouse")
         Dim objDataWarehouses As DataWarehouses = ActiveWorkspace.Singleton.DataWarehouses
         Dim bolResult As Boolean
         Dim objThread As Thread = StartUiThread(Sub() bolResult = Dialogs.ShowAddDataWarehouse(objDataWarehouses, New DataWarehouse))

@@ -28,10 +28,11 @@ Public Module HostProgram
         Application.EnableVisualStyles()
         Try
             If strWorkbook.Length > 0 Then
+                Dim strFolder As String = Path.GetDirectoryName(Path.GetFullPath(strWorkbook))
                 objWorkbook = objApplication.Workbooks.Open(strWorkbook)
                 ' As the startup workbook's start does, the product's VBA workbook beside it is opened too.
-                If File.Exists(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(strWorkbook)), "BudgetLink.xls")) Then objApplication.Workbooks.Open(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(strWorkbook)), "BudgetLink.xls"))
-                objAddIn = OpenCustomization(objApplication, Path.GetDirectoryName(Path.GetFullPath(strWorkbook)), objCustomization)
+                If File.Exists(Path.Combine(strFolder, "BudgetLink.xls")) Then objApplication.Workbooks.Open(Path.Combine(strFolder, "BudgetLink.xls"))
+                objAddIn = OpenCustomization(objApplication, strFolder, objCustomization)
                 ' An add-in never becomes the active workbook.
                 objWorkbook.Activate()
             End If
