@@ -225,9 +225,12 @@ Public Class WarehouseTests
                 WaitClosed(objEdit)
                 Assert.Equal("", objServer.Client("SHOW TABLES FROM warehouse"))
 
+                ' Removing the warehouse drops its tables; another table of the database stays.
+                objServer.Client("CREATE TABLE warehouse." & TABLE_NAME & " (AccountID INT); CREATE TABLE warehouse.Other (ID INT)")
                 ClickLater(objList, "cmdRemove")
                 Answer("Yes")
                 Assert.True(SpinWait.SpinUntil(Function() ListedNames(objList).Length = 0, 10000))
+                Assert.Equal("Other", objServer.Client("SHOW TABLES FROM warehouse"))
                 OnForm(objList, Sub() objList.Close())
                 Assert.True(objThread.Join(30000))
             Finally

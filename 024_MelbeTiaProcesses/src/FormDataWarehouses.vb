@@ -366,6 +366,7 @@ Public Class FormDataWarehouses
                 "Question", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes)
 
             If bolResult Then
+                RemoveDataWarehouseTables(objDataWarehouse)
                 m_objDataWarehouses.RemoveDataWarehouse(objDataWarehouse)
             End If
 
@@ -383,6 +384,44 @@ Public Class FormDataWarehouses
         Return bolResult
 
     End Function
+
+    ''' <summary>
+    ''' A server warehouse's tables, found as the warehouse screen finds them, are dropped as
+    ''' unticking them there does. An Access warehouse's tables go or stay with its file.
+    ''' </summary>
+    Private Sub RemoveDataWarehouseTables(ByVal objDataWarehouse As DataWarehouse)
+
+        Dim objDefinitionsDatabase As DefinitionsDatabase = DefinitionsDatabase.Singleton()
+        Dim objConnection As ADO.ADOConnection
+        Dim objTableNames As New List(Of String)
+
+        Select Case objDataWarehouse.DataWarehouseType.value
+            Case DataWarehouseTypeEnum.MSAccess2003, DataWarehouseTypeEnum.MSAccess2007
+                Exit Sub
+        End Select
+
+        objDefinitionsDatabase.OpenConnection()
+        objDataWarehouse.OpenConnection()
+        objConnection = objDataWarehouse.GetConnection
+
+        If objConnection IsNot Nothing AndAlso objConnection.IsOpen Then
+            For Each objTable As Table In ActiveAppSpace.Singleton().Tables
+                For Each strTable As String In objTable.GetPossibleTableNames()
+                    If objConnection.HasTable(strTable) AndAlso (strTable.Contains("_") OrElse objConnection.VerifyTable(objDefinitionsDatabase, objTable.TableName, strTable)) Then
+                        objTableNames.Add(strTable)
+                    End If
+                Next
+            Next
+        End If
+
+        objDataWarehouse.CloseConnection()
+        objDefinitionsDatabase.CloseConnection()
+
+        For Each strTable As String In objTableNames
+            Call New GetDataProcess().RemoveRequiredTable(objDataWarehouse, strTable)
+        Next
+
+    End Sub
 
     Private Function UpdateActiveDataWarehouse() As Boolean
 
