@@ -170,8 +170,7 @@ Public Class RibbonTests
         WithHost(Sub(objHost)
                      Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnSystemAdminGuide"))
                  End Sub, True)
-        Assert.True(WaitForFile(strAddresses))
-        Assert.Matches("/System/Help/SystemAdmin\.pdf$", File.ReadAllText(strAddresses).Trim)
+        Assert.Matches("/System/Help/SystemAdmin\.pdf$", WebServicesTests.LastAddress(strAddresses))
     End Sub
 
     <Fact>

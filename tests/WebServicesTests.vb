@@ -200,10 +200,17 @@ Public Class WebServicesTests
         Return strAddresses
     End Function
 
-    ''' <summary>The last address the browser stand-in recorded, once there is one.</summary>
+    ''' <summary>The last address the browser stand-in recorded, once there is one: the file exists before its line is written.</summary>
     Friend Shared Function LastAddress(ByVal strAddresses As String) As String
-        Assert.True(WaitForFile(strAddresses), "the browser was not opened")
-        Return File.ReadAllLines(strAddresses).Last()
+        Dim strLines As String() = Nothing
+        Assert.True(SpinWait.SpinUntil(Function()
+                                           Try
+                                               strLines = File.ReadAllLines(strAddresses)
+                                           Catch ex As IOException
+                                           End Try
+                                           Return strLines IsNot Nothing AndAlso strLines.Length > 0
+                                       End Function, 20000), "the browser was not opened")
+        Return strLines.Last()
     End Function
 
     ''' <summary>Presses the button of that caption on the window of that type now shown; returns the window's title.</summary>
