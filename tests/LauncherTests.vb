@@ -1,4 +1,4 @@
-﻿Imports System.Reflection
+Imports System.Reflection
 
 ''' <summary>The launcher (010): installations found, sorted, picked, remembered and started.</summary>
 Public Class LauncherTests
@@ -24,10 +24,8 @@ Public Class LauncherTests
         Dim objThread = StartUiThread(Sub() objMain.Invoke(Nothing, New Object() {New String() {"-r"}}))
 
         Dim objForm As Form = WaitForForm("FormSelectInstallation")
-        Dim lstInstallations = FindControl(Of ListView)(objForm, "lstInstallations")
-        ' Under Mono the form may be seen while Load is still filling the list; its last step selects the first row.
-        Assert.True(Threading.SpinWait.SpinUntil(Function() CBool(objForm.Invoke(New Func(Of Boolean)(Function() lstInstallations.SelectedItems.Count > 0))), 10000))
         OnForm(objForm, Sub()
+                            Dim lstInstallations = FindControl(Of ListView)(objForm, "lstInstallations")
                             ' Highest version first; folders without a startup file are left out.
                             Assert.Equal(New String() {"2.0", "1.5"}, lstInstallations.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray)
                             lstInstallations.Items(1).Selected = True

@@ -1,4 +1,4 @@
-Imports System.CodeDom.Compiler
+﻿Imports System.CodeDom.Compiler
 Imports System.Reflection
 Imports System.Threading
 
@@ -66,12 +66,14 @@ Public Module TestLayout
         Return objThread
     End Function
 
-    ''' <summary>Waits for an open form of the given type name and returns it.</summary>
+    ''' <summary>Waits for an open form of the given type name, its Load ended, and returns it.</summary>
     Public Function WaitForForm(ByVal strTypeName As String, Optional ByVal intTimeoutMs As Integer = 30000) As Form
+        ' Under Mono a form is visible, and runs what is invoked on it, while its Load is still running.
+        Dim objLoaded As FieldInfo = GetType(Form).GetField("is_loaded", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim objWatch As Stopwatch = Stopwatch.StartNew
         Do While objWatch.ElapsedMilliseconds < intTimeoutMs
             For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToArray
-                If objForm.GetType.Name = strTypeName AndAlso objForm.Visible Then Return objForm
+                If objForm.GetType.Name = strTypeName AndAlso objForm.Visible AndAlso (objLoaded Is Nothing OrElse CBool(objLoaded.GetValue(objForm))) Then Return objForm
             Next
             Thread.Sleep(100)
         Loop
