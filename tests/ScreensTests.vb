@@ -55,18 +55,6 @@ Public Class ScreensTests
                         End Sub)
     End Sub
 
-    ''' <summary>
-    ''' The open form of that type once its Load has run. Mono shows a form before its Load and lets
-    ''' calls from other threads in while Load runs, so a box set then is filled again by Load. Load
-    ''' holds m_bolLoading up while it fills the boxes, and leaves objFilled true.
-    ''' </summary>
-    Private Shared Function WaitForLoadedForm(ByVal strTypeName As String, ByVal objFilled As Func(Of Form, Boolean)) As Form
-        Dim objForm As Form = WaitForForm(strTypeName)
-        Dim objLoading As Reflection.FieldInfo = objForm.GetType.GetField("m_bolLoading", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        WaitUntil(objForm, Function() objFilled(objForm) AndAlso Not CBool(objLoading.GetValue(objForm)))
-        Return objForm
-    End Function
-
     ''' <summary>Closes a form if it is still open; True once its dialog thread has ended.</summary>
     Private Shared Function CloseAndJoin(ByVal objForm As Form, ByVal objThread As Thread) As Boolean
         If Not objThread.Join(0) Then objForm.BeginInvoke(New Action(Sub() objForm.Close()))
@@ -135,7 +123,7 @@ Public Class ScreensTests
             ClickLater(objList, "cmdCreateNew")
             Dim objType As Form = WaitForForm("DropDownDialogForm")
             ClickLater(objType, "cmdOK")
-            Dim objForm As Form = WaitForLoadedForm("FormVersion", Function(f) f.Text <> "Version")
+            Dim objForm As Form = WaitForForm("FormVersion")
             ' A blank name is refused and the form stays open.
             SetText(objForm, "txtName", " ")
             ClickLater(objForm, "cmdOK")
@@ -157,7 +145,7 @@ Public Class ScreensTests
             Assert.True(objPassword.Visible)
             SetText(objPassword, "txtPassword", "pw")
             ClickLater(objPassword, "cmdOK")
-            objForm = WaitForLoadedForm("FormVersion", Function(f) f.Text <> "Version")
+            objForm = WaitForForm("FormVersion")
             OnForm(objForm, Sub() FindControl(Of CheckBox)(objForm, "chkLocked").Checked = False)
             ClickLater(objForm, "cmdOK")
             WaitUntil(objList, Function() Not objForm.Visible)
@@ -177,7 +165,7 @@ Public Class ScreensTests
     ''' <summary>Opens the user options on the Display tab; returns its thread once the form shows.</summary>
     Private Shared Function OpenUserOptions(ByRef objForm As Form) As Thread
         Dim objThread As Thread = StartUiThread(Sub() Dialogs.ShowManageUserOptions(UserOptionsModeEnum.SetOptions, UserOptionsDefaultTabEnum.DisplayTab))
-        objForm = WaitForLoadedForm("FormUserOptions", Function(f) FindControl(Of TextBox)(f, "txtDefaultRowHeight").Text.Length > 0)
+        objForm = WaitForForm("FormUserOptions")
         Return objThread
     End Function
 

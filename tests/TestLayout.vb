@@ -1,4 +1,4 @@
-﻿Imports System.CodeDom.Compiler
+Imports System.CodeDom.Compiler
 Imports System.Reflection
 Imports System.Threading
 

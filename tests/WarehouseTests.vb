@@ -45,16 +45,6 @@ Public Class WarehouseTests
         Return objConnection
     End Function
 
-    ''' <summary>Waits for a form and for its Load to end: a call queued to its thread runs only once Load returns.</summary>
-    Private Shared Function WaitForLoadedForm(ByVal strTypeName As String) As Form
-        Dim objForm As Form = WaitForForm(strTypeName)
-        Assert.True(SpinWait.SpinUntil(Function() objForm.IsHandleCreated, 10000))
-        ' Queued, not invoked: under Mono a form shown from another form's Load may answer Invoke on the caller's thread.
-        objForm.EndInvoke(objForm.BeginInvoke(New Action(Sub()
-                                                          End Sub)))
-        Return objForm
-    End Function
-
     ''' <summary>Answers the message box now shown with the button of that caption; returns the box's title.</summary>
     Private Shared Function Answer(ByVal strButton As String) As String
         Dim objBox As Form = WaitForForm("MessageBoxForm")
@@ -87,7 +77,7 @@ Public Class WarehouseTests
         Dim objThread As Thread = StartUiThread(Sub() Dialogs.ShowManageDataWarehouses())
         Try
             ' With no warehouse yet, the list asks for one at once.
-            Dim objAdd As Form = WaitForLoadedForm("FormDataWarehouse")
+            Dim objAdd As Form = WaitForForm("FormDataWarehouse")
             OnForm(objAdd, Sub()
                                ' The connection page of the type opens first, showing its path.
                                Assert.True(FindControl(Of TextBox)(objAdd, "txtAccessPath").Visible)
@@ -100,7 +90,7 @@ Public Class WarehouseTests
             ClickLater(objAdd, "cmdOK")
             WaitClosed(objAdd)
 
-            Dim objList As Form = WaitForLoadedForm("FormDataWarehouses")
+            Dim objList As Form = WaitForForm("FormDataWarehouses")
             Assert.True(objList.Height >= objList.MinimumSize.Height)
             Assert.Equal(New String() {"Sales"}, ListedNames(objList))
             Dim objConnection As ADOConnection = OpenWarehouse(strPath)
@@ -108,7 +98,7 @@ Public Class WarehouseTests
             objConnection.CloseConnection()
 
             ClickLater(objList, "cmdEdit")
-            Dim objEdit As Form = WaitForLoadedForm("FormDataWarehouse")
+            Dim objEdit As Form = WaitForForm("FormDataWarehouse")
             ClickLater(objEdit, "cmdTest")
             Assert.Equal("Data warehouse connected successfully.", Answer("OK"))
             ClickLater(objEdit, "cmdCancel")
@@ -185,7 +175,7 @@ Public Class WarehouseTests
         Using objServer As New MariaDBServer("warehouse", "budget", "secret")
             Dim objThread As Thread = StartUiThread(Sub() Dialogs.ShowManageDataWarehouses())
             Try
-                Dim objAdd As Form = WaitForLoadedForm("FormDataWarehouse")
+                Dim objAdd As Form = WaitForForm("FormDataWarehouse")
                 OnForm(objAdd, Sub()
                                    Dim cboType As ComboBox = FindControl(Of ComboBox)(objAdd, "cboDataWarehouseType")
                                    cboType.SelectedItem = cboType.Items.Cast(Of DataWarehouseType).First(Function(t) t.value = DataWarehouseTypeEnum.MySQL)
@@ -204,11 +194,11 @@ Public Class WarehouseTests
                                End Sub)
                 ClickLater(objAdd, "cmdOK")
                 WaitClosed(objAdd)
-                Dim objList As Form = WaitForLoadedForm("FormDataWarehouses")
+                Dim objList As Form = WaitForForm("FormDataWarehouses")
                 Assert.Equal(TABLE_NAME, objServer.Client("SHOW TABLES FROM warehouse"))
 
                 ClickLater(objList, "cmdEdit")
-                Dim objEdit As Form = WaitForLoadedForm("FormDataWarehouse")
+                Dim objEdit As Form = WaitForForm("FormDataWarehouse")
                 ClickLater(objEdit, "cmdTest")
                 Assert.Equal("Data warehouse connected successfully.", Answer("OK"))
                 OnForm(objEdit, Sub() FindControl(Of TextBox)(objEdit, "txtMySQLPassword").Text = "wrong")
@@ -252,7 +242,7 @@ Public Class WarehouseTests
         Dim bolResult As Boolean
         Dim objThread As Thread = StartUiThread(Sub() bolResult = Dialogs.ShowAddDataWarehouse(objDataWarehouses, New DataWarehouse))
         Try
-            Dim objForm As Form = WaitForLoadedForm("FormDataWarehouse")
+            Dim objForm As Form = WaitForForm("FormDataWarehouse")
             OnForm(objForm, Sub()
                                 Dim cboType As ComboBox = FindControl(Of ComboBox)(objForm, "cboDataWarehouseType")
                                 cboType.SelectedItem = cboType.Items.Cast(Of DataWarehouseType).First(Function(t) t.value = DataWarehouseTypeEnum.MSSQLServer)
@@ -287,7 +277,7 @@ Public Class WarehouseTests
         Dim bolResult As Boolean = True
         Dim objThread As Thread = StartUiThread(Sub() bolResult = Dialogs.ShowAddDataWarehouse(objDataWarehouses, New DataWarehouse))
         Try
-            Dim objForm As Form = WaitForLoadedForm("FormDataWarehouse")
+            Dim objForm As Form = WaitForForm("FormDataWarehouse")
             ClickLater(objForm, "cmdOK")
             Assert.Equal("Error", Answer("OK"))
             Assert.True(objForm.Visible)
