@@ -62,8 +62,6 @@ Public Class DataFileTests
             Catch ex As TimeoutException
                 Throw New TimeoutException(String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & ":" & f.Visible & ":" & f.Text & ":" & String.Join(" ", AllControls(f).OfType(Of Label).Select(Function(l) l.Text)))))
             End Try
-            ' Mono shows a form before its Load has filled it: the designer's caption is still there then.
-            WaitUntil(objForm, Function() objForm.Text <> "CustomDialog")
             Dim objMessage As FieldInfo = objForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim strText As String = Read(objForm, Function() objForm.Text & ": " & If(objMessage Is Nothing, String.Join(" ", AllControls(objForm).OfType(Of Label).Select(Function(l) l.Text)), CStr(objMessage.GetValue(objForm))))
             Click(objForm, strButton)

@@ -195,10 +195,6 @@ Public Class SetupTests
         Public Sub Open(ByVal strSystem As String)
             m_objThread = StartUiThread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(strSystem & "MelbeTia.Setup.exe", New String() {"-r"}))
             m_objForm = WaitForForm("FormNewInstallation")
-            ' Mono can show the form before its Load has run; Load fills the EULA text and unticks it.
-            Do While Text("chkEULA") = "<Eula>"
-                Thread.Sleep(100)
-            Loop
         End Sub
 
         Public Function Text(ByVal strControl As String) As String

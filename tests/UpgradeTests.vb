@@ -110,11 +110,6 @@ Public Class UpgradeTests
         Dim objForm As Form = WaitForForm("FormSelectOldInstallation")
         Dim lstInstallations As ListView = FindControl(Of ListView)(objForm, "lstInstallations")
         Dim GetVersions = Function() CType(objForm.Invoke(New Func(Of String())(Function() lstInstallations.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray)), String())
-        ' Mono lets calls in before Load has run to its end, and a tick before then is ignored.
-        Dim objFlags = {"m_bolLoaded", "m_bolLoading"}.Select(Function(n) objForm.GetType.GetField(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)).ToArray
-        Do Until CBool(objForm.Invoke(New Func(Of Boolean)(Function() CBool(objFlags(0).GetValue(objForm)) AndAlso Not CBool(objFlags(1).GetValue(objForm)))))
-            Threading.Thread.Sleep(100)
-        Loop
         ' Only the newest installation under one folder, unless all are asked for.
         Assert.Equal(New String() {"2.0"}, GetVersions())
         OnForm(objForm, Sub() FindControl(Of CheckBox)(objForm, "chkShowAll").Checked = True)
