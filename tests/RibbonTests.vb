@@ -8,7 +8,7 @@ Imports MelbeTia.Data.Configuration
 ''' </summary>
 Public Class RibbonTests
 
-    ''' <summary>A fresh system folder: the built configuration, the startup and ribbon workbooks with the customization and the e-mail sender; on request the product's and the menu workbook and a system admin guide.</summary>
+    ''' <summary>A fresh system folder: the built configuration, the startup and ribbon workbooks with the customization and the e-mail sender; on request the product's and the menu workbook and the system admin guide.</summary>
     Private Shared Function NewStartupWorkbook(ByVal bolProductWorkbooks As Boolean) As String
         Dim strSystem As String = NewTempFolder() & "System/"
         Dim strSource As String = InstallFolder() & "System/Resources/"
@@ -19,7 +19,7 @@ Public Class RibbonTests
         Next
         For Each strFile As String In {"MelbeTia.Ribbon.dll", "MelbeTia.Email.exe", "MelbeTia.Core.dll"}.Concat(If(bolProductWorkbooks, {"BudgetLink.xls", "Menu.xlsm", "Help/SystemAdmin.pdf"}, {}))
             Directory.CreateDirectory(Path.GetDirectoryName(strSystem & strFile))
-            If strFile.EndsWith(".pdf") Then File.WriteAllText(strSystem & strFile, "") Else File.Copy(InstallFolder() & "System/" & strFile, strSystem & strFile)
+            File.Copy(InstallFolder() & "System/" & strFile, strSystem & strFile)
         Next
         File.Copy(InstallFolder() & "System/MelbeTia.Ribbon.xlam", strSystem & "MelbeTia.Ribbon.xlam")
         File.WriteAllText(strSystem & "Startup.xlsb", "")
