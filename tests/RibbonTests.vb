@@ -162,15 +162,19 @@ Public Class RibbonTests
     End Sub
 
     <Fact>
-    Public Sub SystemAdminGuideOpensTheGuideOfTheSystemFolder()
+    Public Sub SystemAdminGuideOpensTheGuideOfTheSystemFolderOrSaysItFailed()
         Dim strAddresses As String = NewTempFolder() & "addresses.txt"
         ' The desktop's opener (xdg-open) hands a file it has no application for to $BROWSER: the browser stand-in.
         Environment.SetEnvironmentVariable("BROWSER", "mono " & InstallFolder() & "System/MelbeTia.Browser.StandIn.exe")
         Environment.SetEnvironmentVariable("MELBETIA_BROWSER_FILE", strAddresses)
         WithHost(Sub(objHost)
                      Assert.Equal({"RibbonForm"}, objHost.OpenAndClose("btnSystemAdminGuide"))
+                     Dim strGuide As String = WebServicesTests.LastAddress(strAddresses)
+                     Assert.Matches("/System/Help/SystemAdmin\.pdf$", strGuide)
+                     ' Without the guide the button says so.
+                     File.Delete(strGuide)
+                     Assert.Equal("Error: Failed to open file.", objHost.AnswerMessage("btnSystemAdminGuide"))
                  End Sub, True)
-        Assert.Matches("/System/Help/SystemAdmin\.pdf$", WebServicesTests.LastAddress(strAddresses))
     End Sub
 
     <Fact>
@@ -265,6 +269,12 @@ Public Class ExcelHostDriver
         Next
         If Not objReturned.WaitOne(20000) Then Return Nothing
         Return Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).Select(Function(x) x.GetType.Name).ToArray
+    End Function
+
+    ''' <summary>Clicks a ribbon button that answers with a message box; returns the box's title and text once answered with OK.</summary>
+    Public Function AnswerMessage(ByVal strButton As String) As String
+        m_objForm.BeginInvoke(New Action(Sub() Press(strButton)))
+        Return DataFileTests.Jobs.Answer("MessageBoxForm", "OK")
     End Function
 
     ''' <summary>Clicks a button, or with "list=item" ticks that item of a checked list alone.</summary>

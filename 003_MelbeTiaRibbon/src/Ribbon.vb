@@ -824,7 +824,9 @@ Public Class Ribbon
                 objProcess.StartInfo.FileName = strPath & strTag
                 ' Started through the shell, so the file opens in whatever application is
                 ' registered for its type.
-                ' Mono's shell start gives up before it reaches the desktop's opener: there xdg-open is started itself.
+                ' Mono's shell start gives up before it reaches the desktop's opener: there xdg-open is started itself,
+                ' once a file that is not there has thrown as the shell's start does.
+                If Environment.OSVersion.Platform = PlatformID.Unix AndAlso Not IO.File.Exists(objProcess.StartInfo.FileName.Replace("\", "/")) Then Throw New IO.FileNotFoundException(Nothing, objProcess.StartInfo.FileName)
                 If Environment.OSVersion.Platform = PlatformID.Unix Then objProcess.StartInfo = New ProcessStartInfo("xdg-open", """" & objProcess.StartInfo.FileName.Replace("\", "/") & """")
                 objProcess.Start()
             End If
