@@ -77,6 +77,11 @@ CREATE TABLE SYSTEM_LicensedEditionReports (SystemEditionID INTEGER, ReportID IN
 CREATE TABLE SYSTEM_LicensedEditionProfiles (SystemEditionID INTEGER, ProfileID INTEGER);
 CREATE TABLE SYSTEM_LicensedSystemDataWarehouses (SystemEditionID INTEGER, SystemDataWarehouseID INTEGER);
 
+-- Tables of the standard kind (TableType 11), each with its shape in MelbeTia.Definitions.sql:
+-- the data file's information, which the code always licenses and caches, and the accounts.
+INSERT INTO SYSTEM_Tables (TableID, TableName, TableType) VALUES (1, 'STANDARD_DataFileInformation', 11);
+INSERT INTO SYSTEM_Tables (TableID, TableName, TableType) VALUES (2, 'STANDARD_Accounts', 11);
+
 -- Seed: the product named by Platform.ini's ProductName, a free edition that the code licenses
 -- itself on first start and a standard edition that it puts on an automatic trial. The built-in
 -- editions (Effective, Custom, Additional ...) are written by SystemEditions.Populate itself.
