@@ -6,8 +6,8 @@ Imports MelbeTia.Processes
 
 ''' <summary>
 ''' The data warehouse screens and the workspace backup (024) in an install layout with the
-''' product's programs, the ribbon folder written as Startup writes it, a catalogue holding one
-''' table definition and an active workspace, behind the licence the open trial gives.
+''' product's programs, the ribbon folder written as Startup writes it, the shipped table
+''' catalogue and an active workspace, behind the licence the open trial gives.
 ''' </summary>
 <Collection("ActiveAppSpace")>
 Public Class WarehouseTests
@@ -21,16 +21,6 @@ Public Class WarehouseTests
             File.Copy(strFile, strSystem & Path.GetFileName(strFile))
         Next
         StartupProcesses.CopyRibbonLocally(strSystem & "Startup.xlsb")
-
-        ' The catalogue ships no table definitions: one is added, with its shape in the definitions database.
-        Dim objConfig As ConfigDatabase = ConfigDatabase.Singleton
-        objConfig.OpenConnection()
-        Assert.True(objConfig.RunStatement(" INSERT INTO SYSTEM_Tables (TableName, TableType) VALUES ('" & TABLE_NAME & "', 11) ", 0, 0, True))
-        objConfig.CloseConnection()
-        Dim objDefinitions As ADOConnection = OpenWarehouse(AppSpaceFileSystem.GetResourcesConfigurationFolder() & "MelbeTia.Definitions.mdb")
-        Assert.True(objDefinitions.RunStatement(" CREATE TABLE " & TABLE_NAME & " (AccountID COUNTER PRIMARY KEY, AccountName TEXT(255)) ", 0, 0, True))
-        objDefinitions.CloseConnection()
-        objAppSpace.Tables.Populate()
 
         Return ProcessesTests.AddActiveWorkspace(objAppSpace, "Budgets")
     End Function
