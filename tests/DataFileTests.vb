@@ -82,7 +82,8 @@ Public Class DataFileTests
 
         ''' <summary>Opens the add screen through objShow, with the sample type picked.</summary>
         Private Shared Function OpenSampleDataFile(ByVal objShow As Action) As Form
-            NewCompanyFile(AppSpaceFileSystem.GetSystemFolder() & "Resources/Data Files/Samples/Sample Company.mdb", "Sample Company Pty Ltd")
+            Dim strSample As String = AppSpaceFileSystem.GetSystemFolder() & "Resources/Data Files/Samples/Sample Company.mdb"
+            If Not File.Exists(strSample) Then NewCompanyFile(strSample, "Sample Company Pty Ltd")
             Dim frmFile As Form = OpenDataFile(objShow, DataFileTypeEnum.Sample)
             ' The sample combo's tab is in the form only while the sample type is picked.
             WaitUntil(frmFile, Function() frmFile.Controls.Find("cboCustomSampleDatafilePath", True).Any(Function(c) c.Text = "Sample Company"))
@@ -137,6 +138,44 @@ Public Class DataFileTests
                 ' Both screens open at least at their minimum size, though no size is stored yet.
                 colLog.Add(Read(frmFiles, Function() (frmFile.Height >= frmFile.MinimumSize.Height AndAlso frmFiles.Height >= frmFiles.MinimumSize.Height).ToString))
                 Click(frmFiles, "cmdClose")
+                Return colLog.ToArray
+            Catch ex As Exception
+                Throw New Exception(String.Join(" | ", colLog) & " :: " & ex.Message)
+            Finally
+                CloseAll()
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' A sample file added and then renamed through FormDataFile; the answers to OK on another
+        ''' added file, named first after the new name, then after the old one, in other letter cases.
+        ''' </summary>
+        Public Function RenamedDataFileFreesItsOldName() As String()
+            Dim colLog As New List(Of String)
+            Try
+                Dim objDataFile As DataFile = Nothing
+                Dim frmFile As Form = OpenSampleDataFile(Sub() Dialogs.ShowAddDataFile(objDataFile))
+                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = "Gumleaf Sample")
+                Click(frmFile, "cmdTest")
+                Answer("MessageBoxForm", "OK")
+                Click(frmFile, "cmdOK")
+                WaitClosed(frmFile)
+                StartUiThread(Sub() Dialogs.ShowEditDataFile(objDataFile))
+                frmFile = WaitForLoadedDataFileForm()
+                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = "Wattle Sample")
+                Click(frmFile, "cmdOK")
+                WaitClosed(frmFile)
+                frmFile = OpenSampleDataFile(Sub() Dialogs.ShowAddDataFile(Nothing))
+                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = "WATTLE sample")
+                Click(frmFile, "cmdOK")
+                ' OK offers the connection test first; declined.
+                Answer("MessageBoxForm", "No")
+                colLog.Add(Answer("MessageBoxForm", "OK"))
+                OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = "gumleaf SAMPLE")
+                Click(frmFile, "cmdOK")
+                Answer("MessageBoxForm", "No")
+                WaitClosed(frmFile)
+                colLog.Add(String.Join(";", ActiveWorkspace.Singleton.DataFiles.Cast(Of DataFile).Select(Function(f) f.DataFileName)))
                 Return colLog.ToArray
             Catch ex As Exception
                 Throw New Exception(String.Join(" | ", colLog) & " :: " & ex.Message)
@@ -361,6 +400,12 @@ Public Class DataFileTests
         Assert.Equal({CONNECTED, "2024 June", "X,Sample (Master),Sample Data File"}, strLog.Take(3).ToArray)
         Assert.Contains("not licensed to use the advanced data file management", strLog(4))
         Assert.Equal({"X,Sample (Master),Sample Data File", "0", "True"}, {strLog(5), strLog(7), strLog(8)})
+    End Sub
+
+    <Fact>
+    Public Sub RenamedDataFileFreesItsOldName()
+        ' The new name is taken and the old one free, in any letter case.
+        Assert.Equal({"Error: The company data file name is already taken.", "Wattle Sample;gumleaf SAMPLE"}, Jobs.InNewDomain.RenamedDataFileFreesItsOldName())
     End Sub
 
     <Fact>

@@ -847,7 +847,7 @@ Public Class DataFiles
   Public Sub RenameDataFile(ByVal strOldName As String, ByVal strNewName As String)
     ' Only the name index is rekeyed; the DataFile's own DataFileName is not changed here. Keys in
     ' this index are lowercase.
-    m_objDataFilesByName.ReplaceKey(strOldName, strNewName)
+    m_objDataFilesByName.ReplaceKey(strOldName.ToLower(), strNewName.ToLower())
   End Sub
 
 #End Region
