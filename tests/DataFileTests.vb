@@ -184,6 +184,51 @@ Public Class DataFileTests
             End Try
         End Function
 
+        ''' <summary>
+        ''' FormDataFiles: two sample files added through FormDataFile (its test declined), the master
+        ''' removed, then the other, then a MYOB Mac file (another product) added: the list each time.
+        ''' </summary>
+        Public Function RemovedMasterIsReplaced(ByVal strMacFolder As String) As String()
+            Dim colLog As New List(Of String)
+            Try
+                Dim frmFiles As Form = Nothing
+                Dim lstFiles As ListView = Nothing
+                For Each strName As String In {"Gumleaf", "Wattle"}
+                    Dim frmFile As Form = OpenSampleDataFile(If(frmFiles Is Nothing, Sub() Dialogs.ShowManageDataFiles(False), Sub() Click(frmFiles, "cmdAdd")))
+                    OnForm(frmFile, Sub() FindControl(Of TextBox)(frmFile, "txtDataFileName").Text = strName)
+                    Click(frmFile, "cmdOK")
+                    Answer("MessageBoxForm", "No")
+                    WaitClosed(frmFile)
+                    frmFiles = WaitForForm("FormDataFiles")
+                    lstFiles = FindControl(Of ListView)(frmFiles, "lstDataFiles")
+                Next
+                WaitUntil(frmFiles, Function() lstFiles.Items.Count = 2)
+                colLog.Add(Read(frmFiles, Function() ListText(lstFiles)))
+                For Each intLeft As Integer In {1, 0}
+                    OnForm(frmFiles, Sub() lstFiles.Items(0).Selected = True)
+                    Click(frmFiles, "cmdRemove")
+                    Answer("CustomDialogForm", "Remove")
+                    WaitUntil(frmFiles, Function() lstFiles.Items.Count = intLeft)
+                    colLog.Add(Read(frmFiles, Function() ListText(lstFiles)))
+                Next
+                Dim frmMac As Form = OpenDataFile(Sub() Click(frmFiles, "cmdAdd"), DataFileTypeEnum.MYOBMAC)
+                OnForm(frmMac, Sub()
+                                   FindControl(Of TextBox)(frmMac, "txtDataFileName").Text = "Banksia"
+                                   FindControl(Of TextBox)(frmMac, "txtMACDatafilePath").Text = strMacFolder
+                               End Sub)
+                Click(frmMac, "cmdOK")
+                ' A refusal (the licence prompt) is logged, and the prompt and the form cancelled.
+                WaitUntil(frmFiles, Function() Not frmMac.Visible OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType.Name = "CustomDialogForm"))
+                If frmMac.Visible Then colLog.Add(Answer("CustomDialogForm", "Cancel")) : Click(frmMac, "cmdCancel")
+                colLog.Add(Read(frmFiles, Function() ListText(lstFiles)))
+                Return colLog.ToArray
+            Catch ex As Exception
+                Throw New Exception(String.Join(" | ", colLog) & " :: " & ex.Message)
+            Finally
+                CloseAll()
+            End Try
+        End Function
+
         ''' <summary>FormDataFile refuses OK while the data file name is empty and stays open.</summary>
         Public Function EmptyDataFileNameIsRefused() As String
             Try
@@ -406,6 +451,12 @@ Public Class DataFileTests
     Public Sub RenamedDataFileFreesItsOldName()
         ' The new name is taken and the old one free, in any letter case.
         Assert.Equal({"Error: The company data file name is already taken.", "Wattle Sample;gumleaf SAMPLE"}, Jobs.InNewDomain.RenamedDataFileFreesItsOldName())
+    End Sub
+
+    <Fact>
+    Public Sub RemovedMasterIsReplaced()
+        ' The other file becomes master; once none is left, a file of another product is taken.
+        Assert.Equal({"X,Gumleaf (Master),Sample Data File;X,Wattle,Sample Data File", "X,Wattle (Master),Sample Data File", "", "X,Banksia (Master),MYOB AccountRight (Mac)"}, Jobs.InNewDomain.RemovedMasterIsReplaced(NewTempFolder()))
     End Sub
 
     <Fact>

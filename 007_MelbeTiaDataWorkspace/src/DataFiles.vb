@@ -773,7 +773,8 @@ Public Class DataFiles
     'Remove from database.
     RemoveDataFileFromDatabase(objCompany)
 
-    ' A new master is picked only when no master is cached.
+    ' A removed master is dropped from the cache, so that a new master is picked.
+    If m_objMasterDataFile IsNot Nothing AndAlso m_objMasterDataFile.DataFileID = objCompany.DataFileID Then m_objMasterDataFile = Nothing
     If m_objMasterDataFile Is Nothing Then Me.SetMasterDataFile()
 
   End Sub
@@ -858,8 +859,8 @@ Public Class DataFiles
     Dim objDataFile As DataFile
     Dim objMasterDataFile As DataFile
 
-    ' Nothing happens while a master is cached. Clear and SaveDataFile reset the cache so the
-    ' search can run again.
+    ' Nothing happens while a master is cached. Clear, SaveDataFile and RemoveDataFile reset the
+    ' cache so the search can run again.
     If m_objMasterDataFile Is Nothing Then
       ' First see if there is already a designated master datafile.
       objMasterDataFile = Nothing
