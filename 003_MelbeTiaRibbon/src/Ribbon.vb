@@ -826,8 +826,11 @@ Public Class Ribbon
                 ' registered for its type.
                 ' Mono's shell start gives up before it reaches the desktop's opener: there xdg-open is started itself,
                 ' once a file that is not there has thrown as the shell's start does.
-                If Environment.OSVersion.Platform = PlatformID.Unix AndAlso Not IO.File.Exists(objProcess.StartInfo.FileName.Replace("\", "/")) Then Throw New IO.FileNotFoundException(Nothing, objProcess.StartInfo.FileName)
-                If Environment.OSVersion.Platform = PlatformID.Unix Then objProcess.StartInfo = New ProcessStartInfo("xdg-open", """" & objProcess.StartInfo.FileName.Replace("\", "/") & """")
+                If Environment.OSVersion.Platform = PlatformID.Unix Then
+                    Dim strFile As String = objProcess.StartInfo.FileName.Replace("\", "/")
+                    If Not IO.File.Exists(strFile) Then Throw New IO.FileNotFoundException(Nothing, strFile)
+                    objProcess.StartInfo = New ProcessStartInfo("xdg-open", """" & strFile & """")
+                End If
                 objProcess.Start()
             End If
 
