@@ -42,13 +42,11 @@ Public Class DialogTests
         Public ReadOnly Property IsModal As Boolean = True Implements IScrollingProgressableAction.IsModal
         Public ReadOnly Property LogFilePath As String = NewTempFolder() & "Logs/Action.log" Implements IScrollingProgressableAction.LogFilePath
         Public ReadOnly Property Events As New ScrollingProgressEvents Implements IScrollingProgressableAction.Events
-        Public Ran As Boolean
         Public Sub Run() Implements IScrollingProgressableAction.Run
             Events.AddProgressTextEvent.FireEvent("Copying files ...")
             Events.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
             Events.IndentProgressTextEvent.FireEvent()
             Events.AddProgressTextEvent.FireEvent("Report.xls")
-            Ran = True
         End Sub
     End Class
 
@@ -123,8 +121,8 @@ Public Class DialogTests
             Dim objForm As Form = WaitForForm("ScrollingProgressDialogForm")
             Dim cmdClose As Button = FindControl(Of Button)(objForm, "cmdClose")
             Dim objWatch As Stopwatch = Stopwatch.StartNew
-            ' Close is enabled when the worker has finished the action; before Load it is the designer's.
-            Do Until (objAction.Ran AndAlso CBool(objForm.Invoke(New Func(Of Boolean)(Function() cmdClose.Enabled)))) OrElse objWatch.ElapsedMilliseconds > 30000
+            ' Close is enabled when the worker has finished the action.
+            Do Until CBool(objForm.Invoke(New Func(Of Boolean)(Function() cmdClose.Enabled))) OrElse objWatch.ElapsedMilliseconds > 30000
                 Thread.Sleep(100)
             Loop
             OnForm(objForm, Sub() cmdClose.PerformClick())
