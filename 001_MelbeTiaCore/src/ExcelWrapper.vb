@@ -55,7 +55,9 @@ Public Class ExcelWrapper
                         ' A subkey without a Path value yields an empty string. Matching is
                         ' case-insensitive but otherwise literal, so a trailing slash makes a
                         ' different path.
-                        strRegSubKeyPath = CStr(objRegKey.OpenSubKey(strRegSubKey).GetValue("Path", ""))
+                        Using objSubKey As RegistryKey = objRegKey.OpenSubKey(strRegSubKey)
+                            strRegSubKeyPath = CStr(objSubKey.GetValue("Path", ""))
+                        End Using
 
                         If String.Compare(strPath, strRegSubKeyPath, True) = 0 Then
                             bolFound = True
@@ -90,8 +92,11 @@ Public Class ExcelWrapper
 
                         'Should be specified with a a trailing slash, to indicate to excel
                         .SetValue("Path", strPath)
+                        .Close()
                     End With
                 End If
+
+                objRegKey.Close()
 
             Next
 
