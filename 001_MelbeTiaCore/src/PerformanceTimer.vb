@@ -154,16 +154,15 @@ Public Class PerformanceTimer
     ''' <param name="intEndTime">The end point of the timer</param>
     ''' <param name="intPauseLength">The length of time the timer was paused</param>
     Private Function GetTimeString(ByVal intStartTime As Integer, ByVal intEndTime As Integer, ByVal intPauseLength As Integer) As String
-        ' CShort throws an OverflowException for spans above 32767 seconds (about 9 hours 6
-        ' minutes).
-        Dim shrSeconds As Short
+        ' The span is held in whole seconds as a 32-bit integer.
+        Dim shrSeconds As Integer
         Dim intMinutes As Integer
         Dim intHours As Integer
         Dim intHold As Integer
         Dim strHold As String
 
-        '*** Calculate the seconds - we use a 16-bit integer because the OS can handle that
-        shrSeconds = CShort(Int((intEndTime - (intStartTime + intPauseLength)) / 1000))
+        '*** Calculate the seconds - we use a 32-bit integer so long spans fit
+        shrSeconds = CInt(Int((intEndTime - (intStartTime + intPauseLength)) / 1000))
 
         '*** Calculate the time expressed in minutes and hours
         intHold = shrSeconds Mod 60
