@@ -66,9 +66,10 @@ Public Class SafeDictionary(Of TKey, TValue)
 
             '*** Remove the Old AddIn
             If (Not varValue Is Nothing) Then
-                '*** Remove the old key and store the string under the new key
-                Me.Remove(strOldKey)
+                '*** Store the string under the new key, then remove the old key if that succeeded
+                Err.Clear()
                 Me.Add(strNewKey, varValue)
+                If Err.Number = 0 Then Me.Remove(strOldKey)
             End If
         End If
     End Sub
