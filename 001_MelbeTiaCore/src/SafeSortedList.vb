@@ -80,7 +80,7 @@ Public Class SafeSortedList(Of TKey, TValue)
             varValue = Me.Item(oldKey)
 
             '*** Remove the Old AddIn
-            If (Not varValue Is Nothing) Then
+            If (Not varValue Is Nothing) AndAlso (Not Me.ContainsKey(newKey)) Then
                 '*** Remove the old key and store the string under the new key
                 Me.Remove(oldKey)
                 Me.Add(newKey, varValue)
