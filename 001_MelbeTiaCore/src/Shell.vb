@@ -63,6 +63,8 @@ Public Class ShellWrapper
         End Try
 
         '*** Return True if we emerged successfully
-        Return Not objProcess Is Nothing
+        Dim blnStarted As Boolean = Not objProcess Is Nothing
+        If blnStarted Then objProcess.Dispose()
+        Return blnStarted
     End Function
 End Class
