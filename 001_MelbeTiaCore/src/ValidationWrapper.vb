@@ -343,7 +343,7 @@ Public NotInheritable Class ValidationWrapper
             sort.Remove(exclude.Trim())
         Next
         ans = ""
-        For Each s In sort
+        For Each s In sort.Keys
             If ans.Length > 0 Then ans += strDelimiter
             ans += s
         Next
@@ -479,6 +479,8 @@ Public NotInheritable Class ValidationWrapper
                     s = "{{}"
                 Case "}"
                     s = "{}}"
+                Case "~"
+                    s = "{~}"
                 Case Else
                     s = s
             End Select
@@ -885,6 +887,7 @@ Public NotInheritable Class ValidationWrapper
 
         ' Skips past "://" so the scheme's slashes are not taken as the start of the path.
         If intStart > 0 Then intStart = intStart + 3
+        If intStart < 0 Then intStart = 0
 
 
         If intEnd <= 0 Then
@@ -932,7 +935,7 @@ Public NotInheritable Class ValidationWrapper
             ' Without "@" the result is "".
             intIndex = strEmail.IndexOf("@")
             If intIndex >= 0 Then
-                strUsername = strEmail.Substring(0, intIndex + 1)
+                strUsername = strEmail.Substring(0, intIndex)
             Else
                 strUsername = ""
             End If
