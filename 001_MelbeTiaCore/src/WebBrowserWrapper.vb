@@ -104,7 +104,7 @@ Public Class WebBrowserWrapper
                         .CreateNoWindow = False,
                         .UseShellExecute = True,
                         .FileName = "explorer.exe",
-                        .Arguments = """" & strURL.Replace("""", """""") & """",
+                        .Arguments = """" & strURL & """",
                         .WindowStyle = System.Diagnostics.ProcessWindowStyle.Maximized
                         })
             End If
@@ -121,7 +121,7 @@ Public Class WebBrowserWrapper
                     .CreateNoWindow = False,
                     .UseShellExecute = True,
                     .Verb = "Open",
-                    .FileName = strURL,
+                    .FileName = strURL.Replace("""""", """"),
                     .WindowStyle = System.Diagnostics.ProcessWindowStyle.Maximized
                         })
             End If
