@@ -1020,8 +1020,9 @@ Public Class Ribbon
             ' After a successful sheet switch on 14.0 and later, the tab is activated on a further
             ' delayed thread. Otherwise it is attempted at once, with errors ignored.
             If blnSuccess And (objApp.Version >= "14.0") Then
-                Me.ScheduleActivateTab(Me.m_strScheduledTab)
+                Dim strTab As String = Me.m_strScheduledTab
                 Me.m_strScheduledTab = ""
+                Me.ScheduleActivateTab(strTab)
             Else
                 Me.ActivateTab(Me.m_strScheduledTab)
                 Me.m_strScheduledTab = ""
