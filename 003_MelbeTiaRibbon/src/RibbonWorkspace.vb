@@ -104,6 +104,7 @@ Public Class RibbonWorkspace
         Catch ex As Exception
             ' Any failure clears both folders, which skips population and lets the next call
             ' try again.
+            System.Diagnostics.Trace.TraceError("RibbonWorkspace.DetectFolders: " & ex.ToString())
             m_strRunningFolder = ""
             m_strInstallationFolder = ""
         End Try
