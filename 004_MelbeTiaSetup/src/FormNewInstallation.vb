@@ -250,7 +250,7 @@ Public Class FormNewInstallation
         ' PopulateDataWarehouses, which read UpgradeSource, see what was chosen on Step4.
         Select Case m_intStep
             Case InstallationStepEnum.Step4_Location
-                m_objSetupProcess.InstallationPath = txtPath.Text
+                m_objSetupProcess.InstallationPath = strPath
                 ' save upgrade source
                 If chkUpgrade.Checked Then
                     m_objSetupProcess.UpgradeSource = txtUpgradeSource.Text
