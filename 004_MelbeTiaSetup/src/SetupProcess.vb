@@ -88,8 +88,8 @@ Public Class SetupProcess
 #Region "Events"
 
     ''' <summary>
-    ''' A new value replaces only this class's reference; the sub-processes keep the object given to
-    ''' them in New.
+    ''' A new value replaces this class's reference and the object given to the sub-processes in
+    ''' New.
     ''' </summary>
     Public Property Events() As ScrollingProgressEvents
         Get
@@ -97,6 +97,9 @@ Public Class SetupProcess
         End Get
         Set(ByVal value As ScrollingProgressEvents)
             m_objEvents = value
+            m_objSoftwareInstallProcess.Events = value
+            m_objSoftwareUpgradeProcess.Events = value
+            m_objWorkspaceUpgrader.Events = value
         End Set
     End Property
 
