@@ -45,12 +45,13 @@ Public Class SoftwareInstallProcess
 
 
         If bolSuccess Then bolSuccess = MoveInstallationFolder(m_strInstallationPath)
+        Dim bolInstallationMoved As Boolean = bolSuccess
 
         If bolSuccess Then bolSuccess = MoveWorkspacesFolders(m_strInstallationPath)
 
-        ' Reached only after both moves succeed, so the system folder is never pointed at a path
-        ' the files failed to reach.
-        If bolSuccess Then AppSpaceFileSystem.SetSystemFolder(m_strInstallationPath)
+        ' Reached whenever the installation files reached the selected path, even if the workspace
+        ' move then fails, so the system folder always follows the installation files.
+        If bolInstallationMoved Then AppSpaceFileSystem.SetSystemFolder(m_strInstallationPath)
 
         If bolSuccess Then
             SetInstallationParameters(m_strInstallationPath)
