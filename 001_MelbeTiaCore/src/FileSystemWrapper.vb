@@ -72,7 +72,7 @@ Public Class FileSystemWrapper
 																   ByVal cchBuffer As Integer) As Integer
 
 
-	Private Declare Ansi Function APIGetShortPathName Lib "Kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, _
+	Private Declare Unicode Function APIGetShortPathName Lib "Kernel32" Alias "GetShortPathNameW" (ByVal lpszLongPath As String, _
 																   ByVal lpszShortPath As String, _
 																   ByVal cchBuffer As Integer) As Integer
 
@@ -448,8 +448,8 @@ L1:
 
 		' Invokes the GetVolumenInformation function to retrieve the 
 		' system information. 
-		GetVolumeInformation(strPath, volName, volName.Length, serno, _
-			 compLength, sysFlags, fsName, fsName.Length)
+		GetVolumeInformation(strPath, volName, volName.Capacity, serno, _
+			 compLength, sysFlags, fsName, fsName.Capacity)
 
 		' The serial is read as a signed Int32 and a negative value is folded to positive.
 		' Integer.MinValue has no positive counterpart, so Math.Abs throws OverflowException
@@ -465,7 +465,7 @@ L1:
 		If strPath.Length > 2 And strPath.Substring(0, 2) = "\\" Then
 			strResult = strPath
 		ElseIf (WNetGetConnection(strPath.Substring(0, 2), szBuffer, length) = 0) Then
-			strResult = SafeFolder(szBuffer.ToString) & strPath.Substring(2)
+			strResult = UnsafeFolder(szBuffer.ToString) & strPath.Substring(2)
 		Else
 			strResult = ""
 		End If
@@ -480,12 +480,10 @@ L1:
 		If strPath.Length > 2 And strPath.Substring(0, 2) = "\\" Then
 			' the server end is from 0 to first \
 			' the share name is from first \ to second \
-			' the rest is the path relative to the share
 			Dim serverEnd As Integer = strPath.IndexOf("\", 2)
-			Dim pathInShare As String = strPath.Substring(serverEnd)
 			Dim shareNameEnd As Integer = strPath.IndexOf("\", serverEnd + 1)
 			Dim shareName As String = strPath.Substring(serverEnd + 1, shareNameEnd - serverEnd - 1)
-			strPath = pathInShare & shareName
+			strPath = strPath.Substring(0, serverEnd + 1) & shareName
 			If strPath.Substring(strPath.Length - 1, 1) <> "\" Then
 				strPath = strPath & "\"
 			End If
