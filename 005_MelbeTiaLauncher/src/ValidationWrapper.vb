@@ -271,7 +271,7 @@ Public NotInheritable Class ValidationWrapper
                 End If
 
                 ' Test the value against a text value
-                strValue = varValue.ToString
+                strValue = varValue.ToString.ToUpper
 
                 ' Return a True value
                 Select Case strValue
@@ -1300,7 +1300,7 @@ Public NotInheritable Class ValidationWrapper
 
         FirstPartofCommand = strURL.IndexOf("://")
 
-        If FirstPartofCommand > 0 Then FirstPartofCommand += 3
+        If FirstPartofCommand > 0 Then FirstPartofCommand += 3 Else FirstPartofCommand = 0
 
         If SecondPartOfCommand <= 0 Then SecondPartOfCommand = strURL.IndexOf("/", FirstPartofCommand)
 
