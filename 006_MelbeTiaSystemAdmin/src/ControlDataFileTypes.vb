@@ -187,6 +187,10 @@ Friend NotInheritable Class ControlDataFileTypes
      End If
 
    Catch objException As Exception
+     MessageBox.Show(objException.Message,
+                     "Error",
+                     MessageBoxButtons.OK,
+                     MessageBoxIcon.Error)
      ' A failed removal returns False, so the caller does not rebuild the list.
      DeleteSelectedDataFileType = False
    End Try
