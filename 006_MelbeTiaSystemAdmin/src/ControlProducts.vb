@@ -153,6 +153,7 @@ Friend Class ControlProducts
                 m_objSystemProducts.RemoveProduct(objProduct)
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
         Return bolFinalizeDelete
