@@ -180,12 +180,15 @@ Friend NotInheritable Class ControlSystemEditions
 
             ' The edition code is shown with its digits grouped in threes by spaces, and zero
             ' still shows as "0".
+            objListItem = Nothing
             objListItem = New ListViewItem(New String() {strIcon, objSystemEdition.EditionName, objSystemEdition.SystemProduct.ProductName, objSystemEdition.EditionCode.ToString("### ### ### ##0")})
-            objListItem.Tag = objSystemEdition
-            lstEditions.Items.Add(objListItem)
+            If objListItem IsNot Nothing Then
+                objListItem.Tag = objSystemEdition
+                lstEditions.Items.Add(objListItem)
 
-            If objSystemEdition.Equals(objTargetSystemEdition) Then
-                objListItemToSelect = objListItem
+                If objSystemEdition.Equals(objTargetSystemEdition) Then
+                    objListItemToSelect = objListItem
+                End If
             End If
         Loop
 
