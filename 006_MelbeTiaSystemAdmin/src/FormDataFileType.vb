@@ -97,6 +97,13 @@ Friend NotInheritable Class FormDataFileType
         Dim strNewName As String
         Dim bytOldOrder As Byte
         Dim bytNewOrder As Byte
+        Dim strOldCaption As String
+        Dim strOldShortCaption As String
+        Dim strOldPublisher As String
+        Dim strOldFolderName As String
+        Dim strOldDatabaseFileName As String
+        Dim bolOldHasSchemaIniFile As Boolean
+        Dim objOldPrefixes As Data.Configuration.DataFileTypePrefixes
         Dim bolResult As Boolean
         Dim i As Integer
 
@@ -110,6 +117,13 @@ Friend NotInheritable Class FormDataFileType
         ' The old name and order are read before the assignments below overwrite them. Rename and
         ' reorder need both the old and new values.
         bytOldOrder = m_objDataFileType.Order
+        strOldCaption = m_objDataFileType.Caption
+        strOldShortCaption = m_objDataFileType.ShortCaption
+        strOldPublisher = m_objDataFileType.Publisher
+        strOldFolderName = m_objDataFileType.FolderName
+        strOldDatabaseFileName = m_objDataFileType.DatabaseFileName
+        bolOldHasSchemaIniFile = m_objDataFileType.HasSchemaIniFile
+        objOldPrefixes = m_objDataFileType.Prefixes.Clone
         ' Text that is not a number, such as "abc", becomes order 0.
         bytNewOrder = ValidationWrapper.SafeByte(txtOrder.Text, 0)
 
@@ -171,7 +185,16 @@ Friend NotInheritable Class FormDataFileType
 
         ' -- Verify that save went through fine --
         If bolResult = False Then
-            ' The dialog stays open. The fields assigned above keep their new values.
+            ' The dialog stays open. The fields assigned above are put back to their earlier values.
+            m_objDataFileType.Name = strOldName
+            m_objDataFileType.Order = bytOldOrder
+            m_objDataFileType.Caption = strOldCaption
+            m_objDataFileType.ShortCaption = strOldShortCaption
+            m_objDataFileType.Publisher = strOldPublisher
+            m_objDataFileType.FolderName = strOldFolderName
+            m_objDataFileType.DatabaseFileName = strOldDatabaseFileName
+            m_objDataFileType.HasSchemaIniFile = bolOldHasSchemaIniFile
+            m_objDataFileType.Prefixes.Copy(objOldPrefixes)
             MessageBox.Show("Errors occurred saving data file type information.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -299,15 +322,15 @@ Friend NotInheritable Class FormDataFileType
     Private Function ValidateName() As Boolean
         ' -- See if record exists --
         If m_objDataFileType.DataFileTypeID = 0 Then
-            If m_objDataFileTypes.ExistsByName(txtName.Text) Then
+            If m_objDataFileTypes.ExistsByName(txtName.Text.Trim) Then
                 ValidateName = False
             Else
                 ValidateName = True
             End If
         Else
-            ' Parsed as (Name = txtName.Text) = False, so the duplicate check runs only when an
+            ' Parsed as (Name = txtName.Text.Trim) = False, so the duplicate check runs only when an
             ' existing record's name has changed. Keeping its own name is never reported as taken.
-            If m_objDataFileType.Name = txtName.Text = False And m_objDataFileTypes.ExistsByName(txtName.Text) Then
+            If m_objDataFileType.Name = txtName.Text.Trim = False And m_objDataFileTypes.ExistsByName(txtName.Text.Trim) Then
                 ValidateName = False
             Else
                 ValidateName = True
@@ -323,7 +346,7 @@ Friend NotInheritable Class FormDataFileType
     Private Function ValidateOrder() As Boolean
         ' -- See if record exists --
         If m_objDataFileType.DataFileTypeID = 0 Then
-            If m_objDataFileTypes.ExistsByOrder(ValidationWrapper.SafeInt32(txtOrder.Text, 0)) Then
+            If m_objDataFileTypes.ExistsByOrder(ValidationWrapper.SafeByte(txtOrder.Text, 0)) Then
                 ValidateOrder = False
             Else
                 ValidateOrder = True
@@ -331,7 +354,7 @@ Friend NotInheritable Class FormDataFileType
         Else
             ' As with the name, an existing record may keep its own order. Text that is not a
             ' number is checked as order 0.
-            If m_objDataFileType.Order <> ValidationWrapper.SafeInt32(txtOrder.Text, 0) And m_objDataFileTypes.ExistsByOrder(ValidationWrapper.SafeInt32(txtOrder.Text, 0)) Then
+            If m_objDataFileType.Order <> ValidationWrapper.SafeByte(txtOrder.Text, 0) And m_objDataFileTypes.ExistsByOrder(ValidationWrapper.SafeByte(txtOrder.Text, 0)) Then
                 ValidateOrder = False
             Else
                 ValidateOrder = True
