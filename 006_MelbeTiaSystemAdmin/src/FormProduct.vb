@@ -277,7 +277,7 @@ Friend NotInheritable Class FormProduct
             Dim strMessage As String = "Product Code is mandatory. It must be numeric and up to " & CStr(3) & " characters long."
             MessageBox.Show(strMessage, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             bolResult = False
-        ElseIf strCode.Length >= 1 And strCode.Length <= 3 Then
+        ElseIf strCode.Length >= 1 And strCode.Length <= 3 And intReply >= Byte.MinValue And intReply <= Byte.MaxValue Then
             bolResult = True
         Else
             Dim strMessage As String = "Product Code is mandatory. It must be numeric and up to " & CStr(3) & " characters long."
