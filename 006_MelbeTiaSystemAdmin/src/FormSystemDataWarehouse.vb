@@ -245,7 +245,7 @@ Friend NotInheritable Class FormSystemDataWarehouse
 
         ' A new entry is rejected if its name exists at all.
         If m_objSystemDataWarehouse.SystemDataWarehouseID = 0 Then
-            If m_objSystemDataWarehouses.ExistsByName(txtName.Text) Then
+            If m_objSystemDataWarehouses.ExistsByName(txtName.Text.Trim()) Then
                 bolValid = False
             Else
                 bolValid = True
@@ -253,7 +253,7 @@ Friend NotInheritable Class FormSystemDataWarehouse
         Else
             ' An existing entry may keep its own name, and may change only its letter case,
             ' because this comparison ignores case.
-            If (String.Compare(m_objSystemDataWarehouse.SystemDataWarehouseName, txtName.Text, True) <> 0) And (m_objSystemDataWarehouses.ExistsByName(txtName.Text)) Then
+            If (String.Compare(m_objSystemDataWarehouse.SystemDataWarehouseName, txtName.Text.Trim(), True) <> 0) And (m_objSystemDataWarehouses.ExistsByName(txtName.Text.Trim())) Then
                 bolValid = False
             Else
                 bolValid = True
