@@ -24,6 +24,7 @@ Friend NotInheritable Class FormSystemEdition
   Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
 
   Private m_bolLoading As Boolean
+  Private m_strOldEditionName As String
 
   Public Property SystemEditions() As SystemEditions
     Get
@@ -47,6 +48,7 @@ Friend NotInheritable Class FormSystemEdition
     End Get
     Set(ByVal value As SystemEdition)
       m_objSystemEdition = value
+      m_strOldEditionName = m_objSystemEdition.EditionName
       ' Works on clones so the Set buttons' dialogs change nothing on the edition until OK copies
       ' them back. Cancel simply drops the clones.
       m_objSystemOptions = m_objSystemEdition.SystemOptions.Clone
@@ -95,7 +97,7 @@ Friend NotInheritable Class FormSystemEdition
     ' sees that value.
     If ValidateSystemEditionCode() = False Then Exit Sub
 
-    strOldName = m_objSystemEdition.EditionName
+    strOldName = m_strOldEditionName
     strNewName = txtName.Text.Trim
     ' The edition is changed before saving, so a failed save still leaves these new values on it
     ' in memory.
@@ -304,12 +306,12 @@ Friend NotInheritable Class FormSystemEdition
     ' A new edition may not reuse any existing name. An existing edition is checked only when its
     ' name changed.
     If m_objSystemEdition.SystemEditionID = 0 Then
-      If m_objSystemEditions.Exists(txtName.Text) = True Then
+      If m_objSystemEditions.Exists(txtName.Text.Trim) = True Then
         bolOK = False
       Else
         bolOK = True
       End If
-    ElseIf m_objSystemEdition.EditionName <> txtName.Text And m_objSystemEditions.Exists(txtName.Text) = True Then
+    ElseIf m_strOldEditionName <> txtName.Text.Trim And m_objSystemEditions.Exists(txtName.Text.Trim) = True Then
       bolOK = False
     Else
       bolOK = True
