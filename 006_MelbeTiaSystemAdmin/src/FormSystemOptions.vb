@@ -416,10 +416,12 @@ Friend Class FormSystemOptions
         chkUseMetaDataActivitiesList.Checked = objSystemOptions.UseMetaDataActivitiesList
         chkUseMetaDataCardsList.Checked = objSystemOptions.UseMetaDataCardsList
         chkUseMetaDataCostCentresList.Checked = objSystemOptions.UseMetaDataCostCentresList
+        chkUseMetaDataCostCentresList2.Checked = objSystemOptions.UseMetaDataCostCentresList
         chkUseMetaDataCustomersList.Checked = objSystemOptions.UseMetaDataCustomersList
         chkUseMetaDataEmployeesList.Checked = objSystemOptions.UseMetaDataEmployeesList
         chkUseMetaDataItemsList.Checked = objSystemOptions.UseMetaDataItemsList
         chkUseMetaDataJobsList.Checked = objSystemOptions.UseMetaDataJobsList
+        chkUseMetaDataJobsList2.Checked = objSystemOptions.UseMetaDataJobsList
         chkUseMetaDataPayrollCategoriesList.Checked = objSystemOptions.UseMetaDataPayrollCategoriesList
         chkUseMetaDataPeriodsList.Checked = objSystemOptions.UseMetaDataPeriodsList
         chkUseMetaDataSuppliersList.Checked = objSystemOptions.UseMetaDataSuppliersList
