@@ -145,6 +145,8 @@ Friend NotInheritable Class FormSystemProfile
                 ' succeeded.
                 If (bolOK = True) And (strOriginalProfileName <> strProfileName) Then
                     Call m_objSystemProfiles.RenameProfile(strOriginalProfileName, strProfileName)
+                ElseIf Not bolOK Then
+                    m_objSystemProfile.ProfileName = strOriginalProfileName
                 End If
             End If
 
@@ -344,13 +346,13 @@ Friend NotInheritable Class FormSystemProfile
         ' A ProfileID of 0 marks a profile not yet saved, so any existing name with the same text
         ' counts as a duplicate.
         If (m_objSystemProfile.ProfileID = 0) Then
-            bolIsDuplicate = m_objSystemProfiles.Exists(txtProfileName.Text)
+            bolIsDuplicate = m_objSystemProfiles.Exists(txtProfileName.Text.Trim)
             bolIsValid = Not bolIsDuplicate
         Else
             ' An edited profile keeping its current name is not a duplicate of itself; any other
-            ' name already in the collection is refused. This compares the untrimmed box text,
-            ' while the save on OK uses the trimmed text.
-            bolIsDuplicate = ((m_objSystemProfile.ProfileName <> txtProfileName.Text) And m_objSystemProfiles.Exists(txtProfileName.Text))
+            ' name already in the collection is refused. This compares the trimmed box text,
+            ' as the save on OK does.
+            bolIsDuplicate = ((m_objSystemProfile.ProfileName <> txtProfileName.Text.Trim) And m_objSystemProfiles.Exists(txtProfileName.Text.Trim))
             bolIsValid = Not bolIsDuplicate
         End If
 
