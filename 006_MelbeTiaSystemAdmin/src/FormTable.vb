@@ -117,6 +117,8 @@ Friend NotInheritable Class FormTable
 
         Dim strPreName As String
         Dim strPostName As String
+        Dim objBackup As Table
+        Dim bolSaved As Boolean
 
         ' Any failure while saving shows a single message and resumes at L0, leaving the form open
         ' with m_intDialogResult unchanged.
@@ -131,14 +133,15 @@ Friend NotInheritable Class FormTable
         ' Read before TableName is assigned from txtName below, because RenameTable needs the old
         ' name alongside the new one.
         strPreName = m_objTable.TableName
-        strPostName = txtName.Text
+        strPostName = txtName.Text.Trim
 
         ' Edits made on the other tabs live only in m_objTempTable; this pulls them into the real
         ' table. It must come before the field assignments below, which then overwrite whatever
         ' Copy brought across for those fields.
+        objBackup = m_objTable.Clone
         m_objTable.Copy(m_objTempTable)
 
-        m_objTable.TableName = txtName.Text
+        m_objTable.TableName = strPostName
         m_objTable.IDFieldName = txtIDFieldName.Text
         m_objTable.DateFieldName = txtDateFieldName.Text
         ' The blank entry is a String, not a Table, so choosing it stores 0 as the parent ID.
@@ -164,15 +167,21 @@ Friend NotInheritable Class FormTable
         ' reports success. A stored table is renamed in the collection only after a successful
         ' save, and only when the name has changed.
         If m_objTable.TableID = 0 Then
-            If m_objTables.SaveTable(m_objTable) Then
+            bolSaved = m_objTables.SaveTable(m_objTable)
+            If bolSaved Then
                 m_objTables.AddTable(m_objTable)
             End If
         Else
-            If m_objTables.SaveTable(m_objTable) Then
+            bolSaved = m_objTables.SaveTable(m_objTable)
+            If bolSaved Then
                 If Not strPreName = strPostName Then
                     m_objTables.RenameTable(m_objTable, strPreName, strPostName)
                 End If
             End If
+        End If
+        If Not bolSaved Then
+            m_objTable.Copy(objBackup)
+            Err.Raise(vbObjectError)
         End If
         m_intDialogResult = Core.Dialogs._Constants.DialogResultEnum.Ok_Renamed
         Me.Close()
