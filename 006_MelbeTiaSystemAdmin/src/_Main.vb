@@ -21,14 +21,16 @@ Public Module _Main
 
         ' Each switch overwrites the earlier value, so the last -p or -t on the line wins.
         For Each strArg In strArgs
+            strSwitch = ""
+            strParam = ""
 
             'If first char is a double quote, trim it
-            If strArg.Substring(0, 1) = Chr(34) Then        ' if first character is a double quote
+            If strArg.Length > 0 AndAlso strArg.Substring(0, 1) = Chr(34) Then        ' if first character is a double quote
                 strArg = strArg.Substring(1)                    ' then chop it off
             End If
 
             'If last char is a double quote, trim it
-            If strArg.Substring(strArg.Length - 1, 1) = Chr(34) Then        ' if last character is a double quote
+            If strArg.Length > 0 AndAlso strArg.Substring(strArg.Length - 1, 1) = Chr(34) Then        ' if last character is a double quote
                 strArg = strArg.Substring(0, strArg.Length - 1)                 ' then chop it off
             End If
 
