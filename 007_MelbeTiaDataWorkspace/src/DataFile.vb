@@ -379,11 +379,11 @@ Public Class DataFile
 		Get
 			Select Case m_objDataFileType.DataFileTypeID
 				Case DataFileTypeEnum.MYOB_AccountRight_v17_Plus, DataFileTypeEnum.MYOB_AccountRight_v13_v16
-					' The comparison ignores case, so any casing of "Administrator" is written
-					' back to the field with the constant's exact spelling. Reading UserName can
-					' therefore change the stored value. Only the two AccountRight types are
-					' normalised.
-					If String.Compare(m_strUserName, DATAFILE_USERNAME_MYOB_DEFAULT, True) = 0 Then
+					' The comparison ignores case, so any casing of "Administrator", or of the
+					' misspelt "Administraor", is written back to the field with the constant's
+					' exact spelling. Reading UserName can therefore change the stored value.
+					' Only the two AccountRight types are normalised.
+					If String.Compare(m_strUserName, DATAFILE_USERNAME_MYOB_DEFAULT, True) = 0 OrElse String.Compare(m_strUserName, "Administraor", True) = 0 Then
 						' NOTE: This is to deal with a historical issue in ClearData whereby the default user name supplied was incorrectly Administraor.
 						m_strUserName = DATAFILE_USERNAME_MYOB_DEFAULT
 					End If
@@ -946,6 +946,7 @@ Public Class DataFile
 		Me.MYOBConnectionType.Copy(objSource.MYOBConnectionType)
 		Me.MYOBExePath = objSource.MYOBExePath
 		Me.GALTAREXConnectionType.Copy(objSource.GALTAREXConnectionType)
+		Me.GALTAREXLoginType.Copy(objSource.GALTAREXLoginType)
 		Me.GALTAREXAccessToken = objSource.GALTAREXAccessToken
 		Me.GALTAREXRefreshToken = objSource.GALTAREXRefreshToken
 		Me.QuickbooksConnectionType.Copy(objSource.QuickbooksConnectionType)
