@@ -308,9 +308,10 @@ Public Class DataWarehouses
 						objDataWarehouse.InsertMethod.Value = DataWarehouseInsertMethodEnum.Sql
 						' Saved before adding so the ID read back after the insert is set on
 						' the object before it enters the lists.
-						SaveDataWarehouse(objDataWarehouse)
-						AddDataWarehouse(objDataWarehouse)
-						bolFoundNewDataWarehouses = True
+						If SaveDataWarehouse(objDataWarehouse) Then
+							AddDataWarehouse(objDataWarehouse)
+							bolFoundNewDataWarehouses = True
+						End If
 					End If
 
 				End If
@@ -318,9 +319,11 @@ Public Class DataWarehouses
 			Next
 
 		Catch ex As Exception
-			' Any failure here empties every list, including the warehouses already loaded
-			' from the database.
-			Clear()
+			' A failure here stops the scan; warehouses already loaded stay in the lists.
+			If objEvents IsNot Nothing Then
+				objEvents.AddProgressTextEvent.FireEvent("Errors occurred populating data warehouses.")
+				objEvents.AddProgressTextEvent.FireEvent(ex.ToString())
+			End If
 		End Try
 
 		If bolFoundNewDataWarehouses Then
@@ -475,8 +478,11 @@ Public Class DataWarehouses
 
 		For Each objDataWarehouse As DataWarehouse In Me
 			objDataWarehouse.OpenConnection()
-			objDataWarehouse.GetConnection().RunStatement(strSQL, intPauseLength, intRecordsAffected)
-			objDataWarehouse.CloseConnection()
+			Try
+				objDataWarehouse.GetConnection().RunStatement(strSQL, intPauseLength, intRecordsAffected)
+			Finally
+				objDataWarehouse.CloseConnection()
+			End Try
 		Next
 
 	End Sub
