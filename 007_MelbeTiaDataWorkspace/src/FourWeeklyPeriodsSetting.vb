@@ -85,8 +85,8 @@ Public Class FourWeeklyPeriodsSetting
       If m <> m_intWeeks.GetUpperBound(0) Then
         intEndWeek = m_intWeeks(m)
       Else
-        'Calculate last week if not set
-        intEndWeek = intEndWeek2 - intWeekCount
+        'Calculate last week if not set; none are left where the earlier periods take them all
+        intEndWeek = Math.Max(intEndWeek2 - CInt(intWeekCount), 0)
         m_intWeeks(m) = intEndWeek
 
       End If
@@ -100,7 +100,8 @@ Public Class FourWeeklyPeriodsSetting
       m_intFirstWeek(m) = intFW
       m_intLastWeek(m) = intLW
 
-      For n = intFW To intLW
+      ' Weeks past the year's last have no entry in the week lookup.
+      For n = intFW To Math.Min(intLW, WEEKLY_PERIOD_COUNT)
         m_intMonths(n - 1) = m + 1
       Next
 
