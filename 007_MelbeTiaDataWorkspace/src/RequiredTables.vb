@@ -198,55 +198,58 @@ Public Class RequiredTables
 
             If bolIsLicensed Then
                 objDataWarehouse.OpenConnection(Nothing)
-                objConnection = objDataWarehouse.GetConnection
-                ' When no connection is available, no tables are scanned, but the connection
-                ' is still closed below.
-                If objConnection IsNot Nothing Then
-                    For Each objTable In m_objTables
-                        ' A table tied to a named warehouse is considered only for that
-                        ' warehouse, compared without case. An empty name means any warehouse.
-                        ' bolIsLicensed is reused here as a flag for each table.
-                        If objTable.SystemDataWarehouseName.Length > 0 Then
-                            If String.Compare(objTable.SystemDataWarehouseName, objDataWarehouse.Name, True) = 0 Then
-                                bolIsLicensed = True
-                            Else
-                                bolIsLicensed = False
-                            End If
-                        Else
-                            bolIsLicensed = True
-                        End If
-                        If bolIsLicensed Then
-                            ' A match on any of the possible names counts as the table being
-                            ' present.
-                            For Each strName In objTable.GetPossibleTableNames
-                                bolHasTable = objConnection.HasTable(strName)
-                                If bolHasTable Then
-                                    ' With budget link functions on, a standard table found
-                                    ' here always needs the cache. Otherwise a table needs the
-                                    ' cache only when the source reports it as a linked table.
-                                    If bolLookForTablesAgainstStandardDatabase And objTable.IsStandardTable Then
-                                        objTable.IsRequiredInMelbeTiaCache = True
-                                    Else
-                                        bolIsLinkedTable = objConnection.IsLinkedTable(objTable.TableName)
-                                        If bolIsLinkedTable Then objTable.IsRequiredInMelbeTiaCache = True
-                                    End If
-                                    ' A standard table found here is marked unlicensed. It
-                                    ' survives culling only if a required profile licenses it
-                                    ' again.
-                                    If objTable.IsStandardTable Then
-                                        objTable.IsLicensed = False
-                                    Else
-                                        objTable.IsLicensed = True
-                                    End If
-                                    strLower = objTable.TableName.ToLower
-                                    If Not objNames.Contains(strLower) Then objNames.Add(strLower)
+                Try
+                    objConnection = objDataWarehouse.GetConnection
+                    ' When no connection is available, no tables are scanned, but the connection
+                    ' is still closed below.
+                    If objConnection IsNot Nothing Then
+                        For Each objTable In m_objTables
+                            ' A table tied to a named warehouse is considered only for that
+                            ' warehouse, compared without case. An empty name means any warehouse.
+                            ' bolIsLicensed is reused here as a flag for each table.
+                            If objTable.SystemDataWarehouseName.Length > 0 Then
+                                If String.Compare(objTable.SystemDataWarehouseName, objDataWarehouse.Name, True) = 0 Then
+                                    bolIsLicensed = True
+                                Else
+                                    bolIsLicensed = False
                                 End If
-                            Next
-                        End If
-                    Next
-                End If
-                objConnection = Nothing
-                objDataWarehouse.CloseConnection()
+                            Else
+                                bolIsLicensed = True
+                            End If
+                            If bolIsLicensed Then
+                                ' A match on any of the possible names counts as the table being
+                                ' present.
+                                For Each strName In objTable.GetPossibleTableNames
+                                    bolHasTable = objConnection.HasTable(strName)
+                                    If bolHasTable Then
+                                        ' With budget link functions on, a standard table found
+                                        ' here always needs the cache. Otherwise a table needs the
+                                        ' cache only when the source reports it as a linked table.
+                                        If bolLookForTablesAgainstStandardDatabase And objTable.IsStandardTable Then
+                                            objTable.IsRequiredInMelbeTiaCache = True
+                                        Else
+                                            bolIsLinkedTable = objConnection.IsLinkedTable(strName)
+                                            If bolIsLinkedTable Then objTable.IsRequiredInMelbeTiaCache = True
+                                        End If
+                                        ' A standard table found here is marked unlicensed. It
+                                        ' survives culling only if a required profile licenses it
+                                        ' again.
+                                        If objTable.IsStandardTable Then
+                                            objTable.IsLicensed = False
+                                        Else
+                                            objTable.IsLicensed = True
+                                        End If
+                                        strLower = objTable.TableName.ToLower
+                                        If Not objNames.Contains(strLower) Then objNames.Add(strLower)
+                                    End If
+                                Next
+                            End If
+                        Next
+                    End If
+                Finally
+                    objConnection = Nothing
+                    objDataWarehouse.CloseConnection()
+                End Try
             End If
         Next
     End Sub
