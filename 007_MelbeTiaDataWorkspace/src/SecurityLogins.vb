@@ -234,8 +234,7 @@ Public Class SecurityLogins
 
             objSecurityLogin.SecurityLoginID = SafeInt32(objRecordset.Fields("SecurityLoginID").Value)
 
-            SaveJobSetIDs(objSecurityLogin)
-            rsNew = True
+            rsNew = SaveJobSetIDs(objSecurityLogin)
         Catch
             rsNew = False
         End Try
@@ -316,6 +315,7 @@ Public Class SecurityLogins
     Public Sub RemoveSecurityLogin(objSecurityLogin As SecurityLogin)
         Dim objDatabase As WorkspaceDatabase = Nothing
         Dim strSQL As String
+        Dim objError As Exception = Nothing
 
         Try
             ' It is possible it doesn't exist by name
@@ -342,7 +342,8 @@ Public Class SecurityLogins
                         " FROM SYSTEM_SecurityLogins " &
                         " WHERE SecurityLoginID = " & objSecurityLogin.SecurityLoginID & " "
             objDatabase.RunStatement(strSQL)
-        Catch
+        Catch ex As Exception
+            objError = ex
         End Try
 
         Try
@@ -352,6 +353,10 @@ Public Class SecurityLogins
             End If
         Catch
         End Try
+
+        If objError IsNot Nothing Then
+            Throw objError
+        End If
 
     End Sub
 
