@@ -115,7 +115,7 @@ Public Class SystemCurrencies
 	Public Sub Populate(Optional ByVal objEvents As Core.ScrollingProgressEvents = Nothing)
 
 		'clear and refill from existing database
-		PopulateFromDatabase(objEvents)
+		If Not PopulateFromDatabase(objEvents) Then Exit Sub
 
 		'if the currency collection is empty, populate with the default currency
 		PopulateDefaultCurrency()
@@ -225,7 +225,11 @@ Public Class SystemCurrencies
 		End If
 
 		If String.Compare(strNewCode, strOldCode, True) <> 0 Then
-			m_objCurrenciesByCode.ReplaceKey(strOldCode.ToLower, strNewCode.ToLower)
+			If String.IsNullOrEmpty(strOldCode) Then
+				m_objCurrenciesByCode.SafeAdd(strNewCode.ToLower, objCurrency)
+			Else
+				m_objCurrenciesByCode.ReplaceKey(strOldCode.ToLower, strNewCode.ToLower)
+			End If
 		End If
 
 		If objCurrency.IsReportingCurrency Then
