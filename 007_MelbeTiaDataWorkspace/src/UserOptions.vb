@@ -1254,13 +1254,12 @@ Public Class UserOptions
         ' key path.
         If strSubKeyName.Substring(0, 1) <> "\" Then strSubKeyName = "\" & strSubKeyName
 
-        ' GetValue returns strDefault when the key exists but the value does not. So with a
-        ' non-empty default such as "True", the Last Version copy is never consulted. The fallback
-        ' is reached only when the installation subkey is missing, the read throws, or the stored
-        ' value is empty.
+        ' The first read asks for an empty default, so a value missing from this installation
+        ' falls back to the Last Version copy. strDefault applies only when that second read also
+        ' finds nothing or fails.
         Try
             ' Try and get the value from the User Defined directory
-            GetWorkbookValue = CStr(Registry.CurrentUser.OpenSubKey(GetInstallationKey() & strSubKeyName, False).GetValue(strValueName, strDefault))
+            GetWorkbookValue = CStr(Registry.CurrentUser.OpenSubKey(GetInstallationKey() & strSubKeyName, False).GetValue(strValueName, ""))
 
         Catch
             GetWorkbookValue = ""
@@ -1372,7 +1371,7 @@ Public Class UserOptions
             End Try
 
             ' The default here is empty, so a missing value also falls back to the Last Version
-            ' copy. GetWorkbookValue calls with a non-empty default do not fall back.
+            ' copy. GetWorkbookValue falls back in the same way.
             If FilterValue.Length = 0 Then
                 ' Try and get it from LastVersion
                 Try
@@ -1467,7 +1466,9 @@ Public Class UserOptions
             If strSubKeyName.Substring(0, 1) <> "\" Then strSubKeyName = "\" & strSubKeyName
 
             ' Try and get the value from the User Defined directory
-            Return CStr(Registry.CurrentUser.OpenSubKey(GetInstallationKey() & strSubKeyName, False).GetValue(strValueName, strDefault))
+            Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(GetInstallationKey() & strSubKeyName, False)
+                Return CStr(key.GetValue(strValueName, strDefault))
+            End Using
 
         Catch ex As Exception
             Return strDefault
