@@ -179,6 +179,7 @@ Public Class WorkspaceOptions
   End Sub
 
   Public Sub WriteToDatabase()
+    Dim objError As Exception = Nothing
     Dim objWorkspaceDB As WorkspaceDatabase = Nothing
     Dim objRecordset As ADODB.Recordset = Nothing
     Dim strSQL As String
@@ -215,7 +216,8 @@ Public Class WorkspaceOptions
       Next
 
     Catch ex As Exception
-      'Eat the error
+      'Kept so it can be rethrown after cleanup
+      objError = ex
 
     End Try
 
@@ -225,9 +227,10 @@ Public Class WorkspaceOptions
     If Not objWorkspaceDB Is Nothing Then objWorkspaceDB.CloseConnection()
     objWorkspaceDB = Nothing
 
-    ' Raised even when the delete or inserts failed, so listeners cannot tell a failed write
-    ' from a successful one.
+    ' Raised even when the delete or inserts failed; the error then reaches the caller.
     RaiseEvent Updated(Me, New System.EventArgs())
+
+    If Not objError Is Nothing Then Throw objError
   End Sub
 
   Public Sub WriteToDatabaseSingleString(intOption As WorkspaceOptionEnum, strValue As String)
