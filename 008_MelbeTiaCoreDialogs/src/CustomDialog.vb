@@ -325,6 +325,7 @@ Public Class CustomDialog
         ' sets the initial state, a later Show on the same instance starts with the user's last
         ' choice.
         Me.m_bolCheckboxSelected = objCustomDialog.CheckboxSelected
+        objCustomDialog.Dispose()
         objCustomDialog = Nothing
 
         Return Me.m_intDialogResult
