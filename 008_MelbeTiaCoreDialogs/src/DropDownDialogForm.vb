@@ -196,8 +196,8 @@ Friend Class DropDownDialogForm
                 End If
             Next intIndex
 
-        Else
-            ' Throws when Items is empty, because index 0 does not exist.
+        ElseIf (cboList.Items.Count > 0) Then
+            ' Index 0 exists only when Items is not empty.
             cboList.SelectedIndex = 0
         End If
 
