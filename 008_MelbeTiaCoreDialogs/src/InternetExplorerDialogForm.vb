@@ -109,7 +109,7 @@ Public Class InternetExplorerDialogForm
     Private Sub BackgroundWorker_ProgressChanged(sender As System.Object, e As System.ComponentModel.ProgressChangedEventArgs) _
         Handles BackgroundWorker.ProgressChanged
 
-        If Not (m_bolStop) Then
+        If Not (m_bolStop) AndAlso (m_bolInternalDocumentCompleted) Then
             ' Process must not be Nothing here, and a True result ends the loop.
             m_bolStop = m_objProcess.ProcessDocument(Me.WebBrowserControl.Document)
         End If
