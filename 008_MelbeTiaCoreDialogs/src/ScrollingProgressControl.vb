@@ -235,7 +235,7 @@ Public NotInheritable Class ScrollingProgressControl
         Try
             InitialiseList()
 
-            If m_bolCleared = True Then
+            If m_bolCleared = True AndAlso lstStatus.Items.Count = 0 Then
                 AppendProgressText(strText)
             Else
                 If m_objScrollingProgressableAction Is Nothing Then
@@ -267,8 +267,10 @@ Public NotInheritable Class ScrollingProgressControl
                         Dim oListItem As New System.Windows.Forms.ListViewItem(strSubText)
                         lstStatus.Items.Add(oListItem)
                     End If
-                    ' Each line is preceded by a newline, so the log has no trailing newline.
-                    WriteLogFile(System.Environment.NewLine & strLine)
+                    ' Each line but the first of a run is preceded by a newline, so the log has no
+                    ' trailing newline.
+                    WriteLogFile(If(m_bolCleared, "", System.Environment.NewLine) & strLine)
+                    m_bolCleared = False
                 Next
                 UpdateSelection()
                 Me.BringToFront()
@@ -313,7 +315,7 @@ Public NotInheritable Class ScrollingProgressControl
                     If intIndex = 0 Then
                         oListItem.Text &= strSubText(intIndex)
                     Else
-                        oListItem.SubItems(intIndex - 1).Text &= strSubText(intIndex)
+                        oListItem.SubItems(intIndex).Text &= strSubText(intIndex)
                     End If
                 Next
             End If
