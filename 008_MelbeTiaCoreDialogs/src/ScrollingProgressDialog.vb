@@ -109,10 +109,8 @@ Public Class ScrollingProgressDialog
 
     ' Show
     Public Sub Show()
-        On Error Resume Next
-
         ' ShowDialog blocks until the form closes. Without an action, or when IsModal is False,
-        ' the form is shown modeless and activated so it comes to the front. Errors are swallowed.
+        ' the form is shown modeless and activated so it comes to the front. Errors reach the caller.
         If (Not m_objForm.ScrollingProgressableAction Is Nothing) AndAlso _
             m_objForm.ScrollingProgressableAction.IsModal Then
             m_objForm.ShowDialog()
