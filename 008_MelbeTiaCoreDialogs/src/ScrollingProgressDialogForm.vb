@@ -259,8 +259,8 @@ Friend Class ScrollingProgressDialogForm
   Private Sub ShowWesbite()
     Dim strUrl As String
 
-    If lblWebsite.Text.Contains("://") Then
-      strUrl = lblWebsite.Text
+    If CStr(lblWebsite.Tag) IsNot Nothing AndAlso CStr(lblWebsite.Tag).Contains("://") Then
+      strUrl = CStr(lblWebsite.Tag)
     Else
       strUrl = "http://" + lblWebsite.Text
     End If
