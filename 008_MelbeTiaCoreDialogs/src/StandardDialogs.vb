@@ -13,25 +13,26 @@ Public Class StandardDialogs
   ''' Returns the chosen full path, or "" when the user cancels.
   ''' </summary>
   Public Shared Function BrowseForFileOpen(ByVal strFileName As String, ByVal strFilter As String, ByVal strTitle As String) As String
-    Dim objWin32Dialog As New System.Windows.Forms.OpenFileDialog
+    Using objWin32Dialog As New System.Windows.Forms.OpenFileDialog
 
-    With objWin32Dialog
-      .Title = strTitle
-      .FileName = strFileName
-      .Filter = strFilter
-      .FilterIndex = 0
-      .CheckFileExists = True
-      .CheckPathExists = True
-      .Multiselect = False
-      .SupportMultiDottedExtensions = True
-      .AddExtension = True
+      With objWin32Dialog
+        .Title = strTitle
+        .FileName = strFileName
+        .Filter = strFilter
+        .FilterIndex = 0
+        .CheckFileExists = True
+        .CheckPathExists = True
+        .Multiselect = False
+        .SupportMultiDottedExtensions = True
+        .AddExtension = True
 
-      If (.ShowDialog() = DialogResult.OK) Then
-        Return .FileName
-      Else
-        Return ""
-      End If
-    End With
+        If (.ShowDialog() = DialogResult.OK) Then
+          Return .FileName
+        Else
+          Return ""
+        End If
+      End With
+    End Using
 
   End Function
 
@@ -73,18 +74,19 @@ Public Class StandardDialogs
       If strTitle Is Nothing OrElse strTitle.Length = 0 Then
         strTitle = "Browse for Folder"
       End If
-      Dim objWin32Dialog As New FolderBrowserDialog
-      With objWin32Dialog
-        .RootFolder = System.Environment.SpecialFolder.Desktop
-        .Description = strTitle
-        .SelectedPath = strPath
-        .ShowNewFolderButton = True
-        If (.ShowDialog() = DialogResult.OK) Then
-          strPath = FileSystemWrapper.SafeFolder(.SelectedPath)
-        Else
-          strPath = ""
-        End If
-      End With
+      Using objWin32Dialog As New FolderBrowserDialog
+        With objWin32Dialog
+          .RootFolder = System.Environment.SpecialFolder.Desktop
+          .Description = strTitle
+          .SelectedPath = strPath
+          .ShowNewFolderButton = True
+          If (.ShowDialog() = DialogResult.OK) Then
+            strPath = FileSystemWrapper.SafeFolder(.SelectedPath)
+          Else
+            strPath = ""
+          End If
+        End With
+      End Using
     Catch ex As Exception
       Call MessageBox.Show("Errors occurred selecting folder." & System.Environment.NewLine & System.Environment.NewLine & ex.ToString(), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
       strPath = ""
