@@ -652,6 +652,7 @@ L1:
             intIndex = strPath.IndexOf("\", 2)
             strServer = strPath.Substring(0, intIndex + 1)
             intNext = strPath.IndexOf("\", intIndex + 1)
+            If intNext < 0 Then intNext = strPath.Length
 
             strShare = strPath.Substring(intIndex + 1, intNext - intIndex - 1)
             strPath = strServer & strShare
