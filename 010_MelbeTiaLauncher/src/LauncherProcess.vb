@@ -301,7 +301,10 @@ Public Class LauncherProcess
                 objProcess = Process.Start(objProcessStartInfo)
             End If
         Catch objException As Exception
-            ' ignore
+            MessageBox.Show( _
+                           "The installation could not be started." & vbCrLf & objException.Message, "Cannot launch installation", _
+                           MessageBoxButtons.OK, MessageBoxIcon.Error _
+                           )
         End Try
         
     End Sub
@@ -336,10 +339,8 @@ Public Class LauncherProcess
                 strSourceFile = strSourceFolder + strFile
 
                 If File.Exists(strSourceFile) Then
-                    ' File.Delete does not throw when the target is missing. Any exception, e.g. a
-                    ' locked target, ends the loop silently and skips the remaining formats.
-                    File.Delete(strTargetFile)
-                    ' Silent mode overwrites without dialogs.
+                    ' Silent mode overwrites without dialogs. A copy that fails, e.g. onto a
+                    ' locked target, leaves the target as it was.
                     LauncherProcess.CopyFile(strSourceFile, strTargetFile, True)
                 End If
             Next
