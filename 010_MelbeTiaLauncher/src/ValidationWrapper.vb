@@ -192,7 +192,7 @@ Public NotInheritable Class ValidationWrapper
                 If TypeOf (varValue) Is String Then
                     varValue = varValue.ToString().Trim()
                 End If
-                strValue = varValue.ToString()
+                strValue = varValue.ToString().ToUpperInvariant()
                 Select Case strValue
                     ' "X" is what SelectionValue(1) returns, so a selection flag converts back
                     ' to True here.
@@ -571,6 +571,8 @@ Public NotInheritable Class ValidationWrapper
                     strChar = "{{}"
                 Case "}"
                     strChar = "{}}"
+                Case "~"
+                    strChar = "{~}"
             End Select
             strResult = strResult & strChar
         Next
@@ -624,7 +626,7 @@ Public NotInheritable Class ValidationWrapper
 
 
     Public Shared Function SQLDateTime(ByVal varValue As Date) As String
-        Return "#" & varValue.ToString("MM/dd/yyyy hh:mm:ss") & "#"
+        Return "#" & varValue.ToString("MM/dd/yyyy HH:mm:ss") & "#"
     End Function
 
     Public Shared Function SQLServerDate(ByVal varDate As Date) As String
@@ -637,7 +639,7 @@ Public NotInheritable Class ValidationWrapper
     End Function
 
     Public Shared Function SQLServerDateTime(ByVal varValue As Date) As String
-        Return "'" & varValue.ToString("yyyy-MM-dd hh:mm:ss") & "'"
+        Return "'" & varValue.ToString("yyyy-MM-dd HH:mm:ss") & "'"
     End Function
 
     Public Shared Function SQLServerStartDateTime(ByVal varValue As Date) As String
@@ -1026,6 +1028,8 @@ Public NotInheritable Class ValidationWrapper
 
         If longWebsite > 0 Then
             strBaseURL = strURL.Substring(0, longWebsite)
+        ElseIf longProtocol > 0 Then
+            strBaseURL = strURL
         End If
 
         Return strBaseURL
