@@ -21,10 +21,10 @@ Public Module _Main
         Dim bolSuppressDefault As Boolean = Nothing
         
         For Each strArg In strArgs
-            If strArg.Substring(0, 1) = Chr(34) Then
+            If strArg.Length > 0 AndAlso strArg.Substring(0, 1) = Chr(34) Then
                 strArg = strArg.Substring(1)
             End If
-            If strArg.Substring(strArg.Length - 1, 1) = Chr(34) Then
+            If strArg.Length > 0 AndAlso strArg.Substring(strArg.Length - 1, 1) = Chr(34) Then
                 strArg = strArg.Substring(0, strArg.Length - 1)
             End If
             
