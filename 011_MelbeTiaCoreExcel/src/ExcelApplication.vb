@@ -67,18 +67,18 @@ Public Class ExcelApplication
 		Try
 
 			'Fel = Ogiltigt
-			If CObj(m_objApplication).IsError(varValue) Then Return False
+			If m_objApplication.WorksheetFunction.IsError(varValue) Then Return False
 
 			'#N/A = Ogiltigt
 			If m_objApplication.WorksheetFunction.IsNA(varValue) = True Then Return False
 
 			'Tomt = Ogiltigt
-			If CObj(m_objApplication).IsNull(varValue) Then Return False
+			If IsDBNull(varValue) Then Return False
 
 			'Kan inte evalura = Ogiltigt
-			If CObj(m_objApplication).IsEmpty(varValue) Then Return False
+			If IsNothing(varValue) Then Return False
 
-			' A value of Nothing throws here and is reported as not usable. The text checks
+			' A value of Nothing is already reported as not usable above. The text checks
 			' below catch error strings that arrive as plain text.
 			strCellContents = varValue.ToString
 
