@@ -349,8 +349,8 @@ Public Class FormulaParser
 
 				strSearchKey1 = "=" & strFunctionName & "("
 				strSearchKey2 = "!" & strFunctionName & "("
-				' This key is contained in the other two, so any substring match counts,
-				' including a longer name that ends with the function name.
+				' This key is contained in the other two; it counts only where the name is
+				' not the tail of a longer name.
 				strSearchKey3 = strFunctionName & "("
 
 				objResultList = New ArrayList
@@ -362,7 +362,7 @@ Public Class FormulaParser
 					strFormula = DirectCast(objRangeFormula.Formula, String).ToLower
 
 					If strFormula.Length >= intMinLength Then
-						If strFormula.IndexOf(strSearchKey1) >= 0 OrElse strFormula.IndexOf(strSearchKey2) >= 0 Or strFormula.IndexOf(strSearchKey3) >= 0 Then
+						If strFormula.IndexOf(strSearchKey1) >= 0 OrElse strFormula.IndexOf(strSearchKey2) >= 0 Or ContainsCall(strFormula, strSearchKey3) Then
 							objResultList.Add(objRangeFormula)
 						End If
 					End If
@@ -391,10 +391,10 @@ Public Class FormulaParser
 
 		Try
 
-			' Parameters are split only when the formula text changes. The comparison ignores
-			' case, so two formulas differing only in case share one cached split. The cache
+			' Parameters are split only when the formula text changes. The comparison is
+			' case-sensitive, so formulas differing only in case are split separately. The cache
 			' belongs to this instance.
-			If String.Compare(m_strCachedFormula, strFormula, True) <> 0 Then
+			If String.Compare(m_strCachedFormula, strFormula, False) <> 0 Then
 				m_strCachedFormula = strFormula
 				If strFunction.Substring(0, 1) <> "=" Then
 					strFunction = "=" & strFunction
@@ -430,12 +430,13 @@ Public Class FormulaParser
 		Dim lastToken As String = ""
 		Dim strTemp As String = ""
 		Dim intLvl As Integer
+		Dim intParen As Integer
 		Dim lResult As String = ""
 		Dim objArrayList As ArrayList
 
 		objArrayList = New ArrayList
 
-		' Splits on strSplitChar only outside single or double quotes. A1, "x,y", 3 gives
+		' Splits on strSplitChar only outside quotes and parentheses. A1, "x,y", 3 gives
 		' [A1], [ "x,y"], [ 3]; quotes are kept and the spaces are trimmed later by
 		' FetchParameter.
 		For i As Integer = 0 To strFormula.Length - 1
@@ -466,7 +467,13 @@ Public Class FormulaParser
 				strTemp = c
 				intLvl += 1
 				lResult &= c
-			ElseIf c = strSplitChar Then
+			ElseIf c = "(" Then
+				intParen += 1
+				lResult &= c
+			ElseIf c = ")" Then
+				intParen -= 1
+				lResult &= c
+			ElseIf c = strSplitChar And intParen = 0 Then
 				objArrayList.Add(lResult)
 				strTemp = ""
 				lResult = ""
@@ -493,9 +500,10 @@ Public Class FormulaParser
 
 			If strParameter.Length >= 1 Then
 				' Leading and trailing double quotes are removed independently, so a quote on
-				' only one side is still stripped; inner doubled quotes are left as they are.
+				' only one side is still stripped; inner doubled quotes of a quoted parameter
+				' become single quotes.
 				If strParameter.Substring(0, 1) = """" Then
-					strParameter = strParameter.Substring(1)
+					strParameter = strParameter.Substring(1).Replace("""""", """")
 				End If
 			End If
 
@@ -511,6 +519,15 @@ Public Class FormulaParser
 
 		Return strParameter
 
+	End Function
+
+	Private Function ContainsCall(ByVal strFormula As String, ByVal strKey As String) As Boolean
+		Dim intPos As Integer = strFormula.IndexOf(strKey)
+		Do While intPos >= 0
+			If intPos = 0 OrElse Not (Char.IsLetterOrDigit(strFormula(intPos - 1)) OrElse strFormula(intPos - 1) = "_"c OrElse strFormula(intPos - 1) = "."c) Then Return True
+			intPos = strFormula.IndexOf(strKey, intPos + 1)
+		Loop
+		Return False
 	End Function
 	#End Region
 
