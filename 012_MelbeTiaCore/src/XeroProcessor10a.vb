@@ -461,7 +461,7 @@ Public Class XeroProcessor10a
             objWebRequest = Me.CreateWebRequest(strMethod:=strHTTPMethod,
                                                 strURL:=strURL,
                                                 strAuthorisationHeader:=strAuthorisationHeader,
-                                                varModifiedSince:=Nothing)
+                                                varModifiedSince:=varModifiedSince)
 
             GetResponse(objWebRequest:=objWebRequest,
                         intExpectResult:=ParseResultEnum.ExpectXml, '-- Actually this applies to both ParseResultEnum.ExpectXml or Json
@@ -502,8 +502,9 @@ Public Class XeroProcessor10a
         If Not DateTime.Equals(varModifiedSince, Nothing) Then
 
             ' The header uses the day before at 23:59:59, so a value on the 15th at 10:00 sends
-            ' the 14th at 23:59:59, and changes made on the 15th still qualify.
-            objWebRequest.Headers.Add("If-Modified-Since", varModifiedSince.AddDays(-1).ToString("yyyy-MM-dd") + "T23:59:59")
+            ' the 14th at 23:59:59, and changes made on the 15th still qualify. Headers.Add throws
+            ' for this restricted header, so the internal AddWithoutValidate is called.
+            objWebRequest.Headers.GetType().GetMethod("AddWithoutValidate", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(objWebRequest.Headers, New Object() {"If-Modified-Since", varModifiedSince.AddDays(-1).ToString("yyyy-MM-dd") + "T23:59:59"})
 
         End If
 
