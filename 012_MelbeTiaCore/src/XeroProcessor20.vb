@@ -652,7 +652,7 @@ Public Class XeroProcessor20
         Dim strGenerateResult As String = ""
         Dim intGenerateResult As XeroProcessorResultEnum
 
-        Dim strAccessToken As String
+        Dim strAccessToken As String = ""
 
         m_strLastURL = ""
         m_strLastStatusText = ""
@@ -680,6 +680,10 @@ Public Class XeroProcessor20
             intGenerateResult = XeroProcessorResultEnum.Fail
 
         End Try
+
+        If intGenerateResult <> XeroProcessorResultEnum.Success Then
+            m_strAccessToken = strAccessToken
+        End If
 
         Return intGenerateResult
 
@@ -779,6 +783,7 @@ Public Class XeroProcessor20
         ' One Organisation request is sent per tenant. A failing tenant clears the entries
         ' collected up to that point.
         For Each strTenantID In strTenantIDs
+            objXeroDataFileInformation = Nothing
             intGenerateResult = ObtainXeroDataFileInformation(strTenantID, objXeroDataFileInformation)
 
             If objXeroDataFileInformation IsNot Nothing Then
@@ -787,6 +792,7 @@ Public Class XeroProcessor20
 
             If intGenerateResult <> XeroProcessorResultEnum.Success Then
                 objXeroDataFileInformations = New XeroDataFileInformations()
+                Exit For
             End If
 
         Next
@@ -1319,9 +1325,8 @@ Public Class XeroProcessor20
 
         ' Bodies of 1 MB or more count as Success without inspection.
         If strResponseText.Length < 1024 * 1024 Then
-            ' AndAlso binds tighter than OrElse. A text wrapped in braces therefore takes the
-            ' second branch whatever intExpectResult is, while a bracketed array takes it only
-            ' for ExpectJson. No trimming is done, so leading or trailing whitespace makes
+            ' A text wrapped in braces or brackets takes the second branch only for
+            ' ExpectJson. No trimming is done, so leading or trailing whitespace makes
             ' either check fail.
             If intExpectResult = ParseResultEnum.ExpectXml AndAlso strResponseText.StartsWith("<") AndAlso strResponseText.EndsWith(">") Then
                 strResponseText = strResponseText.ToLower()
@@ -1332,8 +1337,8 @@ Public Class XeroProcessor20
                     intResult = XeroProcessorResultEnum.Fail
                 End If
 
-            ElseIf intExpectResult = ParseResultEnum.ExpectJson AndAlso (strResponseText.StartsWith("[") AndAlso strResponseText.EndsWith("]")) OrElse
-               (strResponseText.StartsWith("{") AndAlso strResponseText.EndsWith("}")) Then
+            ElseIf intExpectResult = ParseResultEnum.ExpectJson AndAlso ((strResponseText.StartsWith("[") AndAlso strResponseText.EndsWith("]")) OrElse
+               (strResponseText.StartsWith("{") AndAlso strResponseText.EndsWith("}"))) Then
                 strResponseText = strResponseText.ToLower()
 
                 If Not strResponseText.Contains(OAUTH_RESULT_PROBLEM_API_EXCEPTION) Then
