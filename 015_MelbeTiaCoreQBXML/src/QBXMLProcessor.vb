@@ -154,6 +154,7 @@ L0:
 L2:
         intResult = Err.Number
         ' If the retry fails, intResult still holds the first error code.
+        On Error GoTo -1
         On Error GoTo L3
         ' Only this code is retried. Every other error falls straight through to the mapping
         ' below.
@@ -208,7 +209,7 @@ L3:
                 BeginQbxmlSession = QBXMLResultEnum.Invalid_Cant_Begin_Session
         End Select
         ' Clears the active error before leaving the function.
-        Resume L0
+        Exit Function
 
     End Function
 
