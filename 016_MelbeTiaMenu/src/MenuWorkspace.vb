@@ -384,6 +384,9 @@ Public Class MenuWorkspace
         If objDetectedFile.FileName.StartsWith(FILE_NAME_PREFIX_MELBETIA, StringComparison.CurrentCultureIgnoreCase) Then
           strMenuItem = MENU_ITEM_TAG_HIDE
         End If
+        If objDetectedFile.MenuItem <> strMenuItem Then
+          bolChanged = True
+        End If
         objDetectedFile.MenuItem = strMenuItem
         objDetectedFile.Visible = (String.Compare(objDetectedFile.MenuItem, MENU_ITEM_TAG_HIDE, True) <> 0)
 
