@@ -55,6 +55,12 @@ Public MustInherit Class OKCancelDialog
 
     End Sub
 
+    Public Sub Dispose()
+
+        m_objForm.Dispose()
+
+    End Sub
+
 #End Region ' Methods
 
 End Class

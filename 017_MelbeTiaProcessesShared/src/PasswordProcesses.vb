@@ -45,9 +45,13 @@ Const LOCAL_PASSWORD As String = "<system-password>"
         ' Clearing here means a failure to build the instructions text does not block the prompt.
         Err.Clear()
         pdSystemPassword.ShowDialog()
-        If Err.Number <> 0 Then Return False
+        If Err.Number <> 0 Then
+            pdSystemPassword.Dispose()
+            Return False
+        End If
 
         blnPassword = (pdSystemPassword.DialogResult = 0)
+        pdSystemPassword.Dispose()
         pdSystemPassword = Nothing
 
         Return blnPassword
