@@ -117,8 +117,9 @@ Public Class WorkbookProcessor
             Dim TemporaryOptions = ActiveAppSpace.Singleton.TemporaryOptions
             Dim IsOpeningMenu As Boolean = TemporaryOptions.IsOpeningMenuWorkbook
             ' The flag is set while the menu is opened, and the earlier value is put back once
-            ' the menu is selected.
+            ' the menu is selected or the open fails.
             TemporaryOptions.IsOpeningMenuWorkbook = True
+            Try
             '------------------------------------------------------------------------------------------------------
             '                           GET ALREADY OPENED MENU WORKBOOK
             '------------------------------------------------------------------------------------------------------
@@ -160,7 +161,9 @@ Public Class WorkbookProcessor
                     End If
                 End If
             End If
-            TemporaryOptions.IsOpeningMenuWorkbook = IsOpeningMenu
+            Finally
+                TemporaryOptions.IsOpeningMenuWorkbook = IsOpeningMenu
+            End Try
         Catch ex As Exception
 
         End Try
