@@ -19,7 +19,7 @@ Public Class ConnectionStringWrapper
     Private Const DEFAULT_MYOB_INSERT_TYPE_VALUE As String = "UPDATE_DUPLICATES"
 
     Public Shared Function CreateAccess2003ConnectionStringForDSN() As String
-        Return "DSN=MS Access Database" & Convert.ToString(0)
+        Return "DSN=MS Access Database" & Convert.ToString(Convert.ToChar(0))
     End Function
 
     ''' <summary>
@@ -502,7 +502,7 @@ Public Class ConnectionStringWrapper
 
     Public Shared Function CreateGALTAREXConnectionStringForDSN(strDSN As String, strDatabase As String, strUserName As String, strPassword As String, bolAllowWrite As Boolean, strInsertType As String) As String
 
-        Dim strVBLF As String = Convert.ToString(0)
+        Dim strVBLF As String = Convert.ToString(Convert.ToChar(0))
 
         Dim strAccessType As String
 
