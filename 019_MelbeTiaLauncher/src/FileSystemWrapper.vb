@@ -227,13 +227,13 @@ L1:
 
   Public Shared Function GetWindowsFolder() As String
 
-    ' The buffer is pre-filled with nulls. The returned string is the whole 260-character buffer,
-    ' with null padding after the path.
+    ' The buffer is pre-filled with nulls. The null padding after the path is trimmed before it is
+    ' returned.
     Dim strWinPath As String = New String(Chr(0), MAX_PATH)
 
     APIGetWindowsDirectory(strWinPath, MAX_PATH)
 
-    Return strWinPath
+    Return strWinPath.TrimEnd(Chr(0))
 
   End Function
 
@@ -270,7 +270,7 @@ L1:
       strDrive = strPath.Substring(0, 2)
       intError = WNetGetConnection(strDrive, sb, intSize)
       If intError = 0 Then
-        strUNCPath = sb.ToString
+        strUNCPath = sb.ToString & strPath.Substring(2)
 
       Else
         strUNCPath = ""
