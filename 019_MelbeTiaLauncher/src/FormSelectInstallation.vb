@@ -39,8 +39,12 @@ Public Class FormSelectInstallation
         PopulateList()
     End Sub
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
-        ' Relies on exactly one selected row: MultiSelect is False and PopulateList selects the
-        ' first row.
+        ' MultiSelect is False, so at most one row is selected; with none selected the dialog
+        ' stays open.
+        If lstInstallations.SelectedItems.Count = 0 Then
+            Me.DialogResult = DialogResult.None
+            Exit Sub
+        End If
         m_objSelectedInstallation = CType(lstInstallations.SelectedItems(0).Tag, Installation)
         m_bolDefaultSelectedInstallation = chkDefault.Checked
     End Sub
