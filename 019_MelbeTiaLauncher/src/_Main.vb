@@ -11,8 +11,8 @@ Public Module _Main
     ' Surrounding quotes are stripped. The first two characters are the switch, and text from
     ' index 3 on is its argument.
     For Each strArg As String In strArgs
-      If strArg.Substring(0, 1) = Chr(34) Then strArg = strArg.Substring(1)
-      If strArg.Substring(strArg.Length - 1, 1) = Chr(34) Then strArg = strArg.Substring(0, strArg.Length - 1)
+      If strArg.Length > 0 AndAlso strArg.Substring(0, 1) = Chr(34) Then strArg = strArg.Substring(1)
+      If strArg.Length > 0 AndAlso strArg.Substring(strArg.Length - 1, 1) = Chr(34) Then strArg = strArg.Substring(0, strArg.Length - 1)
       Try
         If strArg.Length >= 2 Then sy_strSwicthType = strArg.Substring(0, 2).Trim
 
