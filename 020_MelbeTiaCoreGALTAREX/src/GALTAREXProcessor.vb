@@ -954,8 +954,7 @@ Public Class GALTAREXProcessor
                 lstBytes = New List(Of Byte)
                 bolContinueReading = True
                 ' Bytes are read one at a time until EndOfStreamException ends the loop. Any other
-                ' read exception leaves bolContinueReading True, so reading goes on with the next
-                ' byte.
+                ' read exception is passed to the outer Catch, which empties the result.
                 Do
                     Try
                         byData = objInputStream.ReadByte
@@ -963,8 +962,6 @@ Public Class GALTAREXProcessor
                         bolContinueReading = True
                     Catch nex As IO.EndOfStreamException
                         bolContinueReading = False
-                    Catch ex As Exception
-                        'No action necessary - just some output data issue
                     End Try
                 Loop While bolContinueReading
 
@@ -1205,7 +1202,7 @@ Public Class GALTAREXProcessor
                     Case ERROR_GALTAREX_RESPONSE_STATUS_TIMEOUT
 
                         intResult = GALTAREXProcessorResultEnum.Invalid_GALTAREX_Timeout
-                        bolResult = True
+                        bolResult = False
 
                     Case Else
 
