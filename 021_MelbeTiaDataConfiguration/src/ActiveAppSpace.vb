@@ -175,7 +175,8 @@ Public Class ActiveAppSpace
     End Sub
 
     ''' <summary>
-    ''' Returns True on every path that completes. objEvents is passed to each collection for
+    ''' Returns False when the configuration database can't be opened, otherwise True
+    ''' on every path that completes. objEvents is passed to each collection for
     ''' progress reporting.
     ''' </summary>
     Public Function Populate(Optional ByVal bolMandatory As Boolean = False, Optional ByVal objEvents As Core.ScrollingProgressEvents = Nothing) As Boolean
@@ -194,52 +195,56 @@ Public Class ActiveAppSpace
             ' read.
             Dim objConfigDatabase As ConfigDatabase = ConfigDatabase.Singleton
             Dim objErrors As ADODB.Errors = Nothing
-            objConfigDatabase.OpenConnection(objErrors)
+            If Not objConfigDatabase.OpenConnection(objErrors) Then Return False
 
-            m_objTables.Clear()
-            Call m_objTables.Populate(objEvents)
+            Try
 
-            m_objDataFileTypes.Clear()
-            m_objDataFileTypes.Populate(objEvents)
+                m_objTables.Clear()
+                Call m_objTables.Populate(objEvents)
 
-            m_objLicensableReports.Clear()
-            m_objLicensableReports.Populate(objEvents)
+                m_objDataFileTypes.Clear()
+                m_objDataFileTypes.Populate(objEvents)
 
-            m_objSystemProducts.Clear()
-            m_objSystemProducts.Populate(objEvents)
+                m_objLicensableReports.Clear()
+                m_objLicensableReports.Populate(objEvents)
 
-            m_objLicensableReports.Clear()
-            m_objLicensableReports.Populate(objEvents)
+                m_objSystemProducts.Clear()
+                m_objSystemProducts.Populate(objEvents)
 
-            m_objSystemDataWarehouses.Clear()
-            m_objSystemDataWarehouses.Populate(objEvents)
+                m_objLicensableReports.Clear()
+                m_objLicensableReports.Populate(objEvents)
 
-            ' Profiles are loaded after tables because they were constructed over the same Tables
-            ' object.
-            m_objSystemProfiles.Clear()
-            Call m_objSystemProfiles.Populate(objEvents)
+                m_objSystemDataWarehouses.Clear()
+                m_objSystemDataWarehouses.Populate(objEvents)
 
-            ' Editions come after products, data file types, data warehouses, profiles and
-            ' reports, because the editions collection was constructed holding those collections.
-            m_objSystemEditions.Clear()
-            m_objSystemEditions.Populate(objEvents)
+                ' Profiles are loaded after tables because they were constructed over the same Tables
+                ' object.
+                m_objSystemProfiles.Clear()
+                Call m_objSystemProfiles.Populate(objEvents)
 
-            m_objRegistrationInfos.Clear()
-            m_objRegistrationInfos.Populate(objEvents)
+                ' Editions come after products, data file types, data warehouses, profiles and
+                ' reports, because the editions collection was constructed holding those collections.
+                m_objSystemEditions.Clear()
+                m_objSystemEditions.Populate(objEvents)
 
-            m_objRegistrationKeys.Clear()
-            m_objRegistrationKeys.Populate(objEvents)
+                m_objRegistrationInfos.Clear()
+                m_objRegistrationInfos.Populate(objEvents)
 
-            ' Licensing is updated only after editions and registration data are loaded, since it
-            ' was built from them.
-            m_objLicensing.Update()
+                m_objRegistrationKeys.Clear()
+                m_objRegistrationKeys.Populate(objEvents)
 
-            ' Software options
-            m_objSoftwareOptions.ReadFromDatabase()
+                ' Licensing is updated only after editions and registration data are loaded, since it
+                ' was built from them.
+                m_objLicensing.Update()
 
-            m_objWorkspaces.Populate(Nothing)
+                ' Software options
+                m_objSoftwareOptions.ReadFromDatabase()
 
-            objConfigDatabase.CloseConnection()
+                m_objWorkspaces.Populate(Nothing)
+
+            Finally
+                objConfigDatabase.CloseConnection()
+            End Try
         End If
 
         Return True
