@@ -41,7 +41,7 @@ Public Class ConfigDatabase
             strConnectionString = ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(strAccess2003DatabaseFileName, MELBETIA_CONFIG_DATABASE_PASSWORD)
             MyBase.ConnectionString = strConnectionString
             MyBase.Mode = ADODB.ConnectModeEnum.adModeReadWrite
-            Return MyBase.OpenConnection()
+            Return MyBase.OpenConnection(objErrors)
         Catch ex As Exception
             Return False
         End Try
