@@ -818,11 +818,13 @@ Public Class RegistryOptions
 				Return ""
 			End If
 			Dim strUpgradePath As String = CStr(objSoftwareKey.GetValue(REGISTRY_FIELD_NAME_UPGRADE_PATH, ""))
+			objSoftwareKey.Close()
 			Return strUpgradePath
 		End Get
 		Set(strValue As String)
 			Dim objSoftwareKey As RegistryKey = Registry.CurrentUser.CreateSubKey(LastProductInstallationRegistryKey)
 			objSoftwareKey.SetValue(REGISTRY_FIELD_NAME_UPGRADE_PATH, strValue)
+			objSoftwareKey.Close()
 		End Set
 	End Property
 
