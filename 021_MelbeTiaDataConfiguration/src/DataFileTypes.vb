@@ -91,6 +91,7 @@ Public Class DataFileTypes
         Dim objRecordset As ADODB.Recordset = Nothing
         Dim objDataFileType As DataFileType
         Dim intCount As Integer
+        Dim blnSuccess As Boolean = False
 
         Try
             If objEvents IsNot Nothing Then objEvents.AddProgressTextEvent.FireEvent("Retrieving data file types ... ")
@@ -136,6 +137,7 @@ Public Class DataFileTypes
 
             End While
 
+            blnSuccess = True
             Return True
 
         Catch ex As Exception
@@ -147,7 +149,7 @@ Public Class DataFileTypes
             ' holder of it.
             If objConfigDatabase IsNot Nothing Then objConfigDatabase.CloseConnection()
             objConfigDatabase = Nothing
-            If objEvents IsNot Nothing Then objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
+            If objEvents IsNot Nothing Then objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(blnSuccess)
         End Try
 
     End Function
@@ -245,6 +247,7 @@ Public Class DataFileTypes
 
 
         Catch ex As Exception
+        Finally
             If objConfigDatabase IsNot Nothing Then objConfigDatabase.CloseConnection()
             objConfigDatabase = Nothing
         End Try
@@ -328,7 +331,7 @@ Public Class DataFileTypes
 
     ''' <summary>
     ''' Replaces all prefix rows for the type: delete first, then insert the current set. Errors
-    ''' are swallowed, so a failure after the delete leaves fewer rows.
+    ''' are passed to the caller, and a failure after the delete leaves fewer rows.
     ''' </summary>
     Private Sub SaveDataFileTypePrefixes(ByVal objConfigDatabase As ConfigDatabase, ByVal objDataFileType As DataFileType)
 
@@ -360,6 +363,7 @@ Public Class DataFileTypes
             Next
 
         Catch ex As Exception
+            Throw
         Finally
             If objRecordset IsNot Nothing Then objRecordset.Close()
             objRecordset = Nothing
