@@ -74,16 +74,23 @@ Public Class InitialisationOptions
             ' The folder is created first, so a missing folder does not fail the first read.
             Dim strFolder As String = GetResourcesConfigurationFolder()
 
-            If Directory.Exists(strFolder) = False Then _
-                Directory.CreateDirectory(strFolder)
+            Try
+                If Directory.Exists(strFolder) = False Then _
+                    Directory.CreateDirectory(strFolder)
+            Catch ex As Exception
+            End Try
 
             Dim objOption As InitialisationOption
             Dim strFileName As String
-            ' Any exception ends the loop silently. Options after the failing one keep their
-            ' earlier values.
+            ' An option whose lookup throws takes its DefaultValue, and the loop moves on to the
+            ' remaining options.
             For Each objOption In m_objOptionsByID.Values
-                strFileName = Me.GetFileName(objOption, strFolder)
-                objOption.Value = IniFileWrapper.GetValue(strFileName, objOption.SectionName, objOption.KeyName, objOption.DefaultValue)
+                Try
+                    strFileName = Me.GetFileName(objOption, strFolder)
+                    objOption.Value = IniFileWrapper.GetValue(strFileName, objOption.SectionName, objOption.KeyName, objOption.DefaultValue)
+                Catch ex As Exception
+                    objOption.Value = objOption.DefaultValue
+                End Try
             Next
 
         Catch ex As Exception
