@@ -176,6 +176,7 @@ Public Class SoftwareOptions
             Next
 
         Catch ex As Exception
+            Throw
 
         Finally
             If Not objRS Is Nothing Then Call objRS.Close()
@@ -204,10 +205,9 @@ Public Class SoftwareOptions
         Try
             objOption = Me(intOption)
             If Not objOption Is Nothing Then
-                ' Option Compare Text makes this comparison case-insensitive. A change that only
-                ' alters letter case, such as a folder path, is neither applied nor saved. Nothing
-                ' and "" compare equal.
-                If objOption.Value <> strValue Then
+                ' This comparison is case-sensitive, so a change that only alters letter case is
+                ' applied and saved. Nothing and "" compare equal.
+                If StrComp(objOption.Value, strValue, CompareMethod.Binary) <> 0 Then
                     ' Memory is updated before the database write, so it keeps the new value even
                     ' if the write fails.
                     objOption.Value = strValue
