@@ -155,7 +155,7 @@ Public Class SystemDataWarehouses
       objConfigDB = Nothing
 
       If (objEvents IsNot Nothing) Then
-        objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
+        objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(Populate)
       End If
 
     End Try
@@ -216,6 +216,8 @@ Public Class SystemDataWarehouses
       objConfigDB.RunStatement(strSQL, 0, 0, True)
 
     Catch ex As Exception
+
+    Finally
 
       If (objConfigDB IsNot Nothing) Then objConfigDB.CloseConnection()
       objConfigDB = Nothing
