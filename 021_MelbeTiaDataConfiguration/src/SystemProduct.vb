@@ -220,6 +220,7 @@ Public Class SystemProducts
         Dim strSQL As String
         Dim objProduct As SystemProduct
         Dim i As Int32
+        Dim blnSuccess As Boolean = False
 
         Try
             If (objEvents IsNot Nothing) Then
@@ -256,6 +257,7 @@ Public Class SystemProducts
                 objRecordset.MoveNext()
             Loop
 
+            blnSuccess = True
             Return (True)
 
         Catch objException As Exception
@@ -273,7 +275,7 @@ Public Class SystemProducts
             objConfigDatabase = Nothing
 
             If (objEvents IsNot Nothing) Then
-                objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
+                objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(blnSuccess)
             End If
         End Try
     End Function
@@ -314,6 +316,7 @@ Public Class SystemProducts
             objConfigDatabase.RunStatement(strSQL, , , True)
 
         Catch objException As Exception
+        Finally
             If (objConfigDatabase IsNot Nothing) Then
                 objConfigDatabase.CloseConnection()
             End If
