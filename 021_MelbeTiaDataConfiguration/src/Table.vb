@@ -392,7 +392,7 @@ Public Class Table
                 ' Unlike GetOriginalTableName, every listed prefix is stripped. For example,
                 ' "MYOXIMPORT_Sales" gives "Sales" and "XERO_Invoices" gives "Invoices". SYSTEM_
                 ' is not in the list, so system tables keep their full name.
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
@@ -401,7 +401,7 @@ Public Class Table
             If Not bolMatch Then
                 strPrefix = "MAC_"
                 intPrefixLength = strPrefix.Length
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
@@ -410,7 +410,7 @@ Public Class Table
             If Not bolMatch Then
                 strPrefix = "EXO_"
                 intPrefixLength = strPrefix.Length
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
@@ -419,7 +419,7 @@ Public Class Table
             If Not bolMatch Then
                 strPrefix = "GALTAREX_"
                 intPrefixLength = strPrefix.Length
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
@@ -428,7 +428,7 @@ Public Class Table
             If Not bolMatch Then
                 strPrefix = "MYOXIMPORT_"
                 intPrefixLength = strPrefix.Length
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
@@ -437,7 +437,7 @@ Public Class Table
             If Not bolMatch Then
                 strPrefix = "QUICKBOOKS_"
                 intPrefixLength = strPrefix.Length
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
@@ -446,7 +446,7 @@ Public Class Table
             If Not bolMatch Then
                 strPrefix = "XERO_"
                 intPrefixLength = strPrefix.Length
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
@@ -455,7 +455,7 @@ Public Class Table
             If Not bolMatch Then
                 strPrefix = "BUDGETLINK_"
                 intPrefixLength = strPrefix.Length
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
@@ -464,7 +464,7 @@ Public Class Table
             If Not bolMatch Then
                 strPrefix = "STANDARD_"
                 intPrefixLength = strPrefix.Length
-                If m_strTableName.Substring(0, intPrefixLength) = strPrefix Then
+                If IsPrefixed(strPrefix) Then
                     strResult = m_strTableName.Substring(intPrefixLength)
                     bolMatch = True
                 End If
