@@ -55,8 +55,8 @@ Partial Public Class TableWriteGALTAREXRequeryResult
 
 #Region "ICloneable"
 
-    Public Shadows Function Clone() As TableWriteGALTAREXRequeryParams
-        Return CType(InternalClone(), TableWriteGALTAREXRequeryParams)
+    Public Shadows Function Clone() As TableWriteGALTAREXRequeryResult
+        Return CType(InternalClone(), TableWriteGALTAREXRequeryResult)
     End Function
 
     ''' <summary>
