@@ -81,6 +81,7 @@ Public Class Tables
 
         Dim objConfigDatabase As ConfigDatabase = Nothing
         Dim objRecordset As ADODB.Recordset = Nothing
+        Dim blnSuccess As Boolean = False
 
         Try
 
@@ -150,6 +151,8 @@ Public Class Tables
             PopulateUniquenessFields(objConfigDatabase)
             PopulateDeprecatedNames(objConfigDatabase)
 
+            blnSuccess = True
+
         Catch objException As Exception
             ' Any failure while loading tables leaves the collection empty rather than half
             ' filled.
@@ -164,7 +167,7 @@ Public Class Tables
             If (objConfigDatabase IsNot Nothing) Then objConfigDatabase.CloseConnection()
             objConfigDatabase = Nothing
 
-            If (objEvents IsNot Nothing) Then objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
+            If (objEvents IsNot Nothing) Then objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(blnSuccess)
 
         End Try
 
@@ -553,12 +556,12 @@ L_ErrorExit:
         ' calls.
         objTable.TableID = Core.ValidationWrapper.SafeInt32(objRecordset.Fields("TableID").Value, 0)
 
-        SaveDependantTables(objConfigDatabase, objTable)
-        SaveConversionDependencies(objConfigDatabase, objTable)
-        SaveUniquenessFields(objConfigDatabase, objTable)
-        SaveDeprecatedNames(objConfigDatabase, objTable)
+        Dim blnChildrenSaved As Boolean = SaveDependantTables(objConfigDatabase, objTable)
+        blnChildrenSaved = SaveConversionDependencies(objConfigDatabase, objTable) And blnChildrenSaved
+        blnChildrenSaved = SaveUniquenessFields(objConfigDatabase, objTable) And blnChildrenSaved
+        blnChildrenSaved = SaveDeprecatedNames(objConfigDatabase, objTable) And blnChildrenSaved
 
-        SaveTable = True
+        SaveTable = blnChildrenSaved
 
 L_Finalize:
         On Error Resume Next
@@ -811,6 +814,10 @@ L_ErrorExit:
                      " FROM SYSTEM_TableUniquenessFields " & _
                      " WHERE (TableID = " & objTable.TableID & ") "
         objConfigDatabase.RunStatement(strSQLCode)
+
+        ' Saving an emptied list deletes the table's deprecated-name rows.
+        objTable.DeprecatedNames.Clear()
+        SaveDeprecatedNames(objConfigDatabase, objTable)
 
         ' Dependency rows are removed both where this table depends on another and where
         ' another table depends on it.
