@@ -53,7 +53,7 @@ Public Class DefinitionsDatabase
 			' only at open time.
 			Mode = ConnectModeEnum.adModeRead
 
-			OpenConnection = MyBase.OpenConnection()
+			OpenConnection = MyBase.OpenConnection(objErrors)
 
 		Catch e As Exception
 
