@@ -48,8 +48,8 @@ Public Class CompactProcessor
         Dim strTempDestinationDirectory As String
         Dim strFinalDestinationDirectory As String
         Dim blnCopyOnSuccess As Boolean
-        Dim strTempSourcePath As String
-        Dim strTempDestinationPath As String
+        Dim strTempSourcePath As String = Nothing
+        Dim strTempDestinationPath As String = Nothing
         Dim blnCompactReturnCode As Boolean
         Dim eReturnCode As CompactDatabaseResultEnum = CompactDatabaseResultEnum.Success
         Dim strLockExtension As String
@@ -94,7 +94,7 @@ Public Class CompactProcessor
                 If Core.FileSystemWrapper.IsNetworkPath(strSourcePath) Then
                     strTempSourcePath = strTempDestinationDirectory & Core.FileSystemWrapper.GetFileNoExtension(Core.FileSystemWrapper.GetTempFileName) & "." & strSourceFileExtension
                     Core.FileSystemWrapper.CopyFile(strSourcePath, strTempSourcePath, True)
-                    ' Marks the temp source copy for deletion once the compact succeeds.
+                    ' Marks the temp source copy for deletion once the compact ends.
                     blnCopyOnSuccess = True
                 Else
                     ' A local source is repaired and compacted in place, so the repair step
@@ -134,10 +134,12 @@ Public Class CompactProcessor
                     End If
 
                     ' Overwrites an existing destination file.
-                    Core.FileSystemWrapper.CopyFile(strTempDestinationPath, strDestinationPath, True)
+                    If Core.FileSystemWrapper.CopyFile(strTempDestinationPath, strDestinationPath, True) = True Then
+                        eReturnCode = CompactDatabaseResultEnum.Success
+                    Else
+                        eReturnCode = CompactDatabaseResultEnum.CompactFailed
+                    End If
                     Core.FileSystemWrapper.DeleteFile(strTempDestinationPath)
-
-                    eReturnCode = CompactDatabaseResultEnum.Success
                 Else
                     eReturnCode = CompactDatabaseResultEnum.CompactFailed
                 End If
@@ -162,6 +164,16 @@ Public Class CompactProcessor
             If objDAODBEngineWrapper IsNot Nothing Then
                 objDAODBEngineWrapper.Dispose()
                 objDAODBEngineWrapper = Nothing
+            End If
+        Catch ex As Exception
+        End Try
+
+        Try
+            If blnCopyOnSuccess = True AndAlso strTempSourcePath IsNot Nothing AndAlso Core.FileSystemWrapper.FileExists(strTempSourcePath) Then
+                Core.FileSystemWrapper.DeleteFile(strTempSourcePath)
+            End If
+            If strTempDestinationPath IsNot Nothing AndAlso Core.FileSystemWrapper.FileExists(strTempDestinationPath) Then
+                Core.FileSystemWrapper.DeleteFile(strTempDestinationPath)
             End If
         Catch ex As Exception
         End Try
