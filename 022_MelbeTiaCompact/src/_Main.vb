@@ -50,8 +50,8 @@ Public Module _Main
             End If
 
         Catch ex As Exception
-            ' Any unexpected exception here is also reported as BadCommandLine.
-            eResults = CompactDatabaseResultEnum.BadCommandLine
+            ' Any unexpected exception here is reported as RuntimeException.
+            eResults = CompactDatabaseResultEnum.RuntimeException
         End Try
         Return CInt(eResults)
     End Function
