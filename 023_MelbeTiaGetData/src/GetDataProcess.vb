@@ -81,25 +81,28 @@ Public Class GetDataProcess
         Next
 
         'Set system
-        objApplication.Run("'" & strCodeWorkbook & "'!" & "StartupSilent")
+        Try
+          objApplication.Run("'" & strCodeWorkbook & "'!" & "StartupSilent")
 
-        'Upload data
-        If bolGetData = True Then
-          ' Macro names are qualified as 'workbook'!Macro; the quotes let workbook names with
-          ' spaces resolve. StartupSilent must run before AutoUpload or WriteDataSilent.
-          objApplication.Run("'" & strCodeWorkbook & "'!" & "AutoUpload")
-        End If
+          'Upload data
+          If bolGetData = True Then
+            ' Macro names are qualified as 'workbook'!Macro; the quotes let workbook names with
+            ' spaces resolve. StartupSilent must run before AutoUpload or WriteDataSilent.
+            objApplication.Run("'" & strCodeWorkbook & "'!" & "AutoUpload")
+          End If
 
-        'Write data
-        If bolWriteData = True Then
-          objApplication.Run("'" & strCodeWorkbook & "'!" & "WriteDataSilent")
-        End If
+          'Write data
+          If bolWriteData = True Then
+            objApplication.Run("'" & strCodeWorkbook & "'!" & "WriteDataSilent")
+          End If
 
-        'Unload files
-        UnloadDependencies(objApplication)
+        Finally
+          'Unload files
+          UnloadDependencies(objApplication)
 
-        'Quit application
-        objApplication.Quit()
+          'Quit application
+          objApplication.Quit()
+        End Try
 
         'Dispose of Excel objects
         objApplication = Nothing
