@@ -20,11 +20,11 @@ Public Module _Main
       For Each strArg In strArgs
 
         'Remove any quotes
-        If strArg.Substring(0, 1) = (Chr(34)) Then
+        If strArg.Length > 0 AndAlso strArg.Substring(0, 1) = (Chr(34)) Then
           ' Strips one surrounding double quote from each end, e.g. "/g" with quotes becomes /g.
           strArg = strArg.Substring(1)
         End If
-        If strArg.Substring(strArg.Length - 1, 1) = (Chr(34)) Then
+        If strArg.Length > 0 AndAlso strArg.Substring(strArg.Length - 1, 1) = (Chr(34)) Then
           strArg = strArg.Substring(0, strArg.Length - 1)
         End If
 
