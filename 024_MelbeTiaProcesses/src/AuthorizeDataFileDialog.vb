@@ -63,6 +63,7 @@ Public Class AuthorizeDataFileDialog
         objForm.GALTAREXProcessor = m_objGALTAREXProcessor
 
         objForm.ShowDialog()
+        objForm.Dispose()
     End Sub
 
 End Class
