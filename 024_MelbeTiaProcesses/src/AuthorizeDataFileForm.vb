@@ -131,6 +131,7 @@ Public Class AuthorizeDataFileForm
 						If intXeroProcessorResult = Core.XeroProcessorResultEnum.NoError Then
 
 							OpenUrl(m_objXeroProcessor20.GetAccessCodeUrl(""))
+							blnRetry = False
 
 						Else
 
@@ -162,6 +163,7 @@ Public Class AuthorizeDataFileForm
 						If intGALTAREXProcessorResult = Core.GALTAREX.GALTAREXProcessorResultEnum.NoError Then
 
 							OpenUrl(m_objGALTAREXProcessor.GetCloudAccessCodeURL())
+							blnRetry = False
 
 						Else
 
@@ -484,7 +486,7 @@ Public Class AuthorizeDataFileForm
 		Dim blnEnabled As Boolean
 
 		'Help
-		blnEnabled = (m_objInitialisationOptions.ProductHelpWebsite.Length > 0 AndAlso "".Length > 0)
+		blnEnabled = (m_objInitialisationOptions.ProductHelpWebsite Is Nothing = False AndAlso m_objInitialisationOptions.ProductHelpWebsite.Length > 0 AndAlso "".Length > 0)
 
 		cmdHelp.Enabled = blnEnabled
 		cmdHelp.Visible = blnEnabled
