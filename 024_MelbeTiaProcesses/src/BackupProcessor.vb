@@ -165,8 +165,8 @@ Public Class BackupProcessor
 
         objTimer.CacheStartTime()
 
-        ' An exception anywhere below ends the loop without a message, so the remaining
-        ' warehouses are skipped. The closing progress events after the Try still fire.
+        ' An exception anywhere below ends the loop and is reported unless silent, so the
+        ' remaining warehouses are skipped. The closing progress events after the Try still fire.
         Try
             ''''''''''''''''''''''
             ' Events and Logging
@@ -260,6 +260,7 @@ Public Class BackupProcessor
             Next
 
         Catch objException As Exception
+            If bolSilent = False Then MessageBox.Show("Errors occurred backing up data warehouses." & Environment.NewLine & Environment.NewLine & objException.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         objTimer.CacheCurrentTime()
