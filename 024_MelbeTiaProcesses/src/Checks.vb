@@ -107,7 +107,7 @@ Public Class Checks
         strInstallationFolder = AppSpaceFileSystem.GetMainFolder
 
         'Check whether we have asked about the trusted location already
-        If objUserOptions.HasAskedTrustedLocaton = False Then
+        If objUserOptions.HasAskedTrustedLocaton = False And bolSilent = False Then
 
             'Warn if we have to ask to add with form
             objCustomDialog = New CustomDialog
@@ -333,7 +333,7 @@ Public Class Checks
             objCustomDialog.ButtonWidth = 100
             objCustomDialog.DialogWidth = 600
             objCustomDialog.DialogHeight = 200
-            objCustomDialog.DefaultDialogResult = CustomDialogResultEnum.Button2
+            objCustomDialog.DefaultDialogResult = CustomDialogResultEnum.Button1
             objCustomDialog.ShowInTaskbar = True
 
             'Show the form
@@ -391,6 +391,8 @@ Public Class Checks
             ' Only reached when no active workspace is defined. The user's choice, or the silent
             ' result, decides whether the remaining checks run.
             bolOK = WorkspaceProcessor.PromptSelectActiveWorkspace(PromptSelectActiveWorkspaceModeEnum.Check, bolSilent, False)
+            objWorkspaces = ActiveAppSpace.Singleton.Workspaces
+            objWorkspace = objWorkspaces.ActiveWorkspace
         End If
 
         'Check whether the workspace exists
@@ -790,7 +792,7 @@ Public Class Checks
             strMYOB = objDataFile.DataFileVersionNumber
 
             'Comparison
-            If strGALTAREXLatest.Length > 0 AndAlso strMYOB.Length > 0 AndAlso String.Compare(strMYOB, strGALTAREXLatest, True) < 0 Then
+            If strGALTAREXLatest.Length > 0 AndAlso strMYOB.Length > 0 AndAlso ValidationWrapper.CompareVersionString(strMYOB, strGALTAREXLatest) < 0 Then
                 bolOK = False
             Else
                 bolOK = True
@@ -1552,9 +1554,9 @@ Public Class Checks
                 SetBrowserFeatureControlKey("FEATURE_AJAX_CONNECTIONEVENTS", "Excel.exe", 1)
                 SetBrowserFeatureControlKey("FEATURE_ENABLE_CLIPCHILDREN_OPTIMIZATION", "Excel.exe", 1)
                 SetBrowserFeatureControlKey("FEATURE_MANAGE_SCRIPT_CIRCULAR_REFS", "Excel.exe", 1)
-                SetBrowserFeatureControlKey("FEATURE_DOMSTORAGE ", "Excel.exe", 1)
-                SetBrowserFeatureControlKey("FEATURE_GPU_RENDERING ", "Excel.exe", 1)
-                SetBrowserFeatureControlKey("FEATURE_IVIEWOBJECTDRAW_DMLT9_WITH_GDI  ", "Excel.exe", 0)
+                SetBrowserFeatureControlKey("FEATURE_DOMSTORAGE", "Excel.exe", 1)
+                SetBrowserFeatureControlKey("FEATURE_GPU_RENDERING", "Excel.exe", 1)
+                SetBrowserFeatureControlKey("FEATURE_IVIEWOBJECTDRAW_DMLT9_WITH_GDI", "Excel.exe", 0)
                 SetBrowserFeatureControlKey("FEATURE_DISABLE_LEGACY_COMPRESSION", "Excel.exe", 1)
                 SetBrowserFeatureControlKey("FEATURE_LOCALMACHINE_LOCKDOWN", "Excel.exe", 0)
                 SetBrowserFeatureControlKey("FEATURE_BLOCK_LMZ_OBJECT", "Excel.exe", 0)
@@ -1570,7 +1572,7 @@ Public Class Checks
                 SetBrowserFeatureControlKey("FEATURE_WEBOC_MOVESIZECHILD", "Excel.exe", 1)
                 SetBrowserFeatureControlKey("FEATURE_ADDON_MANAGEMENT", "Excel.exe", 0)
                 SetBrowserFeatureControlKey("FEATURE_WEBSOCKET", "Excel.exe", 1)
-                SetBrowserFeatureControlKey("FEATURE_WINDOW_RESTRICTIONS ", "Excel.exe", 0)
+                SetBrowserFeatureControlKey("FEATURE_WINDOW_RESTRICTIONS", "Excel.exe", 0)
                 SetBrowserFeatureControlKey("FEATURE_XMLHTTP", "Excel.exe", 1)
             End If
         Else
