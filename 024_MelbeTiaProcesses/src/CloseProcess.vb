@@ -44,6 +44,9 @@ Public Class CloseProcess
                 ' The ribbon workbook is closed only when the spreadsheet program is not
                 ' quitting.
                 If objRibbon IsNot Nothing Then objRibbon.Saved = True : objRibbon.Close(False)
+            Catch ex As Exception
+            End Try
+            Try
                 objExcel.EnableEvents = True
             Catch ex As Exception
             End Try
@@ -104,8 +107,9 @@ Public Class CloseProcess
                     End If
                 End If
 
-                cllWorkbooks.RemoveAt(0)
             Catch ex As Exception
+            Finally
+                cllWorkbooks.RemoveAt(0)
             End Try
         Next
 
