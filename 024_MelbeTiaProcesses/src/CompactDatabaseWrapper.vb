@@ -34,14 +34,15 @@ Public Class CompactDatabaseWrapper
             objStartInfo.Arguments = strArguments
             objStartInfo.WindowStyle = ProcessWindowStyle.Hidden
 
-            Dim objCompactProcess As Process = Process.Start(objStartInfo)
+            Using objCompactProcess As Process = Process.Start(objStartInfo)
 
-            ' Waits with no timeout, blocking the caller until the tool exits.
-            objCompactProcess.WaitForExit()
+                ' Waits with no timeout, blocking the caller until the tool exits.
+                objCompactProcess.WaitForExit()
 
-            ' Success means exit code 0 only. Any exception, including a missing exe, returns
-            ' False.
-            Return objCompactProcess.ExitCode = 0
+                ' Success means exit code 0 only. Any exception, including a missing exe, returns
+                ' False.
+                Return objCompactProcess.ExitCode = 0
+            End Using
         Catch ex As Exception
             Return False
         End Try
