@@ -332,7 +332,6 @@ Public Class DataFileConnectionErrorDialog
                             ' the action taken always matches the text that was shown.
                             If bolAllowEdit And bolErrorAllowEdit Then
                                 bolRetry = Dialogs.ShowEditDataFile(m_objDataFile)
-                                bolRetry = True
                                 bolWasRetry = False
                             ElseIf bolAllowWarning And bolErrorAllowWarning Then
                                 ' Only the two different-data-file results clear the stored
@@ -773,7 +772,7 @@ Public Class DataFileConnectionErrorDialog
         If strErrorMessagePrefix.Length > 0 Or strErrorMessageSuffix.Length > 0 Then
 
             If strEndpointURL.Length > 0 Then
-                If strEndpointURL.ToLower.Contains("api-version=") Then
+                If Not strEndpointURL.ToLower.Contains("api-version=") Then
                     If strEndpointURL.Contains("?") Then
                         strQueryData = "&api-version=v2"
                     Else
