@@ -55,7 +55,7 @@ Public Class DataFileInterfaceConnection
                     Me.ConnectionString = strConnectionString
                     ' Exclusive mode is set here and is still in effect for the second attempt.
                     Me.Mode = ADODB.ConnectModeEnum.adModeShareExclusive
-                    bolSuccess = MyBase.OpenConnection()
+                    bolSuccess = MyBase.OpenConnection(objErrors)
                 End If
 
                 If Not bolSuccess Then
@@ -66,7 +66,7 @@ Public Class DataFileInterfaceConnection
                     strConnectionString = ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(m_strPath, m_strPassword)
                     ' Connect to the database 
                     Me.ConnectionString = strConnectionString
-                    bolSuccess = MyBase.OpenConnection()
+                    bolSuccess = MyBase.OpenConnection(objErrors)
                 End If
 
             End If
