@@ -87,8 +87,8 @@ Public Class DataFileProcessor
 				Dim strArchiveTableName As String
 				Dim strTableName As String
 				Dim strDataFileInterfacePath As String
-				Dim strDataFileInterfacePathUpgrade As String
-				Dim strDataFileInterfacePathUpgrade1 As String
+				Dim strDataFileInterfacePathUpgrade As String = Nothing
+				Dim strDataFileInterfacePathUpgrade1 As String = Nothing
 				Dim strSQL As String
 				Dim objDataFileType As DataFileType
 				Dim intQueryPauseLength As Integer
@@ -181,7 +181,7 @@ Public Class DataFileProcessor
 								objDataFileInterfaceConnectionUpgrade.CloseConnection()
 								objDataFileInterfaceConnectionUpgrade = Nothing
 								'copy files
-								FileSystemWrapper.CopyFile(strDataFileInterfacePathUpgrade1, strDataFileInterfacePath, True)
+								If bolSuccess Then FileSystemWrapper.CopyFile(strDataFileInterfacePathUpgrade1, strDataFileInterfacePath, True)
 								'delete temp files
 								FileSystemWrapper.DeleteFile(strDataFileInterfacePathUpgrade1)
 								FileSystemWrapper.DeleteFile(strDataFileInterfacePathUpgrade)
@@ -199,6 +199,8 @@ Public Class DataFileProcessor
 						objDataFileInterfaceConnectionUpgrade.CloseConnection()
 						objDataFileInterfaceConnectionUpgrade = Nothing
 				End If
+				If Not String.IsNullOrEmpty(strDataFileInterfacePathUpgrade) AndAlso FileSystemWrapper.FileExists(strDataFileInterfacePathUpgrade) Then FileSystemWrapper.DeleteFile(strDataFileInterfacePathUpgrade)
+				If Not String.IsNullOrEmpty(strDataFileInterfacePathUpgrade1) AndAlso FileSystemWrapper.FileExists(strDataFileInterfacePathUpgrade1) Then FileSystemWrapper.DeleteFile(strDataFileInterfacePathUpgrade1)
 				Return bolSuccess
 		End Function
 #End Region
