@@ -405,6 +405,9 @@ Public Class Dialogs
 
         End If
 
+        ' Return the result
+        Return True
+
     End Function
 
     ' Manage Currencies
