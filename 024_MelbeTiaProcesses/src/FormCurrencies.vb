@@ -98,7 +98,7 @@ Public Class FormCurrencies
     ' Removal is enabled on selection alone. Links to data files are checked only when Remove is
     ' clicked.
     bolRemove = bolEdit
-    bolHelp = (m_objInitialisationOptions.ProductHelpWebsite.Length > 0) AndAlso ("".Length > 0)
+    bolHelp = Not String.IsNullOrEmpty(m_objInitialisationOptions.ProductHelpWebsite)
 
     'Set
     cmdAdd.Enabled = True
