@@ -282,7 +282,7 @@ Public Class FormCurrency
         Me.m_bolLoading = True
 
         ' Determine if help can be displayed
-        bolProductHelpURL = Me.m_objInitialisationOptions.ProductHelpWebsite.Length > 0 AndAlso "".Length > 0
+        bolProductHelpURL = Me.m_objInitialisationOptions.ProductHelpWebsite.Length > 0
 
         ' Show or hide help button
         Me.cmdHelp.Enabled = bolProductHelpURL
