@@ -800,7 +800,7 @@ Partial Public Class FormDataFile
                     End If
 
                     ' Check latest version
-                    If strLatestVersion.Length = 0 Or (objGALTAREXDataFile.Version >= strLatestVersion) Then
+                    If strLatestVersion.Length = 0 Or ValidationWrapper.CompareVersionString(objGALTAREXDataFile.Version, strLatestVersion) >= 0 Then
                         strLatestVersion = objGALTAREXDataFile.Version
                     End If
 
@@ -866,7 +866,7 @@ Partial Public Class FormDataFile
                                         ' An empty version on either side skips the warning.
                                         ' Answering No to the warning sets bolExit, which shows
                                         ' the list again so the user can pick another file.
-                                        If strThisVersion.Length = 0 Or strLatestVersion.Length = 0 Or (strThisVersion >= strLatestVersion) Then
+                                        If strThisVersion.Length = 0 Or strLatestVersion.Length = 0 Or ValidationWrapper.CompareVersionString(strThisVersion, strLatestVersion) >= 0 Then
                                             bolExit = False
 
                                         Else
