@@ -203,8 +203,8 @@ Partial Public Class FormDataFile
 	''' </summary>
 	Private Sub BrowseXeroPrivateKey()
 
-		Dim objFileStream As System.IO.FileStream
-		Dim objStreamReader As System.IO.StreamReader
+		Dim objFileStream As System.IO.FileStream = Nothing
+		Dim objStreamReader As System.IO.StreamReader = Nothing
 		Dim strStream As String
 
 		strStream = ""
@@ -226,29 +226,32 @@ Partial Public Class FormDataFile
 				'Need to read the text file in here.
 
 				objFileStream = New System.IO.FileStream(strFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-				objStreamReader = New System.IO.StreamReader(objFileStream)
-
-				strStream = objStreamReader.ReadToEnd
-
-				objStreamReader.Close()
-				objFileStream.Close()
-
 				Try
-					If objStreamReader IsNot Nothing Then
-						objStreamReader.Close()
-						objStreamReader = Nothing
-					End If
-				Catch excExceptionStreamReaderDispose As Exception
-					'Do Nothing.
-				End Try
+					objStreamReader = New System.IO.StreamReader(objFileStream)
 
-				Try
-					If objFileStream IsNot Nothing Then
-						objFileStream.Close()
-						objFileStream = Nothing
-					End If
-				Catch excExceptionStreamDispose As Exception
-					'Do Nothing.
+					strStream = objStreamReader.ReadToEnd
+
+					objStreamReader.Close()
+					objFileStream.Close()
+
+				Finally
+					Try
+						If objStreamReader IsNot Nothing Then
+							objStreamReader.Close()
+							objStreamReader = Nothing
+						End If
+					Catch excExceptionStreamReaderDispose As Exception
+						'Do Nothing.
+					End Try
+
+					Try
+						If objFileStream IsNot Nothing Then
+							objFileStream.Close()
+							objFileStream = Nothing
+						End If
+					Catch excExceptionStreamDispose As Exception
+						'Do Nothing.
+					End Try
 				End Try
 
 			End If
