@@ -43,10 +43,10 @@ Partial Public Class FormDataFile
 				blnMakeArchiveTransferNo = True
 			End If
 
-			' This reads the method already stored on the file, because the on-screen method is
-			' only copied in further down. Any file whose stored method does not archive history
-			' has its last get data dates blanked on every save.
-			If Not .ArchiveHistoricalDataMethod.IsArchivingHistory Then
+			' This compares the method already stored on the file with the on-screen method, which
+			' is only copied in further down. Moving away from an archiving method blanks the last
+			' get data dates.
+			If .ArchiveHistoricalDataMethod.IsArchivingHistory AndAlso .ArchiveHistoricalDataMethod.value <> GetSelectedArchiveHistoricalMethod.value Then
 				blnMakeArchiveTransferNo = True
 			End If
 
@@ -332,7 +332,11 @@ Partial Public Class FormDataFile
 					m_objDataFile.GetDataState.value = DataFileGetDataStateEnum.Active
 				Else
 					'If not using multiple companies then only activate the new company if there are no other active live companies
-					m_objDataFile.GetDataState.value = DataFileGetDataStateEnum.Inactive
+					If m_objDataFiles.ActiveLiveCount = 0 Then
+						m_objDataFile.GetDataState.value = DataFileGetDataStateEnum.Active
+					Else
+						m_objDataFile.GetDataState.value = DataFileGetDataStateEnum.Inactive
+					End If
 				End If
 
 				'Ask to disable samples (if master, if using samples, and there are other active samples)
@@ -429,6 +433,10 @@ Partial Public Class FormDataFile
 
 					'Make sure correct company is master
 					m_objDataFiles.SetMasterDataFile()
+
+					If bolDisableLive Then
+						m_objDataFiles.DisableAllOtherDataFiles(m_objDataFile)
+					End If
 
 					SaveCompany = True
 				End If
