@@ -156,7 +156,7 @@ Partial Class FormDataFiles
         Me.cmdMoveDown.Margin = New System.Windows.Forms.Padding(0)
         Me.cmdMoveDown.Name = "cmdMoveDown"
         Me.cmdMoveDown.Size = New System.Drawing.Size(150, 30)
-        Me.cmdMoveDown.TabIndex = 402
+        Me.cmdMoveDown.TabIndex = 107
         Me.cmdMoveDown.Text = "Move &Down"
         Me.cmdMoveDown.UseVisualStyleBackColor = False
         '
