@@ -474,6 +474,9 @@ Public Class FormDataFiles
 
         'Read the selected data file
         objDatafile = GetSelectedDataFile()
+        If objDatafile Is Nothing Then
+            Return False
+        End If
 
         ' A master file can only be switched on here. An enabled master is left as it is and
         ' bolReturnVal stays False, so there is no refresh and no mandatory-once flag.
@@ -512,6 +515,7 @@ Public Class FormDataFiles
                                    "Disable Existing Data Files", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     If objDatafile.GetDataState.value = DataFileGetDataStateEnum.Disabled Then
                         objDatafile.GetDataState.value = DataFileGetDataStateEnum.Enabled
+                        objDatafile.LastGetDataDateModified = Nothing
                     End If
                     ' The file becomes master and is saved before DisableAllOtherDataFiles, which
                     ' is given this file as the one to keep. The prompt appears even when the file
@@ -702,8 +706,7 @@ Public Class FormDataFiles
 #Region "Datafile Prompts"
 
     ''' <summary>
-    ''' Callers must handle Nothing. UpdateActiveDatafile reads Master on the result without a
-    ''' check.
+    ''' Callers must handle Nothing. UpdateActiveDatafile checks for it before reading Master.
     ''' </summary>
     Private Function GetSelectedDataFile() As DataFile
         '============================================================
