@@ -468,6 +468,7 @@ Public Class FormDataWarehouse
 
 PROC_EXIT:
         On Error Resume Next
+        If objConnection IsNot Nothing Then m_objDataWarehouse.CloseConnection()
         Return
 
 ' Any run-time error shows one generic message and leaves the form open with the result still
@@ -644,7 +645,6 @@ PROC_ERR:
                 Case Else
                     e.NewValue = CheckState.Checked
             End Select
-            e.NewValue = Not e.NewValue
         End If
 
         m_bolLoading = False
@@ -1839,7 +1839,7 @@ PROC_ERR:
         If intCheckedCount = 0 Then
             bolProceed = (MessageBox.Show("You have not selected any tables yet." & Environment.NewLine & Environment.NewLine & "Do you want to select tables now?", "Select Tables?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes)
             If bolProceed Then
-                TabTables.Select()
+                tabs.SelectedTab = TabTables
                 bolProceed = False
             Else
                 bolProceed = True
