@@ -334,7 +334,7 @@ Partial Public Class FormUserOptions
         cboShowMYOBExportLogs.Items.Add("Show File")
         cboShowMYOBExportLogs.Items.Add("Show Folder")
         cboShowMYOBExportLogs.Items.Add("Do Nothing")
-        cboShowMYOBExportLogs.SelectedText = m_objSoftwareOptions.ShowMYOBExportLogs
+        cboShowMYOBExportLogs.Text = m_objSoftwareOptions.ShowMYOBExportLogs
 
         ' "ArchiveMYOBExportLogCount"
         cboMYOBExportLogsCount.Items.Clear()
