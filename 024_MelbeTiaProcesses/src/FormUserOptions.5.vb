@@ -372,11 +372,11 @@ Partial Public Class FormUserOptions
     bolLoading = m_bolLoading
     m_bolLoading = True
 
-    'clear combo
-    cboStartupWorksheet.Items.Clear()
-
     'retain current selection
     strStartupWorksheet = cboStartupWorksheet.Text
+
+    'clear combo
+    cboStartupWorksheet.Items.Clear()
 
     Try
       ' Workbooks.Item by name throws for a workbook that is not open. The Catch then leaves the
