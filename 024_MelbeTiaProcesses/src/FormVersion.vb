@@ -394,6 +394,7 @@ Public Class FormVersion
         End If
       Else
         MessageBox.Show("Errors occurred saving version.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        m_objVersion.VersionName = strOriginalName
         ' On failure the dialog stays open and DialogResult is not set to OK.
         Exit Sub
       End If
@@ -804,7 +805,7 @@ Public Class FormVersion
       Case VersionEditModeEnum.EditVersion
         ' In edit mode the version's own current name is allowed, compared without regard to case,
         ' so a rename that only changes case passes.
-        If (String.Compare(m_objVersion.VersionName, txtName.Text.Trim, True) <> 0) AndAlso (m_objVersions.DefinedExists(txtName.Text) = True) Then
+        If (String.Compare(m_objVersion.VersionName, txtName.Text.Trim, True) <> 0) AndAlso (m_objVersions.DefinedExists(txtName.Text.Trim) = True) Then
           ValidateVersionNameTaken = False
         Else
           ValidateVersionNameTaken = True
