@@ -248,22 +248,24 @@ Public Class FormWorkspace
 
             End If
 
-            Select Case m_intMoveWorkspaceMethod
+            If bolSaved = True Then
+                Select Case m_intMoveWorkspaceMethod
 
-                Case MoveWorkspaceMethodEnum.Move
+                    Case MoveWorkspaceMethodEnum.Move
 
-                    ' Move the workspace data warehouses
-                    WorkspaceProcessor.MoveWorkspace(strNewWorkspaceFolder, strFolderToMoveFrom)
+                        ' Move the workspace data warehouses
+                        WorkspaceProcessor.MoveWorkspace(strNewWorkspaceFolder, strFolderToMoveFrom)
 
-                Case MoveWorkspaceMethodEnum.Create
+                    Case MoveWorkspaceMethodEnum.Create
 
-                    ' Install Workspace Data Warehouses
-                    WorkspaceProcessor.InstallDataWarehouses(m_objWorkspace, True, Nothing, False)
+                        ' Install Workspace Data Warehouses
+                        WorkspaceProcessor.InstallDataWarehouses(m_objWorkspace, True, Nothing, False)
 
-                Case MoveWorkspaceMethodEnum.Link
-                    ' Nothing to do
+                    Case MoveWorkspaceMethodEnum.Link
+                        ' Nothing to do
 
-            End Select
+                End Select
+            End If
 
             If bolSaved = False Then
 
