@@ -161,6 +161,8 @@ Public Class FormWorkspaces
         ' there is no active workspace.
         If bolOK Then
 
+            Err.Clear()
+
             ' Get the UserOptions
             objUserOptions = ActiveWorkspace.Singleton.UserOptions
 
@@ -169,6 +171,11 @@ Public Class FormWorkspaces
 
             ' Set the active workspace
             m_objWorkspaces.ActiveWorkspace = objWorkspaceSelected
+
+            If Err.Number <> 0 Then
+                MessageBox.Show(Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
 
             ' Save form size
             SaveFormSize()
