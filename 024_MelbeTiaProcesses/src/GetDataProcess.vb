@@ -169,11 +169,11 @@ Public Class GetDataProcess
                                 Case DataWarehouseTypeEnum.dwt_MSAccess, DataWarehouseTypeEnum.dwt_Undefined
                                     ' Access requires "DELETE *". SQL Server and MySQL reject the
                                     ' asterisk.
-                                    strSQL = " DELETE *  FROM [" & objTable.TableName & "] " _
+                                    strSQL = " DELETE *  FROM [" & strTableName & "] " _
                                             & " WHERE [CompanyRecordID] = " & intCompanyRecordID
                                     objDataWarehouseCN.RunStatement(strSQL, 0, 0, True)
                                 Case DataWarehouseTypeEnum.dwt_MSSQLExpress, DataWarehouseTypeEnum.dwt_MSSQLServer, DataWarehouseTypeEnum.dwt_MSSQLAzure
-                                    strSQL = " DELETE  FROM [" & objTable.TableName & "] " _
+                                    strSQL = " DELETE  FROM [" & strTableName & "] " _
                                             & " WHERE [CompanyRecordID] = " & intCompanyRecordID
                                     objDataWarehouseCN.RunStatement(strSQL, 0, 0, True)
                                 Case DataWarehouseTypeEnum.dwt_MySQL
