@@ -66,6 +66,7 @@ Public Class GetDataProcess_DataFiles
                 ' The shared TEMP folders below are still processed after that.
                 If Not bolSuccess Then Exit For
             Next
+            Dim bolEarlierStepsSuccess As Boolean = bolSuccess
 
             '--- Clean GlobalTempFolder -------------------------------------------------------
             strFolder = AppSpaceFileSystem.GetGlobalTempFolder
@@ -80,6 +81,7 @@ Public Class GetDataProcess_DataFiles
             Else
                 bolSuccess = True
             End If
+            bolEarlierStepsSuccess = bolEarlierStepsSuccess And bolSuccess
 
             '--- Clean UsersTempGetDataFolder ---------------------------------------------------------
             strFolder = AppSpaceFileSystem.GetUsersTempGetDataFolder
@@ -92,18 +94,20 @@ Public Class GetDataProcess_DataFiles
             Else
                 bolSuccess = True
             End If
+            bolEarlierStepsSuccess = bolEarlierStepsSuccess And bolSuccess
 
             '--- Clean UsersTempFolder --------------------------------------------------------
             strFolder = AppSpaceFileSystem.GetUsersTempFolder
             If strFolder.Length > 0 Then
                 If FileSystemWrapper.FolderExists(strFolder) Then
-                    FileSystemWrapper.DeleteFolder(strFolder, True)
+                    bolSuccess = FileSystemWrapper.DeleteFolder(strFolder, True)
                 Else
                     bolSuccess = True
                 End If
             Else
                 bolSuccess = True
             End If
+            bolSuccess = bolSuccess And bolEarlierStepsSuccess
 
             'Cache the end time
             myTimer.CacheCurrentTime()
@@ -317,7 +321,7 @@ Public Class GetDataProcess_DataFiles
             Case 1, 2 : DisplayDataFileConnectionMYOB(objDataFile, objEvents) 'MYOB_V18, MYOB_V19
             Case 4 : DisplayDataFileConnectionOther(objDataFile, objEvents) 'OTHER
             Case 3 : DisplayDataFileConnectionMYOBMAC(objDataFile, objEvents) 'MYOB_MAC
-            Case 5 : DisplayDataFileConnectionMYOB(objDataFile, objEvents) 'MYOB_GALTAREX
+            Case 5 : DisplayDataFileConnectionGALTAREX(objDataFile, objEvents) 'MYOB_GALTAREX
             Case 6 : DisplayDataFileConnectionQuickbooks(objDataFile, objEvents) 'QB
             Case 8 : DisplayDataFileConnectionCustomSample(objDataFile, objEvents)
             Case 10 : DisplayDataFileConnectionCustomSample(objDataFile, objEvents) 'SQL
