@@ -32,7 +32,7 @@ Public Class MYOBODBCConfigurationFile
     End Property
 
     ''' <summary>
-    ''' If reading throws, any driver array not yet assigned stays Nothing.
+    ''' If reading throws, any driver array not yet assigned is set to an empty array.
     ''' </summary>
     Private Function Populate() As Boolean
         Dim strFile As String
@@ -43,6 +43,8 @@ Public Class MYOBODBCConfigurationFile
             m_strMYOBODBCDrivers = ReadDrivers(strFile, SECTION_MYOB_ODBC_DRIVERS)
             m_strAcclivityODBCDrivers = ReadDrivers(strFile, SECTION_ACCLIVITY_ODBC_DRIVERS)
         Catch exError As Exception
+            If m_strMYOBODBCDrivers Is Nothing Then m_strMYOBODBCDrivers = New String() {}
+            If m_strAcclivityODBCDrivers Is Nothing Then m_strAcclivityODBCDrivers = New String() {}
             Return False
         End Try
     End Function
