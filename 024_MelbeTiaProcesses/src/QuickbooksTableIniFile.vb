@@ -2,7 +2,7 @@ Imports MelbeTia.Core
 Imports MelbeTia.Data.Configuration
 
 ''' <summary>
-''' The request file name is read from QUICKBOOKS_Company.ini whatever table name was given.
+''' The request file name is read from the QUICKBOOKS_ ini file named after the given table.
 ''' </summary>
 Public Class QuickbooksTableIniFile
 
@@ -28,7 +28,7 @@ Public Class QuickbooksTableIniFile
         strFolder = AppSpaceFileSystem.GetDataFileInterfacesFolder_Quickbooks()
         ' The folder and file name are joined directly, so the folder path must end with a
         ' separator.
-        strFileRequest = INIFileWrapper.GetValue(strFolder & "QUICKBOOKS_Company.ini", QUICKBOOKS_SECTION_REQUESTS, QUICKBOOKS_VALUE_REQUEST, "")
+        strFileRequest = INIFileWrapper.GetValue(strFolder & "QUICKBOOKS_" & m_strTableName & FILE_EXTENSION_INI, QUICKBOOKS_SECTION_REQUESTS, QUICKBOOKS_VALUE_REQUEST, "")
 
         ' A blank Request entry gives an empty file name rather than the bare folder path.
         If strFileRequest.Length > 0 Then
