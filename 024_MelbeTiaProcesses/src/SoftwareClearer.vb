@@ -165,6 +165,7 @@ L1:
             ' The table list is read after ClearDatabase has run on the configuration database.
             objTables = New Data.Configuration.Tables()
             objTables.Populate(Nothing)
+            Dim bolAllTablesCleared As Boolean = True
             For Each objTable In objTables
                 ' Each non-system table is emptied in the workspace database and in every
                 ' warehouse.
@@ -172,15 +173,15 @@ L1:
                     ' A standard accounting system transaction table, not a system table nor accounting system table
                     ' Tables are used in place of Dataset Queries, since clearing of data involves clearing all information relating to the 1..N entities (NOT related entities for the M side)
 
-                    ClearTable(objWorkspaceDatabase, objTable)
+                    If Not ClearTable(objWorkspaceDatabase, objTable) Then bolAllTablesCleared = False
                     For Each objDataWarehouse In objDataWarehouses
-                        ClearTable(objDataWarehouse.GetConnection(), objTable)
+                        If Not ClearTable(objDataWarehouse.GetConnection(), objTable) Then bolAllTablesCleared = False
                     Next objDataWarehouse
                 End If
             Next objTable
 
-            ' ClearTable results are not checked, so a failed delete still reports success here.
-            m_objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
+            ' A failed delete in any table reports failure here.
+            m_objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(bolAllTablesCleared)
 
             ' Create Default Settings ...
             ActiveWorkspace.Singleton().SecurityLogins.CreateAdministratorSecurityLoginIntoDatabase()
@@ -245,8 +246,8 @@ L1:
         Try
             strStatement = " DELETE * FROM " & objTable.TableName & " "
             ' Any exception gives False, so one table's failure does not stop the remaining
-            ' tables.
-            Return objConnection.RunStatement(strStatement, 500, 0, True)
+            ' tables. A database that does not hold the table has nothing to clear.
+            Return objConnection.RunStatement(strStatement, 500, 0, True) OrElse Not objConnection.HasTable(objTable.TableName)
         Catch exError As Exception
             Return False
         End Try
