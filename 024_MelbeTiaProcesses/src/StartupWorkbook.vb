@@ -79,7 +79,9 @@ Public Class StartupWorkbook
         ' Process.Start returns Nothing when no new process is started, for example when the
         ' shell passes the file to an Excel already running. False therefore does not always
         ' mean the workbook failed to open.
-        Return procExcel IsNot Nothing
+        If procExcel Is Nothing Then Return False
+        procExcel.Dispose()
+        Return True
     End Function
 
     ''' <summary>
