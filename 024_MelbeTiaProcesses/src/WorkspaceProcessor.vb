@@ -957,6 +957,7 @@ Public Class WorkspaceProcessor
             If FileSystemWrapper.IsFolderEqual(strNewPath, strOldPath) = False Then
 
                 'Move the folder.
+                bolProceed = False
                 bolProceed = FileSystemWrapper.MoveFolder(strOldPath, strNewPath, True)
 
             End If
