@@ -123,7 +123,7 @@ Public Class WorkspaceUpgrader
         If InitialiseUpgrade Then
             If bolPromptDataWarehouses Then
                 If m_bolTransferDataWarehousesOnUpgrade Then
-                    bolCancelled = Not PromptTransferDataWarehouses(m_strSourceFolder)
+                    bolCancelled = bolCancelled Or Not PromptTransferDataWarehouses(m_strSourceFolder)
                 End If
             End If
         End If
@@ -335,7 +335,9 @@ Public Class WorkspaceUpgrader
         End If
         objWorkspaceDatabase = Nothing
 
-        If m_bolFlagPromptComplete = True Then
+        If Not InternalUpgradeWorkspace Then
+            m_objEvents.AddProgressTextEvent.FireEvent("Failed upgrading workspace.")
+        ElseIf m_bolFlagPromptComplete = True Then
             m_objEvents.CodeEvent.FireEvent(AddressOf InternalUpgradeComplete, Nothing)
         End If
 
@@ -553,6 +555,7 @@ Public Class WorkspaceUpgrader
 
     strPasswords = New String() {"DATABASE_PASSWORD_1", "DATABASE_PASSWORD_2", ""}
 
+    Try
     For Each strFilePath In FileSystemWrapper.GetFiles(m_strSourceFolder, New String() {".mdb", ".accdb"})
       If strFilePath.Length > 0 Then
         If FileSystemWrapper.FileExists(strFilePath) = True Then
@@ -584,11 +587,15 @@ Public Class WorkspaceUpgrader
     For Each objWarehouse In objWarehouses
       If Not objWarehouse.IsWorkspace Then
         objWarehouse.OpenConnection()
-        m_objUpgradeAlgorithm.UpgradeDatabase(objWarehouse.Name.ToLower, objWarehouse.GetConnection, objGlobalPrimaryIDs)
-        objWarehouse.CloseConnection()
+        Try
+          m_objUpgradeAlgorithm.UpgradeDatabase(objWarehouse.Name.ToLower, objWarehouse.GetConnection, objGlobalPrimaryIDs)
+        Finally
+          objWarehouse.CloseConnection()
+        End Try
       End If
         Next objWarehouse
 
+    Finally
         For Each objDestinationDatabase In objConnections
             objDestinationDatabase.CloseConnection()
         Next objDestinationDatabase
@@ -597,6 +604,7 @@ Public Class WorkspaceUpgrader
     For Each strFilePath In objFilesTemp
       Core.FileSystemWrapper.DeleteFile(strFilePath)
     Next strFilePath
+    End Try
 
     ActiveWorkspace.Singleton.SecurityLogins.CreateAdministratorSecurityLoginIntoDatabase()
 
