@@ -176,6 +176,9 @@ Public Class FormSelectOldInstallation
             PopulateInstructions()
 
             PopulateInstallations(m_strPath)
+
+            ' A failed population must not leave the list locked against later refreshes.
+            m_bolLoading = False
         End If
     End Sub
 
