@@ -489,7 +489,7 @@ Public Class UpgradeAlgorithm
 
         Dim objUpgradeUniqueNames As UpgradeSettingUniqueNames
         Dim objUpgradeUniqueName As UpgradeSettingUniqueName
-        Dim objDestinationRecordset As ADODB.Recordset
+        Dim objDestinationRecordset As ADODB.Recordset = Nothing
         Dim blnSuccess As Boolean
 
         Try
@@ -516,6 +516,9 @@ Public Class UpgradeAlgorithm
             m_objEvents.AddProgressTextEvent.FireEvent(objException.ToString)
             blnSuccess = False
         End Try
+
+        If objDestinationConnection IsNot Nothing Then _
+            objDestinationConnection.SafeRecordsetClose(objDestinationRecordset)
 
         Return blnSuccess
 
@@ -1978,7 +1981,7 @@ L2:
         objRecordset = Nothing
 
         If blnSuccess = False Then
-            objUpgradeTable.PrimaryIDs.Clear()
+            objUpgradeTable.ForeignIDs.Clear()
         End If
 
         Return blnSuccess
