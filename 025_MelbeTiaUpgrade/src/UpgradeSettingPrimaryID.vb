@@ -59,12 +59,17 @@ Public Class UpgradeSettingPrimaryID
     End Sub
 
     ''' <summary>
-    ''' Looks up by the old ID's string form; if the lookup throws, intDefault is returned instead.
+    ''' Looks up by the old ID's string form; if the old ID is not paired or the lookup throws,
+    ''' intDefault is returned instead.
     ''' </summary>
     Public Function GetPairing(ByVal intOldID, ByVal intDefault) As Object
         Dim objResult As Object
         Try
-            objResult = m_objIDPairing.Item(intOldID.ToString)
+            If m_objIDPairing.ContainsKey(intOldID.ToString) Then
+                objResult = m_objIDPairing.Item(intOldID.ToString)
+            Else
+                objResult = intDefault
+            End If
         Catch
             objResult = intDefault
         End Try
