@@ -91,12 +91,14 @@ Public Class UpgradeSettingUniqueNameID
     End Function
 
     ''' <summary>
-    ''' Uses MakeUniqueKey on the rename list rather than a plain lookup; on any error the old name
-    ''' is returned.
+    ''' Looks up the stored rename case-insensitively; if none is stored, or on any error, the old
+    ''' name is returned.
     ''' </summary>
     Public Function GetNewName(ByVal strOldName As String) As String
         Try
-            Return m_objNewNames.MakeUniqueKey(strOldName.ToLower)
+            Dim value As String = m_objNewNames.Item(strOldName.ToLower)
+            If value Is Nothing Then Return strOldName
+            Return value
         Catch
             Return strOldName
         End Try
