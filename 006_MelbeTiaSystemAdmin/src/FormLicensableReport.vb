@@ -242,7 +242,7 @@ Friend Class FormLicensableReport
         Dim bolResult As Boolean
 
         If m_objLicensableReport.ReportID = 0 Then
-            If m_objLicensableReports.NameExists(txtName.Text) Then
+            If m_objLicensableReports.NameExists(txtName.Text.Trim) Then
                 bolResult = False
             Else
                 bolResult = True
@@ -250,7 +250,7 @@ Friend Class FormLicensableReport
         Else
             ' For an existing report, keeping its own current name is not treated as a clash with
             ' itself.
-            If (m_objLicensableReport.ReportName <> txtName.Text) And (m_objLicensableReports.NameExists(txtName.Text)) Then
+            If (m_objLicensableReport.ReportName <> txtName.Text.Trim) And (m_objLicensableReports.NameExists(txtName.Text.Trim)) Then
                 bolResult = False
             Else
                 bolResult = True
