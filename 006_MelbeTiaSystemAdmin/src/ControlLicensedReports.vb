@@ -170,6 +170,7 @@ Friend Class ControlLicensedReports
                 MessageBox.Show("No report selected.", "No Report Selected.", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
         Return bolFinalizeDelete
