@@ -94,8 +94,8 @@ Friend NotInheritable Class FormProduct
 		strOriginalProductName = m_objSystemProduct.ProductName
 		strNewProductName = txtName.Text.Trim
 
-		' The fields are assigned before saving, so if the save fails the object keeps the edited
-		' values while the dialog stays open.
+		' The fields are assigned before saving; if the save fails the name is put back, so a retry
+		' still renames from the stored name.
 		m_objSystemProduct.ProductName = txtName.Text.Trim
         m_objSystemProduct.ProductCode = ValidationWrapper.SafeByte(txtProductCode.Text, 0)
 		m_objSystemProduct.SupportWebsite = txtSupportWebsite.Text.Trim
@@ -121,6 +121,7 @@ Friend NotInheritable Class FormProduct
 		End If
 
 		If Not bolResult Then
+			m_objSystemProduct.ProductName = strOriginalProductName
 			MessageBox.Show("Errors occurred saving system product.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			Exit Sub
 		End If
