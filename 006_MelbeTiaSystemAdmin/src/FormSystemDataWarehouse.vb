@@ -150,6 +150,8 @@ Friend NotInheritable Class FormSystemDataWarehouse
 
                     ' On failure the dialog stays open and DialogResult is left unset.
                     If Not bolSuccess Then
+                        m_objSystemDataWarehouse.SystemDataWarehouseName = strOldName
+                        m_objSystemDataWarehouse.SystemDataWarehouseCode = intOldCode
                         MessageBox.Show("Errors occurred saving report.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                         Exit Sub
                     End If
