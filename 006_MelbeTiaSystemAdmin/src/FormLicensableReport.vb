@@ -142,6 +142,8 @@ Friend Class FormLicensableReport
             End If
 
             If Not bolSaved Then
+                m_objLicensableReport.ReportName = strOldName
+                m_objLicensableReport.ReportCode = intOldReportCode
                 MessageBox.Show("Errors occurred saving report.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
                 m_intDialogResult = DialogResultEnum.OK
