@@ -1395,7 +1395,7 @@ L2:
             If m_objEvents IsNot Nothing Then
                 m_objEvents.AddProgressTextEvent.FireEvent("Retrieving unique names ... ")
             End If
-            objUpgradeScript.PrimaryIDs.Clear()
+            objUpgradeScript.UniqueNameIDs.Clear()
 
             strSQL = _
                 " " & _
