@@ -85,6 +85,8 @@ Public Class UpgradeTests
         Assert.Equal(New String() {"Acme"}, ReadColumn(objNew, "SELECT CompanyName FROM SYSTEM_Companies"))
         ' The data files' pairing is handed on, as the archives' transfer reads it.
         Assert.Equal(ReadColumn(objNew, "SELECT CompanyRecordID FROM SYSTEM_Companies")(0), CStr(objPrimaryIDs.ItemByID("MelbeTia.SYSTEM_Companies.CompanyRecordID").GetPairing(5, "")))
+        ' An ID that was never paired gets the default the caller gives.
+        Assert.Equal("", objPrimaryIDs.ItemByID("MelbeTia.SYSTEM_Companies.CompanyRecordID").GetPairing(6, ""))
 
         Assert.True(objUpgrade.ClearDatabase("workspace", objNew, New UpgradeSettingPrimaryIDs))
         Assert.Empty(ReadColumn(objNew, "SELECT VersionName FROM SYSTEM_Versions"))
