@@ -116,6 +116,8 @@ Public Class SystemAdminTests
         CopyFolder(InstallFolder() & "System/", strSystem)
         ' A shown window would hold the program open until the wait runs out.
         Assert.Equal(0, RunProgram(strSystem & "MelbeTia.SystemAdmin.exe", "-p:wrong", 30000))
+        ' An empty argument is passed over.
+        Assert.Equal(0, RunProgram(strSystem & "MelbeTia.SystemAdmin.exe", """"" -p:wrong", 30000))
     End Sub
 
 
