@@ -100,7 +100,7 @@ Friend Class ControlLicensedReports
         For Each objReport In Me.m_objLicensableReports
             ' Groups the code's digits in threes with spaces, so 1234567 shows as 1 234 567. The
             ' last 0 placeholder makes zero show as 0.
-            objLvItem = New ListViewItem(New String() {objReport.ReportName, objReport.ReportCode.ToString("### ### ### ##0")})
+            objLvItem = New ListViewItem(New String() {objReport.ReportName, objReport.ReportCode.ToString(LICENSE_CODE_FORMAT)})
             objLvItem.Tag = objReport
             Me.lstReports.Items.Add(objLvItem)
             ' Matched with Equals rather than by position, because Sorting is Ascending and

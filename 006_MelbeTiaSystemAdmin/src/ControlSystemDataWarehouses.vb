@@ -158,7 +158,7 @@ Friend NotInheritable Class ControlSystemDataWarehouses
 
             ' Groups the code's digits in threes with spaces, so 1234567 reads 1 234 567. The
             ' final 0 placeholder still shows zero as 0.
-            objItem = New ListViewItem(New String() {strTag, objSystemDataWarehouse.SystemDataWarehouseName, objSystemDataWarehouse.SystemDataWarehouseCode.ToString("### ### ### ##0")})
+            objItem = New ListViewItem(New String() {strTag, objSystemDataWarehouse.SystemDataWarehouseName, objSystemDataWarehouse.SystemDataWarehouseCode.ToString(LICENSE_CODE_FORMAT)})
             ' The Tag carries the warehouse object back to GetSelectedSystemDataWarehouse.
             objItem.Tag = objSystemDataWarehouse
             lstSystemDataWarehouses.Items.Add(objItem)

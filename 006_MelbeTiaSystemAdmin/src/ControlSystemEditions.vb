@@ -181,7 +181,7 @@ Friend NotInheritable Class ControlSystemEditions
             ' The edition code is shown with its digits grouped in threes by spaces, and zero
             ' still shows as "0".
             objListItem = Nothing
-            objListItem = New ListViewItem(New String() {strIcon, objSystemEdition.EditionName, objSystemEdition.SystemProduct.ProductName, objSystemEdition.EditionCode.ToString("### ### ### ##0")})
+            objListItem = New ListViewItem(New String() {strIcon, objSystemEdition.EditionName, objSystemEdition.SystemProduct.ProductName, objSystemEdition.EditionCode.ToString(LICENSE_CODE_FORMAT)})
             If objListItem IsNot Nothing Then
                 objListItem.Tag = objSystemEdition
                 lstEditions.Items.Add(objListItem)

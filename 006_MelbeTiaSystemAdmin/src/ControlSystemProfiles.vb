@@ -123,7 +123,7 @@ Friend NotInheritable Class ControlSystemProfiles
             End If
             ' The code is grouped in threes by spaces, and the final 0 placeholder makes zero
             ' still show a digit.
-            objItem = New System.Windows.Forms.ListViewItem(New String() {strExists, objProfile.ProfileName, objProfile.ProfileCode.ToString("### ### ### ##0")})
+            objItem = New System.Windows.Forms.ListViewItem(New String() {strExists, objProfile.ProfileName, objProfile.ProfileCode.ToString(LICENSE_CODE_FORMAT)})
             objItem.Tag = objProfile
             lstProfiles.Items.Add(objItem)
             If objProfile.Equals(objSelectedProfile) Then objSelection = objItem

@@ -195,7 +195,7 @@ Friend Class FormLicensableReport
 
         ' The format inserts literal spaces between groups of three digits, so the displayed text
         ' is not a plain run of digits.
-        txtReportCode.Text = m_objLicensableReport.ReportCode.ToString("### ### ### ##0")
+        txtReportCode.Text = m_objLicensableReport.ReportCode.ToString(LICENSE_CODE_FORMAT)
 
         m_bolLoading = bolLoading
 

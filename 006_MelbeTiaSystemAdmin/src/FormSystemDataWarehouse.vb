@@ -202,7 +202,7 @@ Friend NotInheritable Class FormSystemDataWarehouse
 
         ' The format groups digits in threes with spaces, e.g. 1234567 shows with its digits
         ' grouped as 1 234 567, and zero shows as 0.
-        txtCode.Text = m_objSystemDataWarehouse.SystemDataWarehouseCode.ToString("### ### ### ##0")
+        txtCode.Text = m_objSystemDataWarehouse.SystemDataWarehouseCode.ToString(LICENSE_CODE_FORMAT)
 
         m_bolLoading = bolOldLoadingValue
 

@@ -267,7 +267,7 @@ Friend NotInheritable Class FormSystemEdition
     m_bolLoading = True
 
     ' Groups digits with spaces, e.g. 999999999 becomes "999 999 999" and 0 stays "0".
-    txtEditionCode.Text = m_objSystemEdition.EditionCode.ToString("### ### ### ##0")
+    txtEditionCode.Text = m_objSystemEdition.EditionCode.ToString(LICENSE_CODE_FORMAT)
 
     m_bolLoading = bolLoading
 

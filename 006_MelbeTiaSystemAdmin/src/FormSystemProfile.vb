@@ -242,7 +242,7 @@ Friend NotInheritable Class FormSystemProfile
         txtProfileName.Text = m_objSystemProfile.ProfileName
         txtDescription.Text = m_objSystemProfile.ProfileDesc
         ' The format groups digits in threes with spaces, and a zero shows as "0".
-        txtProfileCode.Text = m_objSystemProfile.ProfileCode.ToString("### ### ### ##0")
+        txtProfileCode.Text = m_objSystemProfile.ProfileCode.ToString(LICENSE_CODE_FORMAT)
 
         m_bolLoading = bolLoading
 
