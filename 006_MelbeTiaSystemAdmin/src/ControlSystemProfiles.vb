@@ -86,8 +86,8 @@ Friend NotInheritable Class ControlSystemProfiles
 
     Private Sub PopulateButtons()
         cmdAddProfile.Enabled = True
-        cmdEditProfile.Enabled = CBool(lstProfiles.Items.Count > 0)
-        cmdRemoveProfile.Enabled = CBool(lstProfiles.Items.Count > 0)
+        cmdEditProfile.Enabled = (lstProfiles.Items.Count > 0)
+        cmdRemoveProfile.Enabled = (lstProfiles.Items.Count > 0)
     End Sub
     Private Sub PopulateList()
         On Error Resume Next
@@ -165,7 +165,7 @@ Friend NotInheritable Class ControlSystemProfiles
         Dim bolResult As Boolean
         objProfile = GetSelectedProfile()
         If Not objProfile Is Nothing Then
-            bolResult = CBool(MessageBox.Show("Are you sure you want to remove the selected profile?", "Question", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes)
+            bolResult = (MessageBox.Show("Are you sure you want to remove the selected profile?", "Question", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes)
             ' The profile is removed only after a Yes answer. No returns False, so the list is
             ' left as it is.
             If bolResult Then

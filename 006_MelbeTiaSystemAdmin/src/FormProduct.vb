@@ -275,13 +275,13 @@ Friend NotInheritable Class FormProduct
         ' the length check, "abc" fails the parse.
         Dim intParseResult As Boolean = Int32.TryParse(strCode, intReply)
         If Not intParseResult Then
-            Dim strMessage As String = "Product Code is mandatory. It must be numeric and up to " & CStr(3) & " characters long."
+            Dim strMessage As String = "Product Code is mandatory. It must be numeric and up to 3 characters long."
             MessageBox.Show(strMessage, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             bolResult = False
         ElseIf strCode.Length >= 1 And strCode.Length <= 3 And intReply >= Byte.MinValue And intReply <= Byte.MaxValue Then
             bolResult = True
         Else
-            Dim strMessage As String = "Product Code is mandatory. It must be numeric and up to " & CStr(3) & " characters long."
+            Dim strMessage As String = "Product Code is mandatory. It must be numeric and up to 3 characters long."
             MessageBox.Show(strMessage, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             bolResult = False
         End If
