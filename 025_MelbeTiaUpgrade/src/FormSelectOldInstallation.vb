@@ -291,7 +291,7 @@ Public Class FormSelectOldInstallation
         Dim objInstallationInfoExList As List(Of InstallationInfoEx)
         Dim objInstallationInfoEx As InstallationInfoEx
         Dim objInstallationInfoEx1 As InstallationInfoEx
-        Dim objCurrentInstallationInfos As InstallationInfo
+        Dim objCurrentInstallationInfo As InstallationInfo
         Dim objListViewItem As System.Windows.Forms.ListViewItem
         Dim bolSelectedInstallation As Boolean
         Dim bolAdd As Boolean
@@ -303,7 +303,7 @@ Public Class FormSelectOldInstallation
             m_strLatestInstallationVersion = ""
 
             objInstallationInfos = InstallationInfos.DetectAllInstallations(m_objInitialisationOptions)
-            objCurrentInstallationInfos = InstallationInfos.DetectCurrentInstallation(m_objInitialisationOptions)
+            objCurrentInstallationInfo = InstallationInfos.DetectCurrentInstallation(m_objInitialisationOptions)
 
             lstInstallations.Columns.Clear()
             lstInstallations.Columns.Add("Version", 100, HorizontalAlignment.Left)
@@ -319,7 +319,7 @@ Public Class FormSelectOldInstallation
 
             For Each objInstallationInfo In objInstallationInfos
                 ' The running installation and folders no longer on disk are left out.
-                If Not FileSystemWrapper.IsFolderEqual(objInstallationInfo.ProductPath, objCurrentInstallationInfos.ProductPath) Then
+                If Not FileSystemWrapper.IsFolderEqual(objInstallationInfo.ProductPath, objCurrentInstallationInfo.ProductPath) Then
                     If FileSystemWrapper.FolderExists(objInstallationInfo.ProductPath) Then
                         objInstallationInfoEx = New InstallationInfoEx
                         objInstallationInfoEx.Copy(objInstallationInfo)
