@@ -69,8 +69,8 @@ Friend NotInheritable Class Dialogs
 
         On Error Resume Next
 
-        Dim hstrConstant As String
-        Dim hstrNewConstant As String
+        Dim strOldValue As String
+        Dim strNewValue As String
 
         Dim formTextDialog As TextDialog
 
@@ -94,27 +94,27 @@ Friend NotInheritable Class Dialogs
         ' On Cancel the collection is left untouched.
         If returnValue Then
 
-            hstrConstant = strPrefix
+            strOldValue = strPrefix
 
-            hstrNewConstant = formTextDialog.TextValue
+            strNewValue = formTextDialog.TextValue
 
-            strPrefix = hstrNewConstant
+            strPrefix = strNewValue
 
             ' An original prefix not yet in the collection means a new entry, so the typed
             ' text is added. An existing one is treated as a rename.
-            If Not objPrefixes.Exists(hstrConstant) Then
+            If Not objPrefixes.Exists(strOldValue) Then
 
-                objPrefixes.AddPrefix(hstrNewConstant)
+                objPrefixes.AddPrefix(strNewValue)
 
             Else
 
                 ' Unchanged text skips the remove/add pair. For example, "abc" edited to "abd"
                 ' removes "abc" and adds "abd", so the collection keeps one entry for this
                 ' edit.
-                If hstrConstant <> hstrNewConstant Then
+                If strOldValue <> strNewValue Then
 
-                    objPrefixes.RemovePrefix(hstrConstant)
-                    objPrefixes.AddPrefix(hstrNewConstant)
+                    objPrefixes.RemovePrefix(strOldValue)
+                    objPrefixes.AddPrefix(strNewValue)
 
                 End If
 
@@ -215,8 +215,8 @@ Friend NotInheritable Class Dialogs
 
         On Error Resume Next
 
-        Dim hstrConstant As String
-        Dim hstrNewConstant As String
+        Dim strOldValue As String
+        Dim strNewValue As String
 
         Dim formTextDialog As TextDialog
 
@@ -239,15 +239,15 @@ Friend NotInheritable Class Dialogs
 
         If returnValue Then
 
-            hstrConstant = objField.FieldName
+            strOldValue = objField.FieldName
 
-            hstrNewConstant = formTextDialog.TextValue
+            strNewValue = formTextDialog.TextValue
 
-            objField.FieldName = hstrNewConstant
+            objField.FieldName = strNewValue
 
             ' The field object already carries the new name here. A field not found under its
             ' old name is added as a new entry.
-            If Not objTable.UniquenessFields.FieldExists(hstrConstant) Then
+            If Not objTable.UniquenessFields.FieldExists(strOldValue) Then
 
                 objTable.UniquenessFields.AddField(objField)
 
@@ -255,9 +255,9 @@ Friend NotInheritable Class Dialogs
 
                 ' RenameField gets both names so it can locate the entry by the old one.
                 ' Identical text leaves the collection as is.
-                If hstrConstant <> hstrNewConstant Then
+                If strOldValue <> strNewValue Then
 
-                    objTable.UniquenessFields.RenameField(objField, hstrConstant, hstrNewConstant)
+                    objTable.UniquenessFields.RenameField(objField, strOldValue, strNewValue)
 
                 End If
 
@@ -278,8 +278,8 @@ Friend NotInheritable Class Dialogs
 
         On Error Resume Next
 
-        Dim hstrConstant As String
-        Dim hstrNewConstant As String
+        Dim strOldValue As String
+        Dim strNewValue As String
 
         Dim formTextDialog As TextDialog
 
@@ -305,24 +305,24 @@ Friend NotInheritable Class Dialogs
 
             ' The old name is captured before the object is renamed, because Exists and Rename
             ' below need it.
-            hstrConstant = objDeprecatedName.DeprecatedName
+            strOldValue = objDeprecatedName.DeprecatedName
 
-            hstrNewConstant = formTextDialog.TextValue
+            strNewValue = formTextDialog.TextValue
 
-            objDeprecatedName.DeprecatedName = hstrNewConstant
+            objDeprecatedName.DeprecatedName = strNewValue
 
             ' A name not already listed is added as a new deprecated name, with the new text
             ' already set on the object.
-            If Not objTable.DeprecatedNames.Exists(hstrConstant) Then
+            If Not objTable.DeprecatedNames.Exists(strOldValue) Then
 
                 objTable.DeprecatedNames.AddDeprecatedName(objDeprecatedName)
 
             Else
 
                 ' Rename is only called when the text actually changed.
-                If hstrConstant <> hstrNewConstant Then
+                If strOldValue <> strNewValue Then
 
-                    objTable.DeprecatedNames.Rename(objDeprecatedName, hstrConstant, hstrNewConstant)
+                    objTable.DeprecatedNames.Rename(objDeprecatedName, strOldValue, strNewValue)
 
                 End If
 
