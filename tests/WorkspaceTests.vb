@@ -124,6 +124,23 @@ Public Class WorkspaceTests
         Assert.False(objVersions.DefinedExists("Budget 2027"))
     End Sub
 
+    ''' <summary>
+    ''' Four-weekly periods set one by one, as the user options screen sets them: on the way from
+    ''' the defaults the first twelve periods pass the 53 weeks for a while.
+    ''' </summary>
+    <Fact>
+    Public Sub FourWeeklyPeriodsAreSetOneByOneSavedAndReadBack()
+        Dim objSettings As FourWeeklyPeriodsSettings = NewActiveWorkspace().FourWeeklyPeriodsSettings
+        Dim intWeeks As Byte() = {5, 5, 5, 5, 5, 5, 5, 5, 5, 4, 1, 1, 2}
+        For intPeriod As Short = 1 To 13
+            objSettings.Weeks(2027, intPeriod) = intWeeks(intPeriod - 1)
+        Next
+        Assert.True(objSettings.Save())
+        Assert.True(objSettings.Populate())
+        Assert.Equal(intWeeks, Enumerable.Range(1, 13).Select(Function(i) objSettings.Weeks(2027, CShort(i))).ToArray())
+        Assert.Equal(13, objSettings.GetSettingsByFYear(2027).Month(53))
+    End Sub
+
     <Fact>
     Public Sub UserOptionsAreWrittenToTheRegistryAndReadBack()
         Dim objUserOptions As UserOptions = NewActiveWorkspace().UserOptions
