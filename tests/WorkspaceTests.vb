@@ -86,6 +86,13 @@ Public Class WorkspaceTests
     Public Sub CurrencyIsAddedSavedReadBackAndRemoved()
         Dim objCurrencies As SystemCurrencies = NewActiveWorkspace().Currencies
 
+        ' The workspace's Default currency has no code until the user gives it one, as its screen does.
+        Dim objDefault As SystemCurrency = objCurrencies.ItemByName("Default")
+        objDefault.CurrencyCode = "AUD"
+        Assert.True(objCurrencies.SaveCurrency(objDefault))
+        objCurrencies.RenameCurrency(objDefault, "Default", "Default", "", "AUD")
+        Assert.Same(objDefault, objCurrencies.ItemByCode("AUD"))
+
         Dim objCurrency As SystemCurrency = SystemCurrencies.CreateNewCurrency()
         objCurrency.CurrencyName = "Euro"
         objCurrency.CurrencyCode = "EUR"
