@@ -178,7 +178,7 @@ Friend Class ScrollingProgressDialogForm
   End Sub
 
   Private Sub lblWebsite_Click(ByVal sender As Object, ByVal e As EventArgs) Handles lblWebsite.Click
-    ShowWesbite()
+    ShowWebsite()
   End Sub
 
 
@@ -256,7 +256,7 @@ Friend Class ScrollingProgressDialogForm
 
 #Region " Show Website "
 
-  Private Sub ShowWesbite()
+  Private Sub ShowWebsite()
     Dim strUrl As String
 
     If CStr(lblWebsite.Tag) IsNot Nothing AndAlso CStr(lblWebsite.Tag).Contains("://") Then
