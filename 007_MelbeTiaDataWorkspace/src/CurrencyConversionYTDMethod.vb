@@ -83,7 +83,7 @@ Public Class CurrencyConversionYTDMethod
     ''' <summary>
     ''' The ICloneable member is kept private so that callers of Clone get the typed result.
     ''' </summary>
-    Private Function Clone1() As Object Implements System.ICloneable.Clone
+    Private Function ICloneable_Clone() As Object Implements System.ICloneable.Clone
         Return Clone()
     End Function
 

@@ -193,7 +193,7 @@ Public Class DataWarehouseInsertMethod
         End Try
     End Function
 
-    Private Function Clone1() As Object Implements System.ICloneable.Clone
+    Private Function ICloneable_Clone() As Object Implements System.ICloneable.Clone
         Return Clone()
     End Function
 

@@ -525,7 +525,7 @@ Public Class VersionType
   ''' <summary>
   ''' Clone this object.
   ''' </summary>
-  Private Function Clone1() As Object Implements System.ICloneable.Clone
+  Private Function ICloneable_Clone() As Object Implements System.ICloneable.Clone
     ' ICloneable's untyped Clone forwards to the typed Clone below, so both give the same copy.
     Return Me.Clone()
   End Function
