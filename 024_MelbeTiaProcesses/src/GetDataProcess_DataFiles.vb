@@ -169,6 +169,7 @@ Public Class GetDataProcess_DataFiles
 
             '--- clean local archived interface folder -------------------------------------------------------------
             If objDataFile.ArchiveHistoricalDataMethod.IsInterfaceArchived = False Then
+                Dim bolTempFolderSuccess As Boolean = bolSuccess
                 strFolder = objDataFile.GetArchivedDataFileInterfaceFolder
 
                 'Clean folder
@@ -181,6 +182,7 @@ Public Class GetDataProcess_DataFiles
                 Else
                     bolSuccess = True
                 End If
+                bolSuccess = bolSuccess And bolTempFolderSuccess
                 '=====================================================================================================================
 
             End If
