@@ -135,6 +135,12 @@ Public Class ScreensTests
             ClickLater(objForm, "cmdOK")
             WaitUntil(objList, Function() Rows(objList, "lstVersions").Any(Function(r) r.Contains("|Forecast|")))
             Assert.True(SavedVersion("Forecast").Locked)
+            ClickLater(objList, "cmdCreateNew")
+            ClickLater(WaitForForm("DropDownDialogForm"), "cmdOK")
+            objForm = WaitForForm("FormVersion")
+            SetText(objForm, "txtName", "Plan")
+            ClickLater(objForm, "cmdOK")
+            WaitUntil(objList, Function() Rows(objList, "lstVersions").Any(Function(r) r.Contains("|Plan|")))
 
             ' Unlocking asks for the password; a wrong one keeps the prompt open.
             SelectRow(objList, "lstVersions", "Forecast")
@@ -146,6 +152,11 @@ Public Class ScreensTests
             SetText(objPassword, "txtPassword", "pw")
             ClickLater(objPassword, "cmdOK")
             objForm = WaitForForm("FormVersion")
+            ' Another version's name is refused, with spaces around it too.
+            SetText(objForm, "txtName", "Plan ")
+            ClickLater(objForm, "cmdOK")
+            Assert.Contains("already taken", Answer("OK"))
+            SetText(objForm, "txtName", "Forecast")
             OnForm(objForm, Sub() FindControl(Of CheckBox)(objForm, "chkLocked").Checked = False)
             ClickLater(objForm, "cmdOK")
             WaitUntil(objList, Function() Not objForm.Visible)
