@@ -182,7 +182,6 @@ Public Class FormWorkspace
             Dim strNewName As String = txtName.Text.Trim()
             Dim strOriginalWorkspaceFolder As String
             Dim strNewWorkspaceFolder As String
-            Dim strFolderToMoveFrom As String
             Dim strNewCurrentFolder As String = txtPath.Text
             Dim strNewCurrentUNCFolder As String = DirectCast(txtPath.Tag, String)
             Dim strNewParentFolder As String
@@ -190,22 +189,22 @@ Public Class FormWorkspace
 
             ' This is read before the workspace's name and path are overwritten below, so it
             ' reflects the workspace's settings as they stood when the dialog opened.
-            strNewWorkspaceFolder = WorkspaceFileSystem.GetWorkspaceFolder(m_objWorkspace)
+            strOriginalWorkspaceFolder = WorkspaceFileSystem.GetWorkspaceFolder(m_objWorkspace)
 
             ' When a folder action was chosen, txtPath holds the folder picked for it, so that
             ' folder is used as is. Otherwise the displayed path is tried first, then the UNC path
             ' from Tag, then an empty string.
             If m_intMoveWorkspaceMethod <> MoveWorkspaceMethodEnum.None Then
-                strFolderToMoveFrom = strNewCurrentFolder
+                strNewWorkspaceFolder = strNewCurrentFolder
             ElseIf MelbeTia.Core.FileSystemWrapper.FolderExists(strNewCurrentFolder) Then
-                strFolderToMoveFrom = strNewCurrentFolder
+                strNewWorkspaceFolder = strNewCurrentFolder
             ElseIf MelbeTia.Core.FileSystemWrapper.FolderExists(strNewCurrentUNCFolder) Then
-                strFolderToMoveFrom = strNewCurrentUNCFolder
+                strNewWorkspaceFolder = strNewCurrentUNCFolder
             Else
-                strFolderToMoveFrom = ""
+                strNewWorkspaceFolder = ""
             End If
 
-            ' strFolderToMoveFrom is already fixed before this call.
+            ' strNewWorkspaceFolder is already fixed before this call.
             WorkspaceProcessor.ParseWorkspaceFolder(strNewCurrentFolder, strNewCurrentUNCFolder)
 
             ' Update the workspace
@@ -224,10 +223,10 @@ Public Class FormWorkspace
                 If bolSaved = True Then m_objWorkspaces.Add(m_objWorkspace)
 
                 ' A new workspace with no folder action chosen gets its data created only when no
-                ' workspace files are found in strFolderToMoveFrom. If files are found, they are
+                ' workspace files are found in strNewWorkspaceFolder. If files are found, they are
                 ' used as they are.
                 If bolSaved = True AndAlso m_intMoveWorkspaceMethod = MoveWorkspaceMethodEnum.None Then
-                    If WorkspaceProcessor.WorkspaceFilesExists(strFolderToMoveFrom) = False Then
+                    If WorkspaceProcessor.WorkspaceFilesExists(strNewWorkspaceFolder) = False Then
                         m_intMoveWorkspaceMethod = MoveWorkspaceMethodEnum.Create
                     End If
                 End If
@@ -254,7 +253,7 @@ Public Class FormWorkspace
                     Case MoveWorkspaceMethodEnum.Move
 
                         ' Move the workspace data warehouses
-                        WorkspaceProcessor.MoveWorkspace(strNewWorkspaceFolder, strFolderToMoveFrom)
+                        WorkspaceProcessor.MoveWorkspace(strOriginalWorkspaceFolder, strNewWorkspaceFolder)
 
                     Case MoveWorkspaceMethodEnum.Create
 
