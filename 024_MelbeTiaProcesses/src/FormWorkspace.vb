@@ -174,8 +174,6 @@ Public Class FormWorkspace
         ' Validate
         If ValidateNameBlank() AndAlso ValidateNameTooLong() AndAlso ValidateNameTaken() AndAlso ValidatePathBlank() AndAlso ValidatePathExists() Then
 
-            Dim objWorkspaceProcessor As New WorkspaceProcessor()
-
             ' The name is captured before the workspace is updated, so Rename below gets the old
             ' and new names.
             Dim strOriginalName As String = m_objWorkspace.WorkspaceName
@@ -184,7 +182,6 @@ Public Class FormWorkspace
             Dim strNewWorkspaceFolder As String
             Dim strNewCurrentFolder As String = txtPath.Text
             Dim strNewCurrentUNCFolder As String = DirectCast(txtPath.Tag, String)
-            Dim strNewParentFolder As String
             Dim bolSaved As Boolean
 
             ' This is read before the workspace's name and path are overwritten below, so it
@@ -391,7 +388,6 @@ Public Class FormWorkspace
     ''' <remarks>Offer to move the workspace if the folder is changed</remarks>
     Private Sub UpdatePathOnLeave()
 
-        Dim strNewFolder As String
         Dim objResult As System.Windows.Forms.DialogResult
         Dim strNewCurrentFolder As String
         Dim strNewNameFolder As String
