@@ -870,7 +870,7 @@ Public Class WorkspaceProcessor
     Public Shared Function UpgradeWorkspace(ByVal objWorkspace As Workspace, ByVal strSourceUpgradePath As String) As Boolean
         Dim objWorkspaceUpgrader As WorkspaceUpgrader
         Dim objInitialiseWorkspace As Workspace
-        Dim bolHasBackup As Boolean
+        Dim bolCancelled As Boolean
         Dim bolSuccessful As Boolean
 
         Try
@@ -881,11 +881,10 @@ Public Class WorkspaceProcessor
             objWorkspaces.ActiveWorkspace = objWorkspace
 
             objWorkspaceUpgrader = New WorkspaceUpgrader()
-            bolSuccessful = objWorkspaceUpgrader.InitialiseUpgrade(strSourceUpgradePath, True, True, bolHasBackup)
+            bolSuccessful = objWorkspaceUpgrader.InitialiseUpgrade(strSourceUpgradePath, True, True, bolCancelled)
 
-            ' The upgrade runs only when initialisation succeeds and reports that no backup
-            ' exists.
-            If bolHasBackup = False And bolSuccessful = True Then
+            ' The upgrade runs only when initialisation succeeds and the user did not cancel.
+            If bolCancelled = False And bolSuccessful = True Then
                 bolSuccessful = objWorkspaceUpgrader.UpgradeWorkspace()
             End If
 
