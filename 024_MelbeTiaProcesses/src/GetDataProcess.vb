@@ -67,7 +67,7 @@ Public Class GetDataProcess
         Dim objDataWarehouseCN As ADO.ADOConnection = Nothing
 
         Dim strSQL As String
-        Dim RaA As Integer
+        Dim intRecordsAffected As Integer
 
         Try
 
@@ -78,20 +78,20 @@ Public Class GetDataProcess
             Select Case objDataWarehouse.DataWarehouseType.value
                 Case DataWarehouseTypeEnum.dwt_MSAccess, DataWarehouseTypeEnum.dwt_Undefined
                     strSQL = " DROP TABLE [" & strTableName & "] "
-                    Return objDataWarehouseCN.RunStatement(strSQL, 0, RaA, True)
+                    Return objDataWarehouseCN.RunStatement(strSQL, 0, intRecordsAffected, True)
                 Case DataWarehouseTypeEnum.dwt_MSSQLExpress
                     strSQL = " DROP TABLE [" & strTableName & "] "
-                    Return objDataWarehouseCN.RunStatement(strSQL, 0, RaA, True)
+                    Return objDataWarehouseCN.RunStatement(strSQL, 0, intRecordsAffected, True)
                 Case DataWarehouseTypeEnum.dwt_MSSQLServer
                     strSQL = " DROP TABLE [" & strTableName & "] "
-                    Return objDataWarehouseCN.RunStatement(strSQL, 0, RaA, True)
+                    Return objDataWarehouseCN.RunStatement(strSQL, 0, intRecordsAffected, True)
                 Case DataWarehouseTypeEnum.dwt_MSSQLAzure
                     strSQL = " DROP TABLE [" & strTableName & "] "
-                    Return objDataWarehouseCN.RunStatement(strSQL, 0, RaA, True)
+                    Return objDataWarehouseCN.RunStatement(strSQL, 0, intRecordsAffected, True)
                 Case DataWarehouseTypeEnum.dwt_MySQL
                     ' MySQL quotes names with backticks. The other engines use square brackets.
                     strSQL = " DROP TABLE `" & strTableName & "` "
-                    Return objDataWarehouseCN.RunStatement(strSQL, 0, RaA, True)
+                    Return objDataWarehouseCN.RunStatement(strSQL, 0, intRecordsAffected, True)
             End Select
 
 
