@@ -294,7 +294,6 @@ Public Class WorkspaceUpgrader
             End If
 
             If InternalUpgradeWorkspace = True Then
-                Dim objWorkspaceProcessor As New WorkspaceProcessor
                 WorkspaceProcessor.UninstallDataWarehouses(objWorkspace)
                 InternalUpgradeWorkspace = WorkspaceProcessor.InstallDataWarehouses(objWorkspace, True, m_objEvents, False)
             End If
