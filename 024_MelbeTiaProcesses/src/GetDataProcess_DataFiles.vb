@@ -411,16 +411,16 @@ Public Class GetDataProcess_DataFiles
                 ' The same DataFileConnection is reused on every pass of the retry loop and
                 ' closed once after the loop ends. The version, type and name strings given to
                 ' OpenConnection are passed on to the dialog.
-                Dim frmMe As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
+                Dim frmConnectionError As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
                 If objEvents IsNot Nothing Then
                     ' Retry is read as soon as this call returns, so the loop depends on
                     ' FireEvent having shown and closed the dialog by then. With no events
                     ' object the dialog is shown directly instead.
-                    objEvents.CodeEvent.FireEvent(AddressOf frmMe.ShowDialog, Nothing)
+                    objEvents.CodeEvent.FireEvent(AddressOf frmConnectionError.ShowDialog, Nothing)
                 Else
-                    frmMe.ShowDialog()
+                    frmConnectionError.ShowDialog()
                 End If
-                bolRetry = frmMe.Retry
+                bolRetry = frmConnectionError.Retry
             End If
 
         Loop Until bolRetry = False 'That is another reason we love vb.net
@@ -467,13 +467,13 @@ Public Class GetDataProcess_DataFiles
             Else
                 ' Nothing was opened, so there are no version, type or name strings to pass
                 ' on, and empty strings are given instead.
-                Dim frmMe As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, "", "", "")
+                Dim frmConnectionError As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, "", "", "")
                 If objEvents IsNot Nothing Then
-                    objEvents.CodeEvent.FireEvent(AddressOf frmMe.ShowDialog, Nothing)
+                    objEvents.CodeEvent.FireEvent(AddressOf frmConnectionError.ShowDialog, Nothing)
                 Else
-                    frmMe.ShowDialog()
+                    frmConnectionError.ShowDialog()
                 End If
-                bolRetry = frmMe.Retry
+                bolRetry = frmConnectionError.Retry
             End If
 
         Loop Until bolRetry = False 'That is another reason we love vb.net
@@ -534,13 +534,13 @@ Public Class GetDataProcess_DataFiles
                 bolReturn = Checks.CheckDataFileGALTAREXVersion_WarnNewerFiles(objDataFileConnection.GALTAREXProcessor, objDataFile, bolSilent, objEvents)
 
             Else
-                Dim frmMe As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
+                Dim frmConnectionError As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
                 If objEvents IsNot Nothing Then
-                    objEvents.CodeEvent.FireEvent(AddressOf frmMe.ShowDialog, Nothing)
+                    objEvents.CodeEvent.FireEvent(AddressOf frmConnectionError.ShowDialog, Nothing)
                 Else
-                    frmMe.ShowDialog()
+                    frmConnectionError.ShowDialog()
                 End If
-                bolRetry = frmMe.Retry
+                bolRetry = frmConnectionError.Retry
 
             End If
 
@@ -590,13 +590,13 @@ Public Class GetDataProcess_DataFiles
                     objEvents.AddProgressTextEvent.FireEvent(objDataFile.DataFileName & " data file connected successfully.")
                 End If
             Else
-                Dim frmMe As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
+                Dim frmConnectionError As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
                 If objEvents IsNot Nothing Then
-                    objEvents.CodeEvent.FireEvent(AddressOf frmMe.ShowDialog, Nothing)
+                    objEvents.CodeEvent.FireEvent(AddressOf frmConnectionError.ShowDialog, Nothing)
                 Else
-                    frmMe.ShowDialog()
+                    frmConnectionError.ShowDialog()
                 End If
-                bolRetry = frmMe.Retry
+                bolRetry = frmConnectionError.Retry
             End If
 
         Loop Until bolRetry = False 'That is another reason we love vb.net
@@ -669,13 +669,13 @@ Public Class GetDataProcess_DataFiles
                     bolRetry = False
 
                 Else
-                    Dim frmMe As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
+                    Dim frmConnectionError As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
                     If objEvents IsNot Nothing Then
-                        objEvents.CodeEvent.FireEvent(AddressOf frmMe.ShowDialog, Nothing)
+                        objEvents.CodeEvent.FireEvent(AddressOf frmConnectionError.ShowDialog, Nothing)
                     Else
-                        frmMe.ShowDialog()
+                        frmConnectionError.ShowDialog()
                     End If
-                    bolRetry = frmMe.Retry
+                    bolRetry = frmConnectionError.Retry
                 End If
 
             Loop Until bolRetry = False 'That is another reason we love vb.net
@@ -736,13 +736,13 @@ Public Class GetDataProcess_DataFiles
                 LogArchiveMethod(objDataFile, objEvents)
                 bolRetry = False
             Else
-                Dim frmMe As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
+                Dim frmConnectionError As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
                 If objEvents IsNot Nothing Then
-                    objEvents.CodeEvent.FireEvent(AddressOf frmMe.ShowDialog, Nothing)
+                    objEvents.CodeEvent.FireEvent(AddressOf frmConnectionError.ShowDialog, Nothing)
                 Else
-                    frmMe.ShowDialog()
+                    frmConnectionError.ShowDialog()
                 End If
-                bolRetry = frmMe.Retry
+                bolRetry = frmConnectionError.Retry
             End If
 
         Loop Until bolRetry = False 'That is another reason we love vb.net
@@ -789,13 +789,13 @@ Public Class GetDataProcess_DataFiles
                 ' This handler serves both type 8 and type 10.
                 bolRetry = False
             Else
-                Dim frmMe As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
+                Dim frmConnectionError As New DataFileConnectionErrorDialog(objDataFile, intOpenDataFileConnection, objEvents, bolSilent, intResult, strVersion, strDataFileType, strDataFileName)
                 If objEvents IsNot Nothing Then
-                    objEvents.CodeEvent.FireEvent(AddressOf frmMe.ShowDialog, Nothing)
+                    objEvents.CodeEvent.FireEvent(AddressOf frmConnectionError.ShowDialog, Nothing)
                 Else
-                    frmMe.ShowDialog()
+                    frmConnectionError.ShowDialog()
                 End If
-                bolRetry = frmMe.Retry
+                bolRetry = frmConnectionError.Retry
             End If
 
         Loop Until bolRetry = False 'That is another reason we love vb.net
