@@ -320,14 +320,14 @@ Public Class GetDataProcess_DataFiles
         ' This Select only logs connection details; the result comes from the second Select
         ' below. A type ID not listed here logs nothing at this stage.
         Select Case objDataFile.DataFileType.DataFileTypeID
-            Case 1, 2 : DisplayDataFileConnectionMYOB(objDataFile, objEvents) 'MYOB_V18, MYOB_V19
-            Case 4 : DisplayDataFileConnectionOther(objDataFile, objEvents) 'OTHER
-            Case 3 : DisplayDataFileConnectionMYOBMAC(objDataFile, objEvents) 'MYOB_MAC
-            Case 5 : DisplayDataFileConnectionGALTAREX(objDataFile, objEvents) 'MYOB_GALTAREX
-            Case 6 : DisplayDataFileConnectionQuickbooks(objDataFile, objEvents) 'QB
-            Case 8 : DisplayDataFileConnectionCustomSample(objDataFile, objEvents)
-            Case 10 : DisplayDataFileConnectionCustomSample(objDataFile, objEvents) 'SQL
-            Case 9 : DisplayDataFileConnectionXero(objDataFile, objEvents) 'XERO
+            Case DataFileTypeEnum.MYOB, DataFileTypeEnum.MYOBUS : DisplayDataFileConnectionMYOB(objDataFile, objEvents)
+            Case DataFileTypeEnum.MYOBEXO : DisplayDataFileConnectionOther(objDataFile, objEvents)
+            Case DataFileTypeEnum.MYOBMAC : DisplayDataFileConnectionMYOBMAC(objDataFile, objEvents)
+            Case DataFileTypeEnum.GALTAREX : DisplayDataFileConnectionGALTAREX(objDataFile, objEvents)
+            Case DataFileTypeEnum.Quickbooks : DisplayDataFileConnectionQuickbooks(objDataFile, objEvents)
+            Case DataFileTypeEnum.Sample : DisplayDataFileConnectionCustomSample(objDataFile, objEvents)
+            Case DataFileTypeEnum.Custom : DisplayDataFileConnectionCustomSample(objDataFile, objEvents)
+            Case DataFileTypeEnum.XERO : DisplayDataFileConnectionXero(objDataFile, objEvents)
         End Select
 
         'Presume success
@@ -341,14 +341,14 @@ Public Class GetDataProcess_DataFiles
 
         'Check data file connection
         Select Case objDataFile.DataFileType.DataFileTypeID
-            Case 1, 2 : bolSuccess = CheckDataFileConnectionMYOB(objDataFile, intOpenDataFileConnection, objEvents, bolSilent) 'MYOB_V18, MYOB_V19
-            Case 4 : bolSuccess = CheckDataFileConnectionOther(objDataFile, intOpenDataFileConnection, objEvents, bolSilent) 'OTHER
-            Case 3 : bolSuccess = CheckDataFileConnectionMYOBMAC(objDataFile, intOpenDataFileConnection, objEvents, bolSilent) 'MYOB_MAC
-            Case 5 : bolSuccess = CheckDataFileConnectionGALTAREX(objDataFile, intOpenDataFileConnection, objEvents, bolSilent) 'MYOB_GALTAREX
-            Case 6 : bolSuccess = CheckDataFileConnectionQuickbooks(objDataFile, intOpenDataFileConnection, objEvents, bolSilent) 'QB
-            Case 8 : bolSuccess = CheckDataFileConnectionCustomSample(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
-            Case 10 : bolSuccess = CheckDataFileConnectionCustomSample(objDataFile, intOpenDataFileConnection, objEvents, bolSilent) 'SQL
-            Case 9 : bolSuccess = CheckDataFileConnectionXero(objDataFile, intOpenDataFileConnection, objEvents, bolSilent) 'XERO
+            Case DataFileTypeEnum.MYOB, DataFileTypeEnum.MYOBUS : bolSuccess = CheckDataFileConnectionMYOB(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
+            Case DataFileTypeEnum.MYOBEXO : bolSuccess = CheckDataFileConnectionOther(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
+            Case DataFileTypeEnum.MYOBMAC : bolSuccess = CheckDataFileConnectionMYOBMAC(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
+            Case DataFileTypeEnum.GALTAREX : bolSuccess = CheckDataFileConnectionGALTAREX(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
+            Case DataFileTypeEnum.Quickbooks : bolSuccess = CheckDataFileConnectionQuickbooks(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
+            Case DataFileTypeEnum.Sample : bolSuccess = CheckDataFileConnectionCustomSample(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
+            Case DataFileTypeEnum.Custom : bolSuccess = CheckDataFileConnectionCustomSample(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
+            Case DataFileTypeEnum.XERO : bolSuccess = CheckDataFileConnectionXero(objDataFile, intOpenDataFileConnection, objEvents, bolSilent)
             ' An unknown type ID fails here with no dialog and no retry; only the start and
             ' finish lines are logged for it.
             Case Else : bolSuccess = False
