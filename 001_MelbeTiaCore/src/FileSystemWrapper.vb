@@ -67,7 +67,7 @@ Public Class FileSystemWrapper
 
 	Private Declare Ansi Function APIGetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
 
-	Private Declare Ansi Function APIGetLongPathName Lib "Kernel32" Alias "GetLongPathNameA" (ByVal lpszLongPath As String, _
+	Private Declare Unicode Function APIGetLongPathName Lib "Kernel32" Alias "GetLongPathNameW" (ByVal lpszLongPath As String, _
 																   ByVal lpszShortPath As String, _
 																   ByVal cchBuffer As Integer) As Integer
 
@@ -482,6 +482,7 @@ L1:
 			' the share name is from first \ to second \
 			Dim serverEnd As Integer = strPath.IndexOf("\", 2)
 			Dim shareNameEnd As Integer = strPath.IndexOf("\", serverEnd + 1)
+			If shareNameEnd < 0 Then shareNameEnd = strPath.Length
 			Dim shareName As String = strPath.Substring(serverEnd + 1, shareNameEnd - serverEnd - 1)
 			strPath = strPath.Substring(0, serverEnd + 1) & shareName
 			If strPath.Substring(strPath.Length - 1, 1) <> "\" Then
