@@ -28,14 +28,15 @@ Public Class FileSystemWrapper
     End Function
 
     ''' <summary>
-    ''' Declare strings marshal as ANSI by default, so these ANSI entry points are named. Each
+    ''' Declare strings marshal as ANSI by default, so GetWindowsDirectory names its ANSI entry
+    ''' point; the path calls are Unicode, as only those take the extended-length prefix. Each
     ''' writes its result into the preallocated String passed as the buffer.
     ''' </summary>
     Private Declare Function APIGetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
 
-    Private Declare Function APIGetLongPathName Lib "Kernel32" Alias "GetLongPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
+    Private Declare Unicode Function APIGetLongPathName Lib "Kernel32" Alias "GetLongPathNameW" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
 
-    Private Declare Function APIGetShortPathName Lib "Kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
+    Private Declare Unicode Function APIGetShortPathName Lib "Kernel32" Alias "GetShortPathNameW" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
 #End Region
 
     ''' <summary>
@@ -627,7 +628,7 @@ L1:
             strDrive = strPath.Substring(0, 2)
             intError = WNetGetConnection(strDrive, sbUNCPath, intSize)
             If intError = 0 Then
-                GetUNCPath = FileSystemWrapper.SafeFolder(sbUNCPath.ToString) & strPath.Substring(2)
+                GetUNCPath = FileSystemWrapper.UnsafeFolder(sbUNCPath.ToString) & strPath.Substring(2)
             Else
                 GetUNCPath = ""
             End If
