@@ -899,8 +899,12 @@ Public NotInheritable Class ValidationWrapper
         End If
 
         ' Returns the scheme and host up to the first "/" or "?" after them. With neither present,
-        ' the result is "".
-        If intEnd > 0 Then strValue = strURL.Substring(0, intEnd)
+        ' a URL with a scheme is all base.
+        If intEnd > 0 Then
+            strValue = strURL.Substring(0, intEnd)
+        ElseIf intStart > 0 Then
+            strValue = strURL
+        End If
 
         Return strValue
 
