@@ -321,7 +321,7 @@ Public NotInheritable Class ValidationWrapper
         Try
             If ValidationWrapper.IsNull(varValue) = False Then
 
-                strValue = varValue.ToString.Trim
+                strValue = varValue.ToString.Trim.ToUpper
 
                 ' This accepts the same spellings SafeBoolean recognises, plus any numeric text.
                 If strValue = "YES" Or strValue = "NO" Or strValue = "Y" Or strValue = "N" Or strValue = "TRUE" Or strValue = "FALSE" Or strValue = "X" Or strValue = "" Or IsNumeric(strValue) Then
@@ -737,6 +737,9 @@ Public NotInheritable Class ValidationWrapper
 
                 Case "}"
                     test = "{}}"
+
+                Case "~"
+                    test = "{~}"
 
                 Case Else
                     test = test
@@ -1308,6 +1311,8 @@ Public NotInheritable Class ValidationWrapper
 
         If SecondPartOfCommand > 0 Then
             strResult = strURL.Substring(0, SecondPartOfCommand)
+        ElseIf FirstPartofCommand > 0 Then
+            strResult = strURL
         End If
 
         Return strResult
@@ -1346,9 +1351,8 @@ Public NotInheritable Class ValidationWrapper
         Try
             counter = strEmail.IndexOf("@")
             If counter >= 0 Then
-                ' The length is counter + 1, so the returned text keeps the "@". Input with no "@"
-                ' gives "".
-                strResult = strEmail.Substring(0, counter + 1)
+                ' Input with no "@" gives "".
+                strResult = strEmail.Substring(0, counter)
             Else
                 strResult = ""
             End If
