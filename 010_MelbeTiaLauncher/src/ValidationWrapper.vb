@@ -227,7 +227,7 @@ Public NotInheritable Class ValidationWrapper
             ' DBNull counts as a valid flag, which matches SafeBoolean returning the default
             ' for it.
             If Not IsNull(varValue) Then
-                strValue = varValue.ToString().Trim()
+                strValue = varValue.ToString().Trim().ToUpperInvariant()
                 If strValue = "YES" _
                 Or strValue = "NO" _
                 Or strValue = "Y" _
@@ -1016,6 +1016,8 @@ Public NotInheritable Class ValidationWrapper
         ' starts at 0.
         If longProtocol > 0 Then
             longProtocol = longProtocol + 3
+        ElseIf longProtocol < 0 Then
+            longProtocol = 0
         End If
 
         If longWebsite <= 0 Then
@@ -1058,7 +1060,7 @@ Public NotInheritable Class ValidationWrapper
     End Function
 
     ''' <summary>
-    ''' Extracts the user name portion of an email address (i.e. the part up to and including @).
+    ''' Extracts the user name portion of an email address (i.e. the part before the @).
     ''' </summary>
     ''' <param name="strEmail">The email address.</param>
     ''' <returns>The user name.</returns>
@@ -1071,9 +1073,9 @@ Public NotInheritable Class ValidationWrapper
             ' Extract the user name from the email address.
             intAt = strEmail.IndexOf("@")
             If intAt >= 0 Then
-                ' The returned text includes the "@". Input without "@" gives an empty string,
-                ' and Nothing is caught and also gives an empty string.
-                strUserName = strEmail.Substring(0, intAt + 1)
+                ' Input without "@" gives an empty string, and Nothing is caught and also gives
+                ' an empty string.
+                strUserName = strEmail.Substring(0, intAt)
             Else
                 strUserName = ""
             End If
