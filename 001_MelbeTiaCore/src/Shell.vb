@@ -54,7 +54,7 @@ Public Class ShellWrapper
                     .CreateNoWindow = False,
                     .UseShellExecute = True,
                     .Verb = "Open",
-                    .FileName = strFile,
+                    .FileName = strFile.Replace("""""", """"),
                     .WindowStyle = ProcessWindowStyle.Maximized
                 })
             End If
