@@ -129,7 +129,7 @@ Public Class LauncherProcess
     End Function
     ''' <summary>
     ''' Three attempts, each only if no process came back before: run the .exe, open the file in
-    ''' Excel, then shell-open it. Failures are swallowed, so nothing is reported.
+    ''' Excel, then shell-open it. Only a failure of the last attempt is reported.
     ''' </summary>
     Private Sub LaunchInstallation(ByVal objInstallation As Installation)
         Dim objProcess As Process = Nothing
@@ -175,6 +175,7 @@ Public Class LauncherProcess
                 objProcess = Process.Start(objProcessStartInfo)
             End If
         Catch ex As Exception
+            MessageBox.Show("The installation could not be started." & vbCrLf & ex.Message, "Cannot launch installation", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     ''' <summary>
