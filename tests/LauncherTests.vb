@@ -44,6 +44,11 @@ Public Class LauncherTests
         Assert.Equal(0, RunProgram(strMain & "MelbeTia.Launcher.exe", ""))
         Assert.True(WaitForFile(strMain & "1.5/started.txt"))
         Assert.False(File.Exists(strMain & "2.0/started.txt"))
+
+        ' So does a run given an empty argument.
+        File.Delete(strMain & "1.5/started.txt")
+        Assert.Equal(0, RunProgram(strMain & "MelbeTia.Launcher.exe", """"""))
+        Assert.True(WaitForFile(strMain & "1.5/started.txt"))
     End Sub
 
     <Fact>
