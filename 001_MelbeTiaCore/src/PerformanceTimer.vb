@@ -155,21 +155,21 @@ Public Class PerformanceTimer
     ''' <param name="intPauseLength">The length of time the timer was paused</param>
     Private Function GetTimeString(ByVal intStartTime As Integer, ByVal intEndTime As Integer, ByVal intPauseLength As Integer) As String
         ' The span is held in whole seconds as a 32-bit integer.
-        Dim shrSeconds As Integer
+        Dim intSeconds As Integer
         Dim intMinutes As Integer
         Dim intHours As Integer
         Dim intHold As Integer
         Dim strHold As String
 
         '*** Calculate the seconds - we use a 32-bit integer so long spans fit
-        shrSeconds = CInt(Int((intEndTime - (intStartTime + intPauseLength)) / 1000))
+        intSeconds = CInt(Int((intEndTime - (intStartTime + intPauseLength)) / 1000))
 
         '*** Calculate the time expressed in minutes and hours
-        intHold = shrSeconds Mod 60
+        intHold = intSeconds Mod 60
         ' For 3725 seconds: remainder 5, minutes (3720 \ 60) Mod 60 = 2, hours 1. Integer division
         ' binds tighter than Mod.
-        intMinutes = (shrSeconds - intHold) \ 60 Mod 60
-        intHours = ((((shrSeconds - intHold) - (intMinutes * 60)) \ 60) \ 60)
+        intMinutes = (intSeconds - intHold) \ 60 Mod 60
+        intHours = ((((intSeconds - intHold) - (intMinutes * 60)) \ 60) \ 60)
 
         '*** Put the remainder of the time in seconds
         strHold = ""
