@@ -19,7 +19,7 @@ Public Class ConnectionStringWrapper
     Private Const DEFAULT_MYOB_INSERT_TYPE_VALUE As String = "UPDATE_DUPLICATES"
 
     Public Shared Function CreateAccess2003ConnectionStringForDSN() As String
-        Return "DSN=MS Access Database" & Convert.ToString(Convert.ToChar(0))
+        Return "DSN=MS Access Database" & vbNullChar
     End Function
 
     ''' <summary>
@@ -502,7 +502,7 @@ Public Class ConnectionStringWrapper
 
     Public Shared Function CreateGALTAREXConnectionStringForDSN(strDSN As String, strDatabase As String, strUserName As String, strPassword As String, bolAllowWrite As Boolean, strInsertType As String) As String
 
-        Dim strVBLF As String = Convert.ToString(Convert.ToChar(0))
+        Dim strSeparator As String = vbNullChar
 
         Dim strAccessType As String
 
@@ -526,26 +526,26 @@ Public Class ConnectionStringWrapper
                 strInsertType = DEFAULT_MYOB_INSERT_TYPE_VALUE
         End Select
 
-        ' Every entry, including the last, is followed by strVBLF, so the optional INSERT_TYPE
-        ' appended below still comes after a separator.
+        ' Every entry, including the last, is followed by strSeparator, so the optional
+        ' INSERT_TYPE appended below still comes after a separator.
         strConnectionString = "DSN=" & strDSN _
-        & strVBLF & "DataFile=" & strDatabase _
-        & strVBLF & "Username=" & strUserName _
-        & strVBLF & "Password=" & strPassword _
-        & strVBLF & "ACCESS_TYPE=" & strAccessType _
-        & strVBLF & "Host=" & strVBLF _
-        & "Port=" & strVBLF _
-        & "AlternateServers=" & strVBLF _
-        & "ConnectionRetryCount=0" & strVBLF _
-        & "ConnectionRetryDelay=3" & strVBLF _
-        & "CustomProperties=" & strVBLF _
-        & "Description=DSN Automatically created by MelbeTia" & strVBLF _
-        & "DriverCompatibility=0" & strVBLF _
-        & "LoadBalancing=0" & strVBLF _
+        & strSeparator & "DataFile=" & strDatabase _
+        & strSeparator & "Username=" & strUserName _
+        & strSeparator & "Password=" & strPassword _
+        & strSeparator & "ACCESS_TYPE=" & strAccessType _
+        & strSeparator & "Host=" & strSeparator _
+        & "Port=" & strSeparator _
+        & "AlternateServers=" & strSeparator _
+        & "ConnectionRetryCount=0" & strSeparator _
+        & "ConnectionRetryDelay=3" & strSeparator _
+        & "CustomProperties=" & strSeparator _
+        & "Description=DSN Automatically created by MelbeTia" & strSeparator _
+        & "DriverCompatibility=0" & strSeparator _
+        & "LoadBalancing=0" & strSeparator _
         & ""
 
         If bolAllowWrite = True Then
-            strConnectionString = strConnectionString & "INSERT_TYPE=" & strInsertType & strVBLF
+            strConnectionString = strConnectionString & "INSERT_TYPE=" & strInsertType & strSeparator
         End If
 
         Return strConnectionString
