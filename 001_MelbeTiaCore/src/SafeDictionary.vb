@@ -53,23 +53,22 @@ Public Class SafeDictionary(Of TKey, TValue)
     '''<summary>
     ''' Replaces a dictionary key
     ''' </summary>
-    ''' <param name="strOldKey">The key to be replaced</param>
-    ''' <param name="strNewKey">The key to which it is replaced</param>
-    Public Sub ReplaceKey(ByVal strOldKey As TKey, ByVal strNewKey As TKey)
+    ''' <param name="oldKey">The key to be replaced</param>
+    ''' <param name="newKey">The key to which it is replaced</param>
+    Public Sub ReplaceKey(ByVal oldKey As TKey, ByVal newKey As TKey)
         ' A missing old key makes Item throw. Execution resumes with varValue still Nothing, so
         ' nothing is moved. Entries whose value is Nothing are never moved either.
         On Error Resume Next
         Dim varValue As TValue
 
-        If Not strOldKey.Equals(strNewKey) Then
-            varValue = Me.Item(strOldKey)
+        If Not oldKey.Equals(newKey) Then
+            varValue = Me.Item(oldKey)
 
-            '*** Remove the Old AddIn
             If (Not varValue Is Nothing) Then
-                '*** Store the string under the new key, then remove the old key if that succeeded
+                '*** Store the value under the new key, then remove the old key if that succeeded
                 Err.Clear()
-                Me.Add(strNewKey, varValue)
-                If Err.Number = 0 Then Me.Remove(strOldKey)
+                Me.Add(newKey, varValue)
+                If Err.Number = 0 Then Me.Remove(oldKey)
             End If
         End If
     End Sub

@@ -79,9 +79,8 @@ Public Class SafeSortedList(Of TKey, TValue)
         If Not oldKey.Equals(newKey) Then
             varValue = Me.Item(oldKey)
 
-            '*** Remove the Old AddIn
             If (Not varValue Is Nothing) AndAlso (Not Me.ContainsKey(newKey)) Then
-                '*** Remove the old key and store the string under the new key
+                '*** Remove the old key and store the value under the new key
                 Me.Remove(oldKey)
                 Me.Add(newKey, varValue)
             End If
