@@ -15,10 +15,7 @@ Public Module _Main
         Dim objLauncher As LauncherProcess
         Dim strArg As String
         Dim strKey As String = ""
-        Dim strValue As String = ""
-        ' Nothing for a Boolean is False, so the check further down is true whenever no -r switch
-        ' was seen.
-        Dim bolSuppressDefault As Boolean = Nothing
+        Dim bolSuppressDefault As Boolean = False
         
         For Each strArg In strArgs
             If strArg.Length > 0 AndAlso strArg.Substring(0, 1) = Chr(34) Then
@@ -29,18 +26,9 @@ Public Module _Main
             End If
             
             Try
-                ' The key is the first two characters, e.g. "/r". The value starts at index 3,
-                ' skipping one separator, e.g. "/r:abc" gives "abc".
+                ' The key is the first two characters, e.g. "/r".
                 If strArg.Length >= 2 Then
                     strKey = strArg.Substring(0, 2).Trim
-                End If
-            Catch objException As Exception
-                ' ignore
-            End Try
-            
-            Try
-                If strArg.Length >= 3 Then
-                    strValue = strArg.Substring(3).Trim
                 End If
             Catch objException As Exception
                 ' ignore
@@ -55,9 +43,9 @@ Public Module _Main
             End Select
         Next
         
-        ' Also true when a switch was absent. Holding exactly one of Shift, Alt or Ctrl at start
-        ' suppresses the default. Combinations such as Shift+Ctrl do not match the equality tests.
-        If bolSuppressDefault = Nothing Then
+        ' Without the switch, holding exactly one of Shift, Alt or Ctrl at start suppresses the
+        ' default. Combinations such as Shift+Ctrl do not match the equality tests.
+        If Not bolSuppressDefault Then
             bolSuppressDefault = Control.ModifierKeys = Keys.Shift Or Control.ModifierKeys = Keys.Alt Or Control.ModifierKeys = Keys.Control
         End If
         
