@@ -3,47 +3,40 @@ Public Module _Main
   <STAThread()> _
   Sub Main(strArgs() As String)
 
-    Dim sy_bCleanRegistry As Boolean
+    Dim sy_bSuppressDefault As Boolean
 
-    Dim sy_strSwicthType As String = ""
-    Dim sy_strSwitchArgument As String = ""
+    Dim sy_strSwitchType As String = ""
 
-    ' Surrounding quotes are stripped. The first two characters are the switch, and text from
-    ' index 3 on is its argument.
+    ' Surrounding quotes are stripped. The first two characters are the switch.
     For Each strArg As String In strArgs
       If strArg.Length > 0 AndAlso strArg.Substring(0, 1) = Chr(34) Then strArg = strArg.Substring(1)
       If strArg.Length > 0 AndAlso strArg.Substring(strArg.Length - 1, 1) = Chr(34) Then strArg = strArg.Substring(0, strArg.Length - 1)
       Try
-        If strArg.Length >= 2 Then sy_strSwicthType = strArg.Substring(0, 2).Trim
-
-      Catch ex As Exception
-      End Try
-      Try
-        If strArg.Length >= 3 Then sy_strSwitchArgument = strArg.Substring(3).Trim
+        If strArg.Length >= 2 Then sy_strSwitchType = strArg.Substring(0, 2).Trim
 
       Catch ex As Exception
       End Try
 
-      Select Case sy_strSwicthType
+      Select Case sy_strSwitchType
 
         ' Comparison is case-sensitive, so "/R" does not match.
         Case "-r", "\r", "/r"
-          sy_bCleanRegistry = True
+          sy_bSuppressDefault = True
 
       End Select
 
     Next
 
-    If sy_bCleanRegistry = False Then
-      ' Shift, Alt or Ctrl held alone at startup also requests cleaning. A combination of these
-      ' keys does not match.
-      sy_bCleanRegistry = Control.ModifierKeys = Keys.Shift Or Control.ModifierKeys = Keys.Alt Or Control.ModifierKeys = Keys.Control
+    If sy_bSuppressDefault = False Then
+      ' Shift, Alt or Ctrl held alone at startup also suppresses the default. A combination of
+      ' these keys does not match.
+      sy_bSuppressDefault = Control.ModifierKeys = Keys.Shift Or Control.ModifierKeys = Keys.Alt Or Control.ModifierKeys = Keys.Control
 
     End If
 
     Dim cLauncher As New LauncherProcess()
 
-    cLauncher.LaunchInstallation(Not sy_bCleanRegistry)
+    cLauncher.LaunchInstallation(Not sy_bSuppressDefault)
 
   End Sub
 
