@@ -429,10 +429,10 @@ Public NotInheritable Class ValidationWrapper
         Dim o As DictionaryEntry
 
         ' Split the source value into an array.
-        strSourceParts = SafeSplit(strSource, CType(strDelimiter, String))
+        strSourceParts = SafeSplit(strSource, strDelimiter)
 
         ' Split the exclusion value into an array.
-        strExcludeParts = SafeSplit(strExclude, CType(strDelimiter, String))
+        strExcludeParts = SafeSplit(strExclude, strDelimiter)
 
         ' Load the source array elements into a sorted list (which has distinct keys).
         sl = New SortedList
@@ -1039,9 +1039,7 @@ Public NotInheritable Class ValidationWrapper
     End Function
 
     Public Shared Function AppendUrl(ByVal strBaseURL As String, ByVal strSecondURL As String) As String
-        Dim longSuffix As Integer
         Dim strNewFullURL As String
-        longSuffix = 0
         strNewFullURL = ""
         If Not strSecondURL Is Nothing AndAlso strSecondURL.Length > 0 Then
             ' Only one leading "~", "/" or "\" is dropped. No separator is added, so the
