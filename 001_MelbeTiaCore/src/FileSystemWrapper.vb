@@ -82,14 +82,14 @@ Public Class FileSystemWrapper
 		' Only paths longer than MAX_PATH (260) are shortened; anything up to 260 characters
 		' is returned unchanged.
 		If strFile.Length > MAX_PATH Then
-			' The output string is pre-filled to MAX_PATH characters so FilePut.Length can
+			' The output string is pre-filled to MAX_PATH characters so strBuffer.Length can
 			' serve as the buffer size. The API writes into it and returns the number of
 			' characters written, or 0 on failure.
 			Dim buff As New StringBuilder(MAX_PATH)
 			buff.Insert(0, 0, MAX_PATH)
 
 
-			Dim FilePut As String = buff.ToString
+			Dim strBuffer As String = buff.ToString
 			' The extended-length prefix lets the API accept paths over MAX_PATH. A UNC path
 			' swaps its leading "\\" for the UNC form, so "\\srv\share\x" is sent as
 			' "\\?\UNC\srv\share\x".
@@ -98,11 +98,11 @@ Public Class FileSystemWrapper
 			Else
 				strFile = LONG_PATH_PREFIX_NON_UNC & strFile
 			End If
-			Dim FilePutLen As Integer = APIGetShortPathName(strFile, FilePut, FilePut.Length)
+			Dim intLength As Integer = APIGetShortPathName(strFile, strBuffer, strBuffer.Length)
 
 			Dim strFinal As String
-			If FilePutLen <> 0 Then
-				strFinal = FilePut.Substring(0, FilePutLen).Trim
+			If intLength <> 0 Then
+				strFinal = strBuffer.Substring(0, intLength).Trim
 			Else
 				strFinal = strFile
 			End If
@@ -129,17 +129,17 @@ Public Class FileSystemWrapper
 		Dim buff As New StringBuilder(32000)
 		buff.Insert(0, 0, 32000)
 
-		Dim FilePut As String = buff.ToString
+		Dim strBuffer As String = buff.ToString
 		If strFile.Length > 2 AndAlso strFile.Substring(0, 2) = "\\" Then
 			strFile = LONG_PATH_PREFIX_UNC & strFile.Substring(2)
 		Else
 			strFile = LONG_PATH_PREFIX_NON_UNC & strFile
 		End If
-		Dim FilePutLen As Integer = APIGetLongPathName(strFile, FilePut, FilePut.Length)
+		Dim intLength As Integer = APIGetLongPathName(strFile, strBuffer, strBuffer.Length)
 
 		Dim strFinal As String
-		If FilePutLen <> 0 Then
-			strFinal = FilePut.Substring(0, FilePutLen).Trim
+		If intLength <> 0 Then
+			strFinal = strBuffer.Substring(0, intLength).Trim
 		Else
 			strFinal = strFile
 		End If
