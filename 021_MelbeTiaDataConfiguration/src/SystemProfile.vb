@@ -204,7 +204,7 @@ Public Class SystemProfiles
         Clear()
 
         ' POPULATE SYSTEM PROFILES
-        PopulateProfiles(objConfigDatabase)
+        Dim bolProfilesLoaded As Boolean = PopulateProfiles(objConfigDatabase)
 
         ' POPULATE SYSTEM PROFILES TABLES
         PopulateProfilesTables(objConfigDatabase)
@@ -212,7 +212,7 @@ Public Class SystemProfiles
         objConfigDatabase.CloseConnection()
 
         If (objEvents IsNot Nothing) Then
-            objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
+            objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(bolProfilesLoaded)
         End If
     End Sub
 
