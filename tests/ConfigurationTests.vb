@@ -81,6 +81,12 @@ Public Class ConfigurationTests
         Assert.Equal(7, objOptions.BackupWorkbookCount)
         Assert.Equal("Menu.xls", objOptions.StartupWorkbook)
         Assert.True(objOptions.EnableAutoExpand)
+
+        ' A change of letter case alone is saved too.
+        objOptions.WriteToDatabaseSingleString(SoftwareOptionEnum.StartupWorkbook, "MENU.xls")
+        objOptions.Clear()
+        objOptions.ReadFromDatabase()
+        Assert.Equal("MENU.xls", objOptions.StartupWorkbook)
     End Sub
 
     <Fact>
