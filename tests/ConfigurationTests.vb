@@ -90,6 +90,12 @@ Public Class ConfigurationTests
     End Sub
 
     <Fact>
+    Public Sub ArchiveTableNamesDropOnlyAKnownPrefix()
+        Assert.Equal("Items", New Table With {.TableName = "XERO_Items"}.GetUnprefixedTableName)
+        Assert.Equal("Jobs", New Table With {.TableName = "Jobs"}.GetUnprefixedTableName)
+    End Sub
+
+    <Fact>
     Public Sub KeyIssuedForOneSerialIsRefusedUnderAnother()
         Dim objAppSpace As ActiveAppSpace = ProcessesTests.NewInstallation()
         Dim objLicensing As Licensing = objAppSpace.Licensing
