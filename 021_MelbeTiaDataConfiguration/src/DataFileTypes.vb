@@ -90,7 +90,6 @@ Public Class DataFileTypes
         Dim objConfigDatabase As ConfigDatabase = Nothing
         Dim objRecordset As ADODB.Recordset = Nothing
         Dim objDataFileType As DataFileType
-        Dim intCount As Integer
         Dim blnSuccess As Boolean = False
 
         Try
@@ -112,7 +111,6 @@ Public Class DataFileTypes
 
             objRecordset = objConfigDatabase.OpenReadOnlyRecordset(strQuery)
 
-            intCount = 0
             While Not objRecordset.EOF
 
                 objDataFileType = New DataFileType
@@ -132,7 +130,6 @@ Public Class DataFileTypes
                 PopulateDataFileTypePrefixes(objConfigDatabase, objDataFileType)
 
                 AddDataFileType(objDataFileType)
-                intCount = intCount + 1
                 objRecordset.MoveNext()
 
             End While
@@ -162,7 +159,6 @@ Public Class DataFileTypes
 
         Dim strQuery As String
         Dim objRecordset As ADODB.Recordset = Nothing
-        Dim intCount As Integer
 
         Try
 
@@ -172,13 +168,11 @@ Public Class DataFileTypes
 
             objRecordset = objConfigDatabase.OpenReadOnlyRecordset(strQuery)
 
-            intCount = 0
             While Not objRecordset.EOF
                 ' AddPrefix lower-cases the key, so "ab" and "AB" rows collapse into one
                 ' prefix.
                 objDataFileType.Prefixes.AddPrefix(ValidationWrapper.SafeString(objRecordset.Fields("Prefix").Value))
 
-                intCount = intCount + 1
                 objRecordset.MoveNext()
             End While
 
