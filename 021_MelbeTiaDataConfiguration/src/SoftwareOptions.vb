@@ -96,7 +96,6 @@ Public Class SoftwareOptions
         Dim objSB As SoftwareDatabase = Nothing
         Dim objRS As ADODB.Recordset = Nothing
         Dim strSQL As String
-        Dim intCount As Integer
 
         Dim intOption As SoftwareOptionEnum
         Dim strValue As String
@@ -109,7 +108,6 @@ Public Class SoftwareOptions
                       & " FROM SYSTEM_SoftwareOptions "
 
             objRS = objSB.OpenReadOnlyRecordset(strSQL)
-            intCount = 0
             Do While objRS.EOF = False
 
                 ' IDs are stored as bytes here and in the single-value writer.
@@ -120,7 +118,6 @@ Public Class SoftwareOptions
                 ' Rows whose ID was not created in Clear are skipped.
                 Call SetOptionValueString(intOption, strValue)
 
-                intCount = intCount + 1
                 Call objRS.MoveNext()
             Loop
 
