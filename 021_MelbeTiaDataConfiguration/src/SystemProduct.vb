@@ -219,7 +219,6 @@ Public Class SystemProducts
         Dim objRecordset As Recordset = Nothing
         Dim strSQL As String
         Dim objProduct As SystemProduct
-        Dim i As Int32
         Dim blnSuccess As Boolean = False
 
         Try
@@ -241,7 +240,6 @@ Public Class SystemProducts
 
             objRecordset = objConfigDatabase.OpenReadOnlyRecordset(strSQL)
 
-            i = 0
             ' An exception ends the loop and the function returns False. Products already added
             ' before the failure stay in the collections.
             Do Until objRecordset.EOF
@@ -253,7 +251,6 @@ Public Class SystemProducts
 
                 AddProduct(objProduct)
 
-                i = (i + 1)
                 objRecordset.MoveNext()
             Loop
 
