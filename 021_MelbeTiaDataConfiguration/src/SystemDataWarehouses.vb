@@ -95,13 +95,10 @@ Public Class SystemDataWarehouses
   ''' </summary>
   Public Function Populate(Optional ByVal objEvents As ScrollingProgressEvents = Nothing) As Boolean
 
-    Const THIS_PROC As String = "Populate"
-
     Dim objConfigDB As ConfigDatabase = Nothing
     Dim objRs As ADODB.Recordset = Nothing
     Dim strSQL As String
     Dim objDataWarehouse As SystemDataWarehouse
-    Dim i As Integer
 
     Try
 
@@ -121,8 +118,6 @@ Public Class SystemDataWarehouses
 
       objRs = objConfigDB.OpenReadOnlyRecordset(strSQL)
 
-      i = 0
-
       While Not objRs.EOF
 
         objDataWarehouse = New SystemDataWarehouse()
@@ -133,8 +128,6 @@ Public Class SystemDataWarehouses
         objDataWarehouse.SystemDataWarehouseCode = MelbeTia.Core.ValidationWrapper.SafeInt32(objRs.Fields("SystemDataWarehouseCode").Value, 0)
 
         Me.AddSystemDataWarehouse(objDataWarehouse)
-
-        i += 1
 
         objRs.MoveNext()
 
