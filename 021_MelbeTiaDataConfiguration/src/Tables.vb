@@ -97,14 +97,12 @@ Public Class Tables
 
             Dim strSQLCode As String
             Dim objTable As Table
-            Dim i As Int32
 
             strSQLCode = " SELECT ALL * " & _
                         " FROM SYSTEM_Tables " & _
                         " ORDER BY TableName "
             objRecordset = objConfigDatabase.OpenReadOnlyRecordset(strSQLCode)
 
-            i = 0
             While objRecordset.EOF = False
 
                 objTable = New Table
@@ -139,7 +137,6 @@ Public Class Tables
                 AddTable(objTable)
 
                 objRecordset.MoveNext()
-                i = i + 1
             End While
 
             ' These four run only after every table row has been added, because they resolve
@@ -184,13 +181,11 @@ Public Class Tables
         Dim objRecordset As ADODB.Recordset
         Dim objTable As Table
         Dim objSourceTable As Table
-        Dim i As Int32
 
         strSQLCode = " SELECT ALL * " & _
                     " FROM SYSTEM_TableDependencies "
         objRecordset = objConfigDatabase.OpenReadOnlyRecordset(strSQLCode)
 
-        i = 0
         While objRecordset.EOF = False
 
             ' A failed lookup leaves objTable or objSourceTable as Nothing (they are reset at
@@ -214,7 +209,6 @@ Public Class Tables
             objSourceTable = Nothing
 
             objRecordset.MoveNext()
-            i = i + 1
         End While
 
 L_Finalize:
@@ -242,13 +236,11 @@ L_ErrorExit:
         Dim objRecordset As ADODB.Recordset
         Dim objTable As Table
         Dim objSourceTable As Table
-        Dim i As Int32
 
         strSQLCode = " SELECT ALL * " & _
                     " FROM SYSTEM_TableDependenciesConversion "
         objRecordset = objConfigDatabase.OpenReadOnlyRecordset(strSQLCode)
 
-        i = 0
         While objRecordset.EOF = False
 
             On Error Resume Next
@@ -266,7 +258,6 @@ L_ErrorExit:
             objSourceTable = Nothing
 
             objRecordset.MoveNext()
-            i = i + 1
         End While
 
 L_Finalize:
@@ -295,13 +286,11 @@ L_ErrorExit:
         Dim objRecordset As ADODB.Recordset
         Dim objTable As Table
         Dim objUniquenessField As TableUniquenessField
-        Dim i As Int32
 
         strSQLCode = " SELECT ALL * " & _
                     " FROM SYSTEM_TableUniquenessFields "
         objRecordset = objConfigDatabase.OpenReadOnlyRecordset(strSQLCode)
 
-        i = 0
         While objRecordset.EOF = False
 
             On Error Resume Next
@@ -320,7 +309,6 @@ L_ErrorExit:
             objUniquenessField = Nothing
 
             objRecordset.MoveNext()
-            i = i + 1
         End While
 
 L_Finalize:
@@ -347,13 +335,11 @@ L_ErrorExit:
         Dim strSQLCode As String
         Dim objRecordset As ADODB.Recordset
         Dim objTable As Table
-        Dim i As Int32
 
         strSQLCode = " SELECT ALL * " & _
                     " FROM SYSTEM_TableDeprecatedNames "
         objRecordset = objConfigDatabase.OpenReadOnlyRecordset(strSQLCode)
 
-        i = 0
         While objRecordset.EOF = False
 
             On Error Resume Next
@@ -371,7 +357,6 @@ L_ErrorExit:
             objTable = Nothing
 
             objRecordset.MoveNext()
-            i = i + 1
         End While
 
 L_Finalize:
