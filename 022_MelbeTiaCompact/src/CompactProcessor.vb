@@ -44,7 +44,7 @@ Public Class CompactProcessor
     ''' </summary>
     Private Shared Function InternalCompactDatabase(strSourcePath As String, strDestinationPath As String, strPassword As String) As CompactDatabaseResultEnum
         Dim objDAODBEngineWrapper As DAODBEngineWrapper = Nothing
-        Dim objcJROJetEngineWrapper As JROJetEngineWrapper = Nothing
+        Dim objJROJetEngineWrapper As JROJetEngineWrapper = Nothing
         Dim strTempDestinationDirectory As String
         Dim strFinalDestinationDirectory As String
         Dim blnCopyOnSuccess As Boolean
@@ -117,8 +117,8 @@ Public Class CompactProcessor
                     objDAODBEngineWrapper = New DAODBEngineWrapper
                     blnCompactReturnCode = objDAODBEngineWrapper.CompactDatabase(strTempSourcePath, strTempDestinationPath, strPassword)
                 Else
-                    objcJROJetEngineWrapper = New JROJetEngineWrapper
-                    blnCompactReturnCode = objcJROJetEngineWrapper.CompactDatabase(strTempSourcePath, strTempDestinationPath, strPassword)
+                    objJROJetEngineWrapper = New JROJetEngineWrapper
+                    blnCompactReturnCode = objJROJetEngineWrapper.CompactDatabase(strTempSourcePath, strTempDestinationPath, strPassword)
                 End If
 
                 If blnCompactReturnCode = True Then
@@ -153,9 +153,9 @@ Public Class CompactProcessor
         ' Each engine is released in its own Try so that a failure releasing one cannot skip
         ' the other or change the result code.
         Try
-            If objcJROJetEngineWrapper IsNot Nothing Then
-                objcJROJetEngineWrapper.Dispose()
-                objcJROJetEngineWrapper = Nothing
+            If objJROJetEngineWrapper IsNot Nothing Then
+                objJROJetEngineWrapper.Dispose()
+                objJROJetEngineWrapper = Nothing
             End If
         Catch ex As Exception
         End Try
@@ -197,29 +197,29 @@ Public Class CompactProcessor
     Private Shared Sub RepairAutoNumberTables(strTempSourcePath As String, strPassword As String, strSourceFileExtension As String)
         ' Created outside the Try so the connection can still be closed after a failed open or
         ' repair.
-        Dim objcADOConnection As ADOConnection = New ADOConnection
+        Dim objADOConnection As ADOConnection = New ADOConnection
 
         Try
             Select Case strSourceFileExtension
                 Case "accdb"
                     ' The connection string follows the source extension, matching the engine
                     ' choice in InternalCompactDatabase.
-                    objcADOConnection.ConnectionString = ConnectionStringWrapper.CreateAccess2007ConnectionString(strTempSourcePath, strPassword)
+                    objADOConnection.ConnectionString = ConnectionStringWrapper.CreateAccess2007ConnectionString(strTempSourcePath, strPassword)
                 Case Else
-                    objcADOConnection.ConnectionString = ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(strTempSourcePath, strPassword)
+                    objADOConnection.ConnectionString = ConnectionStringWrapper.CreateAccess2003OLEDBConnectionString(strTempSourcePath, strPassword)
             End Select
 
-            objcADOConnection.OpenConnection()  'does a repairAutoNumber during open
+            objADOConnection.OpenConnection()  'does a repairAutoNumber during open
 
-            objcADOConnection.RepairAutoNumberTables()
+            objADOConnection.RepairAutoNumberTables()
         Catch ex As Exception
             'ignore failure attempting repair
         End Try
 
-        If objcADOConnection IsNot Nothing Then
+        If objADOConnection IsNot Nothing Then
             Try
-                objcADOConnection.CloseConnection()
-                objcADOConnection = Nothing
+                objADOConnection.CloseConnection()
+                objADOConnection = Nothing
             Catch ex As Exception
             End Try
         End If
