@@ -47,7 +47,7 @@ Public Class CompactProcessor
         Dim objJROJetEngineWrapper As JROJetEngineWrapper = Nothing
         Dim strTempDestinationDirectory As String
         Dim strFinalDestinationDirectory As String
-        Dim blnCopyOnSuccess As Boolean
+        Dim blnTempSourceCopied As Boolean
         Dim strTempSourcePath As String = Nothing
         Dim strTempDestinationPath As String = Nothing
         Dim blnCompactReturnCode As Boolean
@@ -95,12 +95,12 @@ Public Class CompactProcessor
                     strTempSourcePath = strTempDestinationDirectory & Core.FileSystemWrapper.GetFileNoExtension(Core.FileSystemWrapper.GetTempFileName) & "." & strSourceFileExtension
                     Core.FileSystemWrapper.CopyFile(strSourcePath, strTempSourcePath, True)
                     ' Marks the temp source copy for deletion once the compact ends.
-                    blnCopyOnSuccess = True
+                    blnTempSourceCopied = True
                 Else
                     ' A local source is repaired and compacted in place, so the repair step
                     ' changes the original file.
                     strTempSourcePath = strSourcePath
-                    blnCopyOnSuccess = False
+                    blnTempSourceCopied = False
                 End If
 
                 ' Compaction never writes straight to the destination, so a failed compact
@@ -129,7 +129,7 @@ Public Class CompactProcessor
                         Core.FileSystemWrapper.CreateFolder(strFinalDestinationDirectory)
                     End If
 
-                    If blnCopyOnSuccess = True Then
+                    If blnTempSourceCopied = True Then
                         Core.FileSystemWrapper.DeleteFile(strTempSourcePath)
                     End If
 
@@ -169,7 +169,7 @@ Public Class CompactProcessor
         End Try
 
         Try
-            If blnCopyOnSuccess = True AndAlso strTempSourcePath IsNot Nothing AndAlso Core.FileSystemWrapper.FileExists(strTempSourcePath) Then
+            If blnTempSourceCopied = True AndAlso strTempSourcePath IsNot Nothing AndAlso Core.FileSystemWrapper.FileExists(strTempSourcePath) Then
                 Core.FileSystemWrapper.DeleteFile(strTempSourcePath)
             End If
             If strTempDestinationPath IsNot Nothing AndAlso Core.FileSystemWrapper.FileExists(strTempDestinationPath) Then
