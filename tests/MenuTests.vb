@@ -58,6 +58,14 @@ Public Class MenuTests
         objMenu.Populate()
         Assert.Contains("2 \Budget.xlsx\0001 Sheet1 Budget.xlsx!Sheet1", ReadMenu)
 
+        ' New Tags of an open workbook move it in the menu, and the ini keeps them once it is closed.
+        Dim objBudget As Excel.Workbook = ExcelApplication.Current.Workbooks.Open(strSystem & "Budget.xlsx")
+        objBudget.BuiltinDocumentProperties("Keywords").Value = "Plans"
+        objMenu.Populate()
+        objBudget.Close(False)
+        objMenu.Populate()
+        Assert.Contains("2 \Plans\0001 Sheet1 Budget.xlsx!Sheet1", ReadMenu)
+
         ' Reset forgets the ini and reads every file's Tags and Comments again.
         objMenu.Reset()
         Assert.Equal(New String() {"1 \Budget.xlsx\ Budget.xlsx!", "1 \Reports\ !", "2 \Reports\Monthly\ !",
