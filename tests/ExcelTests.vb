@@ -62,6 +62,7 @@ Public Class ExcelTests
         Dim objWorksheet As Excel.Worksheet = NewSheet("A1", "=SUM(1,2)",
                                                        "B2", "=protectsheetdef(Pwd, ""a,b"")",
                                                        "C2", "ProtectSheetDef",
+                                                       "D2", "=NoProtectSheetDef(1)",
                                                        "C3", "=Format!ProtectSheetDef(FALSE)",
                                                        "D4", "Secret",
                                                        "F6", "=ProtectSheetDef(1)")
@@ -69,7 +70,7 @@ Public Class ExcelTests
         objWorksheet.Names.Add("Pwd", "=Sheet1!$D$4")
         Dim objParser As New FormulaParser
 
-        ' An unknown lookup name falls back to DefLookup; cells outside it and text without "(" are skipped.
+        ' An unknown lookup name falls back to DefLookup; cells outside it, text without "(" and a longer function name are skipped.
         Dim objCells() As Excel.Range = objParser.ReturnFunctionCells(objParser.ReturnLookupRange(objWorksheet, "NoSuchLookup"), "ProtectSheetDef")
         Assert.Equal(New String() {"=protectsheetdef(Pwd, ""a,b"")", "=Format!ProtectSheetDef(FALSE)"}, objCells.Select(Function(c) CStr(c.Formula)).ToArray)
 
