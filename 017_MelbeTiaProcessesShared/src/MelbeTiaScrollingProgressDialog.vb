@@ -14,7 +14,6 @@ Public Class MelbeTiaScrollingProgressDialog
         ' that failed to load.
         On Error Resume Next
 
-        Dim objNewScrollingProgressDialog As New ScrollingProgressDialog
         Dim options As InitialisationOptions = ActiveAppSpace.Singleton.InitialisationOptions
 
         Dim strFileName As String
