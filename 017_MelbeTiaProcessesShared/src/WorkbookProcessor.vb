@@ -123,7 +123,7 @@ Public Class WorkbookProcessor
             '------------------------------------------------------------------------------------------------------
             '                           GET ALREADY OPENED MENU WORKBOOK
             '------------------------------------------------------------------------------------------------------
-            Dim AlreadyOpen As Boolean = False
+            Dim JustOpened As Boolean = False
 
             OpenMenuWorkbook = Nothing
             ' GetWorkbook ignores the .xlsb extension and tries all four, so a Menu workbook
@@ -134,9 +134,8 @@ Public Class WorkbookProcessor
             '------------------------------------------------------------------------------------------------------
             If OpenMenuWorkbook Is Nothing Then
                 OpenMenuWorkbook = OpenWorkbook(objExcel, SYSTEM_WORKBOOK_MENU_XLSB)
-                ' AlreadyOpen is set True only on this path, where the workbook has just been
-                ' opened. It controls the refresh below.
-                AlreadyOpen = True
+                ' JustOpened is set True only on this path. It controls the refresh below.
+                JustOpened = True
             End If
             '------------------------------------------------------------------------------------------------------
             '                           SELECT MENU
@@ -155,7 +154,7 @@ Public Class WorkbookProcessor
                     objWorksheet.Activate()
 
                     ' A menu that was found already open is activated but not refreshed.
-                    If AlreadyOpen Then
+                    If JustOpened Then
                         Dim RefreshProcessor As New RefreshSheetProcessor
                         RefreshProcessor.RefreshWorksheet(objWorksheet, True, False, True, RefreshReasonEnum.Internal)
                     End If
