@@ -194,11 +194,11 @@ Public Class FormulaParser
 					' The check evaluates the text as given, and a second Evaluate call below
 					' reads the value, so the expression is evaluated twice. An empty
 					' parameter throws on Substring and falls through to the literal text.
-					If objApplication.WorksheetFunction.IsError(CType(CType(objApplication.Application, Microsoft.Office.Interop.Excel.Application).Evaluate(strParameter), Object)) = False Then
+					If objApplication.WorksheetFunction.IsError(objApplication.Application.Evaluate(strParameter)) = False Then
 						If strParameter.Substring(0, 1) = "=" Then
-							strValue = CType(CType(objApplication.Application, Microsoft.Office.Interop.Excel.Application).Evaluate(strParameter), Object).ToString
+							strValue = objApplication.Application.Evaluate(strParameter).ToString
 						Else
-							strValue = CType(CType(objApplication.Application, Microsoft.Office.Interop.Excel.Application).Evaluate("=" & strParameter), Object).ToString
+							strValue = objApplication.Application.Evaluate("=" & strParameter).ToString
 						End If
 						bolEvaluated = True
 					End If
