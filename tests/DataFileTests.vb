@@ -218,7 +218,7 @@ Public Class DataFileTests
                                End Sub)
                 Click(frmMac, "cmdOK")
                 ' A refusal (the licence prompt) is logged, and the prompt and the form cancelled.
-                WaitUntil(frmFiles, Function() Not frmMac.Visible OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType.Name = "CustomDialogForm"))
+                WaitUntil(frmFiles, Function() lstFiles.Items.Count = 1 OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType.Name = "CustomDialogForm"))
                 If frmMac.Visible Then colLog.Add(Answer("CustomDialogForm", "Cancel")) : Click(frmMac, "cmdCancel")
                 colLog.Add(Read(frmFiles, Function() ListText(lstFiles)))
                 Return colLog.ToArray
