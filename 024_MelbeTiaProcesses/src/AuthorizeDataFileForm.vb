@@ -486,7 +486,7 @@ Public Class AuthorizeDataFileForm
 		Dim blnEnabled As Boolean
 
 		'Help
-		blnEnabled = (m_objInitialisationOptions.ProductHelpWebsite Is Nothing = False AndAlso m_objInitialisationOptions.ProductHelpWebsite.Length > 0 AndAlso "".Length > 0)
+		blnEnabled = (m_objInitialisationOptions.ProductHelpWebsite Is Nothing = False AndAlso m_objInitialisationOptions.ProductHelpWebsite.Length > 0)
 
 		cmdHelp.Enabled = blnEnabled
 		cmdHelp.Visible = blnEnabled
