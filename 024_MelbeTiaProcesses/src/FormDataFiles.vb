@@ -271,7 +271,7 @@ Public Class FormDataFiles
         End If
 
         bolRecordIsSelected = (Not objDatafile Is Nothing)
-        bolVisible = (m_objInitialisationOptions.ProductHelpWebsite.Length > 0 AndAlso "".Length > 0)
+        bolVisible = (m_objInitialisationOptions.ProductHelpWebsite.Length > 0)
 
         Me.cmdAdd.Enabled = True
         Me.cmdEdit.Enabled = bolRecordIsSelected
