@@ -259,9 +259,8 @@ Friend Class ScrollingProgressDialogForm
   Private Sub ShowWebsite()
     Dim strUrl As String
 
-    If CStr(lblWebsite.Tag) IsNot Nothing AndAlso CStr(lblWebsite.Tag).Contains("://") Then
-      strUrl = CStr(lblWebsite.Tag)
-    Else
+    strUrl = Me.WebsiteCaption
+    If strUrl Is Nothing OrElse Not strUrl.Contains("://") Then
       strUrl = "http://" + lblWebsite.Text
     End If
     WebBrowserWrapper.OpenUrl(strUrl)
