@@ -81,6 +81,12 @@ Public Class ExcelTests
         Assert.Equal("none", objParser.ReturnParamaterString(objWorksheet, strFormula, "ProtectSheetDef", 2, "none"))
         Assert.False(objParser.ReturnParamaterBoolean(objWorksheet, CStr(objCells(1).Formula), "ProtectSheetDef", 0, True))
         Assert.True(objParser.ReturnParamaterBoolean(objWorksheet, CStr(objCells(1).Formula), "ProtectSheetDef", 1, True))
+
+        ' Nested inside another function, the definition's own parameters are read, not the outer function's.
+        strFormula = "=IF(TRUE,ProtectSheetDef(""in"",FALSE),0)"
+        Assert.Equal("in", objParser.ReturnParamaterString(objWorksheet, strFormula, "ProtectSheetDef", 0))
+        Assert.False(objParser.ReturnParamaterBoolean(objWorksheet, strFormula, "ProtectSheetDef", 1, True))
+        Assert.Equal("none", objParser.ReturnParamaterString(objWorksheet, strFormula, "ProtectSheetDef", 2, "none"))
     End Sub
 
 End Class

@@ -399,9 +399,20 @@ Public Class FormulaParser
 				If strFunction.Substring(0, 1) <> "=" Then
 					strFunction = "=" & strFunction
 				End If
-				' Takes the text between the first '(' and the last ')', so nested calls stay
-				' inside. FOO(A1, "x,y", 3) gives A1, "x,y", 3. A formula with no ')' throws
-				' below and the cache is cleared, so every index then returns strDefault.
+				' The text starts at the function's own '(', which is not the first one when the
+				' call sits inside another function; a longer name ending in this one is passed
+				' over, as in ContainsCall.
+				Dim strKey As String = strFunction.Substring(1).ToLower & "("
+				Dim intCall As Integer = strFormula.ToLower.IndexOf(strKey)
+				Do While intCall > 0 AndAlso (Char.IsLetterOrDigit(strFormula(intCall - 1)) OrElse strFormula(intCall - 1) = "_"c OrElse strFormula(intCall - 1) = "."c)
+					intCall = strFormula.ToLower.IndexOf(strKey, intCall + 1)
+				Loop
+				If intCall >= 0 Then strFormula = strFormula.Substring(intCall + strKey.Length - 1)
+				' Takes the text between that '(' and the last ')', so nested calls stay inside;
+				' SplitParameters stops at the ')' closing the function, before an outer
+				' function's arguments. FOO(A1, "x,y", 3) gives A1, "x,y", 3. A formula with no
+				' ')' throws below and the cache is cleared, so every index then returns
+				' strDefault.
 				strFormula = strFormula.Substring(strFormula.IndexOf("(") + 1)
 				strFormula = strFormula.Substring(0, strFormula.LastIndexOf(")"))
 				m_strCachedParameters = SplitParameters(strFormula, ",")
@@ -472,6 +483,7 @@ Public Class FormulaParser
 				lResult &= c
 			ElseIf c = ")" Then
 				intParen -= 1
+				If intParen < 0 Then Exit For
 				lResult &= c
 			ElseIf c = strSplitChar And intParen = 0 Then
 				objArrayList.Add(lResult)
