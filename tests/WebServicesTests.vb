@@ -185,6 +185,29 @@ Public Class WebServicesTests
         Assert.Equal("Fail_PermissionDenied", objProcessor.RefreshCloudAccessToken().ToString())
     End Sub
 
+    ''' <summary>A PDF asked of Xero 2.0 SendRequest and sent with status 200 is Success, its bytes kept one character each.</summary>
+    <Fact>
+    Public Sub XeroProcessor20SendRequestReadsAPdf()
+        Dim bytPdf As Byte() = {&H25, &H50, &H44, &H46, &H2D, &H31, &H2E, &H34, &HA, &H25, &HE2, &HE3, &HCF, &HD3, &HA}
+        Dim objProbe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        objProbe.Start()
+        Dim strURL As String = "http://127.0.0.1:" & CStr(CType(objProbe.LocalEndpoint, IPEndPoint).Port) & "/"
+        objProbe.Stop()
+        Dim strResult As String = ""
+        Using objListener As New HttpListener
+            objListener.Prefixes.Add(strURL)
+            objListener.Start()
+            objListener.BeginGetContext(Sub(objAsync)
+                                            Dim objContext As HttpListenerContext = objListener.EndGetContext(objAsync)
+                                            objContext.Response.ContentType = "application/pdf"
+                                            objContext.Response.OutputStream.Write(bytPdf, 0, bytPdf.Length)
+                                            objContext.Response.Close()
+                                        End Sub, Nothing)
+            Assert.Equal(MelbeTia.Core.XeroProcessorResultEnum.Success, New MelbeTia.Core.XeroProcessor20().SendRequest("GET", strURL & "api.xro/2.0/Invoices/1", MelbeTia.Core.XeroAccceptContentTypeEnum.AcceptPDF, "tenant", Date.MinValue, strResult))
+        End Using
+        Assert.Equal(bytPdf, System.Text.Encoding.GetEncoding(28591).GetBytes(strResult))
+    End Sub
+
 #Region "Jobs of the screens"
 
     ''' <summary>

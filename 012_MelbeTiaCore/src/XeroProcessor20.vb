@@ -905,7 +905,8 @@ Public Class XeroProcessor20
         Dim intParseResultAs As ParseResultEnum
         Dim intResult As XeroProcessorResultEnum
 
-        ' The PDF case asks for application/pdf but parses the reply as ExpectXml.
+        ' A PDF comes back in strResult one character per byte (ISO-8859-1), so
+        ' Encoding.GetEncoding(28591).GetBytes(strResult) gives the file.
         Select Case intAcceptContentType
             Case XeroAccceptContentTypeEnum.AcceptXml
                 strAcceptContentType = "text/xml"
@@ -915,7 +916,7 @@ Public Class XeroProcessor20
                 intParseResultAs = ParseResultEnum.ExpectJson
             Case Else
                 strAcceptContentType = "application/pdf"
-                intParseResultAs = ParseResultEnum.ExpectXml
+                intParseResultAs = ParseResultEnum.ExpectPDF
         End Select
 
         m_strLastURL = ""
@@ -1095,7 +1096,11 @@ Public Class XeroProcessor20
 
         Try
             If objWebResponse IsNot Nothing Then
-                objWebReader = New StreamReader(objWebResponse.GetResponseStream(), True)
+                If intExpectResult = ParseResultEnum.ExpectPDF Then
+                    objWebReader = New StreamReader(objWebResponse.GetResponseStream(), System.Text.Encoding.GetEncoding(28591))
+                Else
+                    objWebReader = New StreamReader(objWebResponse.GetResponseStream(), True)
+                End If
                 strResult = objWebReader.ReadToEnd()
 
             Else
@@ -1160,7 +1165,8 @@ Public Class XeroProcessor20
         ' The specific parsers below run only when the chain ended in plain Fail or Success,
         ' and they replace that result. Named failures such as Fail_TokenExpired or a rate
         ' limit pass through untouched. ExpectXml and ExpectJson have no case here, so their
-        ' result stands as the chain left it.
+        ' result stands as the chain left it. A PDF body is binary, so its 200 status alone
+        ' tells success.
         If intResult = XeroProcessorResultEnum.Fail OrElse intResult = XeroProcessorResultEnum.Success Then
 
             Select Case intExpectResult
@@ -1173,6 +1179,13 @@ Public Class XeroProcessor20
 
                 Case ParseResultEnum.ExpectAccessCode
                     intResult = ParseResponseParameters_AccessCode(strResponseText)
+
+                Case ParseResultEnum.ExpectPDF
+                    If intStatus = 200 Then
+                        intResult = XeroProcessorResultEnum.Success
+                    Else
+                        intResult = XeroProcessorResultEnum.Fail
+                    End If
 
                 Case ParseResultEnum.ExpectNone
                     ' A 204 reply was mapped to Success by ParseStatusText, but here only
