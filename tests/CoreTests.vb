@@ -140,4 +140,10 @@ Public Class CoreTests
         Assert.Equal(bytSignature, CryptographyWrapper.RSASHA1(CryptographyWrapper.RSASHA1_KeyStringToByteArray(strPkcs8), bytData))
     End Sub
 
+    <Fact>
+    Public Sub EmailWrapperWithoutAttachmentsHasAnEmptyFirstAttachment()
+        Assert.Equal("", New EmailWrapper().Attachment)
+        Assert.Equal("log.txt", New EmailWrapper With {.Attachment = "log.txt"}.Attachment)
+    End Sub
+
 End Class

@@ -12,7 +12,7 @@ Public Class EmailWrapper
     Private m_strBody As String = ""
     ''' <summary>
     ''' Starts empty rather than Nothing so that WriteFile can loop over it. The Attachment getter
-    ''' throws an IndexOutOfRangeException while the list is empty.
+    ''' returns "" while the list is empty.
     ''' </summary>
     Private m_strAttachments() As String = {}
 #End Region
@@ -240,6 +240,7 @@ Public Class EmailWrapper
     ''' </summary>
     Public Property Attachment() As String
         Get
+            If m_strAttachments.Length = 0 Then Return ""
             Return m_strAttachments(0)
         End Get
         Set(ByVal Value As String)
