@@ -60,6 +60,21 @@ Public Class WorkspaceTests
     End Sub
 
     <Fact>
+    Public Sub FirstDataFileMovedUpKeepsItsPlace()
+        Dim objDataFiles As DataFiles = NewActiveWorkspace().DataFiles
+        For Each strName As String In {"Acme Pty Ltd", "Bravo Pty Ltd"}
+            Dim objDataFile As DataFile = objDataFiles.CreateNewDataFile()
+            objDataFile.DataFileName = strName
+            Assert.True(objDataFiles.SaveDataFile(objDataFile))
+            objDataFiles.AddDataFile(objDataFile)
+        Next
+
+        Assert.False(objDataFiles.MoveDataFileUp(objDataFiles.ItemByName("Acme Pty Ltd")))
+        Assert.Equal("Acme Pty Ltd", objDataFiles.ItemByOrder(0).DataFileName)
+        Assert.Equal("Bravo Pty Ltd", objDataFiles.ItemByOrder(1).DataFileName)
+    End Sub
+
+    <Fact>
     Public Sub DataWarehouseIsAddedSavedReadBackAndRemoved()
         Dim objDataWarehouses As DataWarehouses = NewActiveWorkspace().DataWarehouses
 

@@ -961,9 +961,7 @@ Public Class DataFiles
         lstData.Add(objTempDataFile)
       End If
     Next
-    If objDataFile.Order > 1 Then
-      lstData.Add(objDataFile)
-    End If
+    lstData.Add(objDataFile)
     For Each objTempDataFile In m_objDataFilesByOrder
       If objTempDataFile.Order + 1 >= objDataFile.Order And Not objTempDataFile.Order = objDataFile.Order Then
         lstData.Add(objTempDataFile)
