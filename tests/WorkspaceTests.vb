@@ -75,6 +75,24 @@ Public Class WorkspaceTests
     End Sub
 
     <Fact>
+    Public Sub DataFilesReportWhetherTheyLoaded()
+        Dim objDataFiles As DataFiles = NewActiveWorkspace().DataFiles
+        Dim objEvents As New MelbeTia.Core.ScrollingProgressEvents
+        Dim bolReported As New List(Of Boolean)
+        AddHandler objEvents.AppendProgressTextSuccessOrFailureEvent.EventRaised, Sub(sender, e) bolReported.Add(e.Value)
+        objDataFiles.Populate(objEvents)
+        Assert.Equal({True}, bolReported)
+
+        Dim objDatabase As WorkspaceDatabase = WorkspaceDatabase.Singleton
+        objDatabase.OpenConnection()
+        Assert.True(objDatabase.RunStatement("DROP TABLE SYSTEM_Companies", 0, 0, True))
+        objDatabase.CloseConnection()
+        bolReported.Clear()
+        objDataFiles.Populate(objEvents)
+        Assert.Equal({False}, bolReported)
+    End Sub
+
+    <Fact>
     Public Sub DataWarehouseIsAddedSavedReadBackAndRemoved()
         Dim objDataWarehouses As DataWarehouses = NewActiveWorkspace().DataWarehouses
 

@@ -221,6 +221,7 @@ Public Class DataFiles
 
   Public Sub Populate(Optional ByVal objEvents As ScrollingProgressEvents = Nothing)
     Dim objWorkspaceDatabase As WorkspaceDatabase = Nothing
+    Dim bolSuccess As Boolean
 
     Try
       If objEvents IsNot Nothing Then objEvents.AddProgressTextEvent.FireEvent("Retrieving company information ... ")
@@ -231,16 +232,17 @@ Public Class DataFiles
       objWorkspaceDatabase = WorkspaceDatabase.Singleton()
       objWorkspaceDatabase.OpenConnection(Nothing)
 
-      Me.PopulateDataFiles(objWorkspaceDatabase)
+      bolSuccess = Me.PopulateDataFiles(objWorkspaceDatabase)
 
       ' Updated is raised here, once the files are loaded, and again at the end.
       RaiseEvent Updated(Me, New EventArgs)
 
-      Me.SetMasterDataFile()
+      ' A failed load sets no master, so a partial list cannot make a wrong file master.
+      If bolSuccess Then Me.SetMasterDataFile()
 
       ' This is the last resort when no file is flagged master and none is active: the first file
       ' in Order becomes master, even if it is inactive. ItemByOrder is 0-based.
-      If m_objMasterDataFile Is Nothing Then
+      If bolSuccess AndAlso m_objMasterDataFile Is Nothing Then
         m_objMasterDataFile = Me.ItemByOrder(0)
         If m_objMasterDataFile IsNot Nothing Then
           m_objMasterDataFile.Master = True
@@ -250,7 +252,7 @@ Public Class DataFiles
       End If
 
     Catch ex As Exception
-
+      bolSuccess = False
     End Try
 
     Try
@@ -261,15 +263,14 @@ Public Class DataFiles
 
     End Try
 
-    ' This fires True on every path, including when loading threw, because the exceptions above
-    ' are caught and discarded.
-    If objEvents IsNot Nothing Then objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(True)
+    If objEvents IsNot Nothing Then objEvents.AppendProgressTextSuccessOrFailureEvent.FireEvent(bolSuccess)
 
     RaiseEvent Updated(Me, New EventArgs)
 
   End Sub
 
-  Private Sub PopulateDataFiles(ByVal objWorkspaceDatabase As WorkspaceDatabase)
+  Private Function PopulateDataFiles(ByVal objWorkspaceDatabase As WorkspaceDatabase) As Boolean
+    Dim blnResult As Boolean
     Dim objDataFile As DataFile
     Dim objRecordset As Recordset = Nothing
     Dim strSQL As String
@@ -393,6 +394,8 @@ Public Class DataFiles
         Loop
       End With
 
+      blnResult = True
+
     Catch ex As Exception
 
     End Try
@@ -403,7 +406,8 @@ Public Class DataFiles
 
     End Try
 
-  End Sub
+    Return blnResult
+  End Function
 
   Private Function PopulateDataFileGetDataTables(ByVal objDataFile As DataFile, ByVal objWorkspaceDatabase As WorkspaceDatabase) As Boolean
     Dim blnResult As Boolean
