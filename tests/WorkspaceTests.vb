@@ -187,9 +187,11 @@ Public Class WorkspaceTests
 
         objUserOptions.ShowExcelRibbon = False
         objUserOptions.SelectedYear = "2027"
+        objUserOptions.LastGetDataTimeExcel = New Date(2027, 3, 5, 18, 30, 0)
         Dim objFresh As New UserOptions
         Assert.False(objFresh.ShowExcelRibbon)
         Assert.Equal("2027", objFresh.SelectedYear)
+        Assert.Equal(New Date(2027, 3, 5, 18, 30, 0), objFresh.LastGetDataTimeExcel)
     End Sub
 
 End Class

@@ -253,7 +253,6 @@ Public Class UserOptions
 
     Public Property LastGetDataTimeExcel() As Date
         Get
-            ' The time of day does not survive a round trip, since only whole days are stored.
             Return GetWorkbookValueDate(REGISTRY_KEY_NAME_GET_DATA, REGISTRY_FIELD_NAME_GET_DATA_LAST_GET_DATA_TIME_EXCEL)
         End Get
         Set(ByVal value As Date)
@@ -397,7 +396,7 @@ Public Class UserOptions
         End Get
         Set(ByVal value As Date)
             Try
-                ' Saved as whole days with the same rounding as SetWorkbookValueDate, first to
+                ' Saved as whole days (CLng rounds off the day fraction), first to
                 ' this installation and then to Last Version. Each write fails silently on its
                 ' own.
                 Registry.CurrentUser.CreateSubKey(GetInstallationKey() & "\" & REGISTRY_KEY_NAME_INSTALLATION).SetValue(REGISTRY_FIELD_NAME_TRIAL_START_DATE, CLng(value.ToOADate))
@@ -1291,8 +1290,8 @@ Public Class UserOptions
     Private Function GetWorkbookValueDate(ByVal strSubKeyName As String, ByVal strValueName As String) As Date
 
         ' A missing value yields "0", which FromOADate turns into 30 December 1899. A stored value
-        ' that is empty or not a number makes CLng throw, and nothing here catches it.
-        Return Date.FromOADate(CLng(GetWorkbookValue(strSubKeyName, strValueName, CStr(0))))
+        ' that is empty or not a number makes Double.Parse throw, and nothing here catches it.
+        Return Date.FromOADate(Double.Parse(GetWorkbookValue(strSubKeyName, strValueName, CStr(0)), System.Globalization.CultureInfo.InvariantCulture))
 
     End Function
 
@@ -1334,10 +1333,9 @@ Public Class UserOptions
 
     Private Sub SetWorkbookValueDate(ByVal strSubKeyName As String, ByVal strValueName As String, ByVal value As Date)
 
-        ' Stores whole OA days only, because CLng rounds the day fraction to the nearest integer.
-        ' 45000.75 (6 pm) is saved as 45001, the next day, while 45000.25 is saved as 45000. Exact
-        ' half days round to the even number.
-        SetWorkbookValue(strSubKeyName, strValueName, CLng(value.ToOADate).ToString)
+        ' Stores the OA date with its day fraction, so 6 pm on day 45000 is saved as 45000.75. The
+        ' invariant culture keeps the decimal point that GetWorkbookValueDate parses.
+        SetWorkbookValue(strSubKeyName, strValueName, value.ToOADate.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
     End Sub
 
