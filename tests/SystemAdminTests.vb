@@ -189,6 +189,29 @@ Public Class SystemAdminTests
         End Try
     End Sub
 
+    ''' <summary>The system options dialog reports OK, and takes the options edited, only when closed with OK.</summary>
+    <Fact>
+    Public Sub SystemOptionsDialogReportsOKOnlyWhenClosedWithOK()
+        NewInstallation()
+        Dim objShow As MethodInfo = GetType(MelbeTia.SystemAdmin._Main).Assembly.GetType("MelbeTia.SystemAdmin.Dialogs").GetMethod("ShowEditSystemOptions")
+        Try
+            For Each strButton As String In {"cmdCancel", "", "cmdOK"}
+                Dim objOptions As New SystemOptions
+                Dim intCount As Integer = objOptions.WorkspaceCount
+                Dim bolResult As Boolean
+                Dim objThread As Thread = StartUiThread(Sub() bolResult = CBool(objShow.Invoke(Nothing, New Object() {objOptions, MelbeTia.SystemAdmin.SystemOptionsDialogModeEnum.SetSystemEditionsOptions, New SystemEditions, False})))
+                Dim objForm As Form = WaitForForm("FormSystemOptions")
+                SetText(objForm, "txtWorkspaceCount", CStr(intCount + 7))
+                If strButton = "" Then OnForm(objForm, Sub() objForm.Close()) Else ClickLater(objForm, strButton) ' "" closes from the title bar
+                Assert.True(objThread.Join(30000), "FormSystemOptions did not close")
+                Assert.Equal(strButton = "cmdOK", bolResult)
+                Assert.Equal(If(strButton = "cmdOK", intCount + 7, intCount), objOptions.WorkspaceCount)
+            Next
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
     ''' <summary>The text a pane of the main window shows in its text box.</summary>
     Private Shared Function PaneText(ByVal objMain As Form, ByVal strPane As String) As String
         Dim strText As String = ""

@@ -11,7 +11,7 @@ Friend Class FormSystemOptions
     Private m_objSystemOptions As SystemOptions
     Private m_objSystemEditions As SystemEditions
     Private m_intMode As SystemOptionsDialogModeEnum
-    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum
+    Private m_intDialogResult As Core.Dialogs._Constants.DialogResultEnum = Core.Dialogs._Constants.DialogResultEnum.Cancel
     Private m_bolWarnEditionIsNotLicensed As Boolean
 
     Private m_bolLoading As Boolean

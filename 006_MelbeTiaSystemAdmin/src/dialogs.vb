@@ -649,7 +649,7 @@ Friend NotInheritable Class Dialogs
 
         objFormSystemOptions = Nothing
 
-        Return False
+        Return enmDialogResult = Core.Dialogs._Constants.DialogResultEnum.OK
 
     End Function
 
