@@ -96,6 +96,30 @@ Public Class UpgradeTests
     End Sub
 
     <Fact>
+    Public Sub UniqueNameRulesFindTheRowMatchingEveryField()
+        Dim strFolder As String = NewTempFolder()
+        Dim objOld As ADOConnection = NewWorkspaceDatabase(strFolder & "Old/System/MelbeTia Workspace.mdb")
+        Dim objNew As ADOConnection = NewWorkspaceDatabase(strFolder & "New/System/MelbeTia Workspace.mdb")
+        For Each objConnection As ADOConnection In New ADOConnection() {objOld, objNew}
+            Assert.True(objConnection.RunStatement("CREATE TABLE TEST_Rates (Currency TEXT, Period TEXT, Rate TEXT)", 0, 0, True))
+        Next
+        Assert.True(objOld.RunStatement("INSERT INTO TEST_Rates VALUES ('USD', '2020', '2.5')", 0, 0, True))
+        Assert.True(objNew.RunStatement("INSERT INTO TEST_Rates VALUES ('AUD', '2020', '1.0'), ('USD', '2020', '2.0')", 0, 0, True))
+        ' A table kept, not cleared, whose rows are found by currency and period together.
+        Assert.True(objNew.RunStatement("INSERT INTO UPGRADE_Tables VALUES ('WS99', 99, 'Rates', 'TEST_Rates')", 0, 0, True))
+        Assert.True(objNew.RunStatement("INSERT INTO UPGRADE_TableSourceConnections VALUES ('WS99', 1, 'MelbeTia Workspace.mdb')", 0, 0, True))
+        Assert.True(objNew.RunStatement("INSERT INTO UPGRADE_TableSourceTables VALUES ('WS99', 1, 'TEST_Rates')", 0, 0, True))
+        Assert.True(objNew.RunStatement("INSERT INTO UPGRADE_TableUniqueNames VALUES ('WS99', 'Test.Currency', 'Currency', 4), ('WS99', 'Test.Period', 'Period', 4)", 0, 0, True))
+
+        Dim objUpgrade As New UpgradeAlgorithm With {.Events = New ScrollingProgressEvents}
+        objUpgrade.AddSourceConnection(strFolder & "Old/System/MelbeTia Workspace.mdb", objOld)
+        Assert.True(objUpgrade.UpgradeDatabase("workspace", objNew, New UpgradeSettingPrimaryIDs))
+        Assert.Equal(New String() {"AUD 2020 1.0", "USD 2020 2.5"}, ReadColumn(objNew, "SELECT Currency || ' ' || Period || ' ' || Rate FROM TEST_Rates ORDER BY Currency, Rate"))
+        objOld.CloseConnection()
+        objNew.CloseConnection()
+    End Sub
+
+    <Fact>
     Public Sub PickerListsTheInstallationsAndBrowseAcceptsASystemFolder()
         Dim strFolder As String = NewTempFolder()
         ' A current system folder, two registered installations, and a product folder holding an

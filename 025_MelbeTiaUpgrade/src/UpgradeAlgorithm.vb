@@ -744,7 +744,7 @@ Public Class UpgradeAlgorithm
                                         ) _
                                     ) Then
                                 If strFindCriteria.Length > 0 Then strFindCriteria &= " AND "
-                                strFindCriteria = objUpgradeUniqueName.FieldName & " = " & ValidationWrapper.SQLString(strUniqueName, 0) & " "
+                                strFindCriteria &= objUpgradeUniqueName.FieldName & " = " & ValidationWrapper.SQLString(strUniqueName, 0) & " "
                                 ' The outcome below is decided by the method of the last field
                                 ' that matched.
                                 eUniqueNameMethod = objUpgradeUniqueName.Method
@@ -757,7 +757,7 @@ Public Class UpgradeAlgorithm
                                     ) Then
 
                                 If strFindCriteria.Length > 0 Then strFindCriteria &= " AND "
-                                strFindCriteria = objUpgradeUniqueName.FieldName & " = " & ValidationWrapper.SQLString(objUpgradeUniqueName.ID.GetNewName(strUniqueName), 0) & " "
+                                strFindCriteria &= objUpgradeUniqueName.FieldName & " = " & ValidationWrapper.SQLString(objUpgradeUniqueName.ID.GetNewName(strUniqueName), 0) & " "
                                 eUniqueNameMethod = objUpgradeUniqueName.Method
                             End If
 
