@@ -139,6 +139,14 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub SimpleProgressDialogWithoutAnActionCanBeClosed()
+        Drive(Sub()
+                  Call New SimpleProgressDialog With {.ProgressTitle = "Testing"}.ShowDialog()
+                  Application.Run(Application.OpenForms.Cast(Of Form).First(Function(f) f.GetType.Name = "SimpleProgressDialogForm"))
+              End Sub, "SimpleProgressDialogForm", Sub(objForm) objForm.Close())
+    End Sub
+
+    <Fact>
     Public Sub ScrollingProgressDialogRunsItsActionAndLogsIt()
         Assert.Equal("Copying files ...Done." & Environment.NewLine & "     Report.xls", ProgressJobs.InNewDomain.RunScrolling())
     End Sub

@@ -3,7 +3,8 @@ Imports MelbeTia.Core.PluralResources
 
 ''' <summary>
 ''' Runs the action's Run on a BackgroundWorker and closes itself when the action signals it is
-''' finished or the worker completes. Until then the user cannot close it.
+''' finished or the worker completes. Until then the user cannot close it; without an action the
+''' user closes it.
 ''' </summary>
 Friend Class SimpleProgressDialogForm
 
@@ -82,7 +83,7 @@ Friend Class SimpleProgressDialogForm
   Private Sub Form_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
     Select Case e.CloseReason
       Case System.Windows.Forms.CloseReason.UserClosing
-        e.Cancel = Not m_bolInternalAllowClose
+        e.Cancel = Not m_bolInternalAllowClose AndAlso m_objSimpleProgressableAction IsNot Nothing
     End Select
   End Sub
 
