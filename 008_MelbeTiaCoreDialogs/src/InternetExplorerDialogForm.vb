@@ -143,8 +143,15 @@ Public Class InternetExplorerDialogForm
                     ' Just to prevent System.Exception
                 End Try
 
-                ' Blocks the UI thread for SubmitPause ms after each URL.
-                If m_intSubmitPause > 0 Then System.Threading.Thread.Sleep(m_intSubmitPause)
+                ' Pumps messages for SubmitPause ms after each URL, so the page can load for that
+                ' long before the next Navigate replaces it.
+                If m_intSubmitPause > 0 Then
+                    Dim dtmResume As Date = Date.Now.AddMilliseconds(m_intSubmitPause)
+                    Do While Date.Now < dtmResume
+                        Application.DoEvents()
+                        System.Threading.Thread.Sleep(10)
+                    Loop
+                End If
 
             Next strURL
 
