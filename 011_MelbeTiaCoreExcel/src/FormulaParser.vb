@@ -402,12 +402,8 @@ Public Class FormulaParser
 				' The text starts at the function's own '(', which is not the first one when the
 				' call sits inside another function; a longer name ending in this one is passed
 				' over, as in ContainsCall.
-				Dim strKey As String = strFunction.Substring(1).ToLower & "("
-				Dim intCall As Integer = strFormula.ToLower.IndexOf(strKey)
-				Do While intCall > 0 AndAlso (Char.IsLetterOrDigit(strFormula(intCall - 1)) OrElse strFormula(intCall - 1) = "_"c OrElse strFormula(intCall - 1) = "."c)
-					intCall = strFormula.ToLower.IndexOf(strKey, intCall + 1)
-				Loop
-				If intCall >= 0 Then strFormula = strFormula.Substring(intCall + strKey.Length - 1)
+				Dim intCall As Integer = FindCall(strFormula.ToLower, strFunction.Substring(1).ToLower & "(")
+				If intCall >= 0 Then strFormula = strFormula.Substring(intCall)
 				' Takes the text between that '(' and the last ')', so nested calls stay inside;
 				' SplitParameters stops at the ')' closing the function, before an outer
 				' function's arguments. FOO(A1, "x,y", 3) gives A1, "x,y", 3. A formula with no
@@ -534,12 +530,17 @@ Public Class FormulaParser
 	End Function
 
 	Private Function ContainsCall(ByVal strFormula As String, ByVal strKey As String) As Boolean
+		Return FindCall(strFormula, strKey) >= 0
+	End Function
+
+	''' <summary>Where strKey first stands as a call of its own, not the end of a longer name; -1 if nowhere.</summary>
+	Private Function FindCall(ByVal strFormula As String, ByVal strKey As String) As Integer
 		Dim intPos As Integer = strFormula.IndexOf(strKey)
 		Do While intPos >= 0
-			If intPos = 0 OrElse Not (Char.IsLetterOrDigit(strFormula(intPos - 1)) OrElse strFormula(intPos - 1) = "_"c OrElse strFormula(intPos - 1) = "."c) Then Return True
+			If intPos = 0 OrElse Not (Char.IsLetterOrDigit(strFormula(intPos - 1)) OrElse strFormula(intPos - 1) = "_"c OrElse strFormula(intPos - 1) = "."c) Then Return intPos
 			intPos = strFormula.IndexOf(strKey, intPos + 1)
 		Loop
-		Return False
+		Return -1
 	End Function
 	#End Region
 
